@@ -1,0 +1,11 @@
+namespace Xceed.Chart.GraphicsGL
+{
+  public class GLCross : GLAxisParallelPrimitive
+  {
+    //CONSTRUCTORS
+
+    public GLCross()
+    {
+    }
+  }
+}

@@ -1,0 +1,203 @@
+using System;
+using Xceed.Chart.GraphicsCore;
+using System.Runtime.InteropServices;
+
+namespace Xceed.Chart.GraphicsGL
+{
+  /// <summary>
+  /// Corner coordinates of a bar with cut edges. The x2/x4 and z2/z4 values are inset by fEdge, and
+  /// y2/y5 are inset by the bottom and top edge sizes.
+  /// </summary>
+  [StructLayout(LayoutKind.Sequential)]
+  public unsafe struct GLEdgeBarRenderInfo
+  {
+    // x right
+    public float x1,x2,x4,x5;
+    // y top
+    public float y1,y2,y5,y6;
+    // z front
+    public float z1,z2,z4,z5;
+
+    public float fEdge;
+    public float fRightEdge;
+    public float fBottomEdge;
+  }
+
+  public class GLCutEdgeBar : GLEdgeBar
+  {
+    public GLCutEdgeBar()
+    {
+      m_nEdgePercent = 25;
+      m_bHasTopEdge = true;
+      m_bHasBottomEdge = true;
+    }
+
+    protected unsafe void InitRenderInfo ( GLEdgeBarRenderInfo* r )
+    {
+      float fBottomEdge, fRightEdge, fEdge;
+      float fDepth;
+
+      // The edge size is based on the smaller of width and depth, so the insets on both axes fit.
+      if ( Dimensions.x < Dimensions.z )
+      {
+        fDepth = Dimensions.x;
+      }
+      else
+      {
+        fDepth = Dimensions.z;
+      }
+
+      // Example: edge 25%, width 4 and depth 2 give fEdge = 25 × 2 × 0.01 = 0.5.
+      fEdge = m_nEdgePercent * fDepth * 0.01f;
+      r->fEdge = fEdge;
+
+      if ( m_bHasTopEdge )
+      {
+        fRightEdge = fEdge;
+      }
+      else
+      {
+        fRightEdge = 0;
+      }
+      r->fRightEdge = fRightEdge;
+
+      if ( m_bHasBottomEdge )
+      {
+        fBottomEdge = r->fEdge;
+      }
+      else
+      {
+        fBottomEdge = 0;
+      }
+      r->fBottomEdge= fBottomEdge;
+      // When both edges are taller than the bar, a single edge takes the whole height; if both are
+      // present, each takes half, so y2 never goes above y5.
+      if ( fBottomEdge + fRightEdge > Dimensions.y )
+      {
+        if ( fRightEdge == 0 )
+        {
+          r->fBottomEdge = Dimensions.y;
+        }
+        else if ( fBottomEdge == 0 )
+        {
+          r->fRightEdge = Dimensions.y;
+        }else
+        {
+          fEdge = Dimensions.y * 0.5f;
+          r->fBottomEdge = fEdge;
+          r->fRightEdge = fEdge;
+        }
+      }
+
+      r->x1 = Center.x - Dimensions.x * 0.5f;            
+      r->x5 = (float)Dimensions.x * 0.5f + Center.x;
+      r->x2 = r->fEdge + r->x1;
+      r->x4 = r->x5 - r->fEdge;
+
+      r->y1 = Center.y - Dimensions.y * 0.5f;
+      r->y6 = Dimensions.y * 0.5f + Center.y;
+      r->y2 = r->fBottomEdge + r->y1;
+      r->y5 = r->y6 - r->fRightEdge;
+
+      r->z1 = Dimensions.z * 0.5f + Center.z;
+      r->z5 = Center.z - Dimensions.z * 0.5f;
+      // Front is +z, so the front inset is subtracted from z1 and the back inset is added to z5.
+      r->z2 = r->z1 - r->fEdge;
+      r->z4 = r->fEdge + r->z5;      
+    }
+
+    protected unsafe void TopFace( GLEdgeBarRenderInfo* r)
+    {
+      GL.glNormal3f ( 0, 1, 0 );
+      GL.glVertex3f ( r->x2, r->y6, r->z2 );
+      GL.glVertex3f ( r->x4, r->y6, r->z2 );
+      GL.glVertex3f ( r->x4, r->y6, r->z4 );
+      GL.glVertex3f ( r->x2, r->y6, r->z4 );
+    }
+
+    protected unsafe void BottomFace( GLEdgeBarRenderInfo* r)
+    {
+      GL.glNormal3f ( 0, -1, 0 );
+      GL.glVertex3f ( r->x4, r->y1, r->z2 );
+      GL.glVertex3f ( r->x2, r->y1, r->z2 );
+      GL.glVertex3f ( r->x2, r->y1, r->z4 );
+      GL.glVertex3f ( r->x4, r->y1, r->z4 );
+    }
+
+    protected unsafe void FrontFace( GLEdgeBarRenderInfo* r)
+    {
+      GL.glNormal3f ( 0, 0, 1 );
+      GL.glVertex3f ( r->x2, r->y2, r->z1 );
+      GL.glVertex3f ( r->x4, r->y2, r->z1 );
+      GL.glVertex3f ( r->x4, r->y5, r->z1 );
+      GL.glVertex3f ( r->x2, r->y5, r->z1 );
+    }
+
+    protected unsafe void LeftFace( GLEdgeBarRenderInfo* r)
+    {
+      GL.glNormal3f ( -1, 0, 0 );
+      GL.glVertex3f ( r->x1, r->y2, r->z4 );
+      GL.glVertex3f ( r->x1, r->y2, r->z2 );
+      GL.glVertex3f ( r->x1, r->y5, r->z2 );
+      GL.glVertex3f ( r->x1, r->y5, r->z4 );
+    }
+
+    protected unsafe void BackFace( GLEdgeBarRenderInfo* r)
+    {
+      GL.glNormal3f ( 0, 0, -1 );
+      GL.glVertex3f ( r->x4, r->y2, r->z5 );
+      GL.glVertex3f ( r->x2, r->y2, r->z5 );
+      GL.glVertex3f ( r->x2, r->y5, r->z5 );
+      GL.glVertex3f ( r->x4, r->y5, r->z5 );
+    }
+
+    protected unsafe void RightFace( GLEdgeBarRenderInfo* r)
+    {
+      GL.glNormal3f ( 1, 0, 0 );
+      GL.glVertex3f ( r->x5, r->y2, r->z2 );
+      GL.glVertex3f ( r->x5, r->y2, r->z4 );
+      GL.glVertex3f ( r->x5, r->y5, r->z4 );
+      GL.glVertex3f ( r->x5, r->y5, r->z2 );
+    }
+
+    /// <summary>
+    /// Diagonal bevels at the front-left and front-right corners, each with a 45° normal (√2/2 on
+    /// each axis).
+    /// </summary>
+    protected unsafe void FrontMiddleEdges( GLEdgeBarRenderInfo* r)
+    {
+      float fNormal = 0.5f * (float)Math.Sqrt ( 2 );
+      GL.glNormal3f ( -fNormal, 0, fNormal );
+      GL.glVertex3f ( r->x1, r->y2, r->z2 );
+      GL.glVertex3f ( r->x2, r->y2, r->z1 );
+      GL.glVertex3f ( r->x2, r->y5, r->z1 );
+      GL.glVertex3f ( r->x1, r->y5, r->z2 );
+
+      GL.glNormal3f ( fNormal, 0, fNormal );
+      GL.glVertex3f ( r->x4, r->y2, r->z1 );
+      GL.glVertex3f ( r->x5, r->y2, r->z2 );
+      GL.glVertex3f ( r->x5, r->y5, r->z2 );
+      GL.glVertex3f ( r->x4, r->y5, r->z1 );
+    }
+
+    /// <summary>
+    /// Diagonal bevels at the back-right and back-left corners, with 45° normals.
+    /// </summary>
+    protected unsafe void BackMiddleEdges( GLEdgeBarRenderInfo* r)
+    {
+      float fNormal = 0.5f * (float)Math.Sqrt ( 2 );
+      GL.glNormal3f ( fNormal, 0, -fNormal );
+      GL.glVertex3f ( r->x5, r->y2, r->z4 );
+      GL.glVertex3f ( r->x4, r->y2, r->z5 );
+      GL.glVertex3f ( r->x4, r->y5, r->z5 );
+      GL.glVertex3f ( r->x5, r->y5, r->z4 );
+
+      GL.glNormal3f ( -fNormal, 0, -fNormal );
+      GL.glVertex3f ( r->x2, r->y2, r->z5 );
+      GL.glVertex3f ( r->x1, r->y2, r->z4 );
+      GL.glVertex3f ( r->x1, r->y5, r->z4 );
+      GL.glVertex3f ( r->x2, r->y5, r->z5 );
+    }
+  }
+
+}

@@ -1,0 +1,11 @@
+namespace Xceed.Chart.GraphicsGL
+{
+  public class GLDiamond2D : GLAxisParallelPrimitive
+  {
+    //CONSTRUCTORS
+
+    public GLDiamond2D()
+    {
+    }
+  }
+}

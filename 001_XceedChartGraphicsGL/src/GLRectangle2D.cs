@@ -1,0 +1,63 @@
+using System.Drawing;
+
+namespace Xceed.Chart.GraphicsGL
+{
+  [System.Runtime.InteropServices.ClassInterface( System.Runtime.InteropServices.ClassInterfaceType.AutoDual )]
+  public class GLRectangle2D : GLAxisParallelPrimitive
+  {
+    //METHODS
+    #region EditorBrowsableState.Never Methods
+
+    [System.ComponentModel.EditorBrowsable( System.ComponentModel.EditorBrowsableState.Never )]
+    public void RenderNoTextureUpdate( RectangleF rcDraw, float fZ )
+    {
+      // Triangle strip order bottom-left, bottom-right, top-left, top-right forms the two
+      // triangles of the rectangle.
+      C_OpenGl.glBegin( (uint)All.TriangleStrip );
+      C_OpenGl.glVertex3f( rcDraw.Left, rcDraw.Bottom, fZ );
+      C_OpenGl.glVertex3f( rcDraw.Right, rcDraw.Bottom, fZ );
+      C_OpenGl.glVertex3f( rcDraw.Left, rcDraw.Top, fZ );
+      C_OpenGl.glVertex3f( rcDraw.Right, rcDraw.Top, fZ );
+      C_OpenGl.glEnd();
+    }
+
+    /// <summary>
+    /// rcTexture is given in texels and is scaled into the 0..1 range. For example, Left 64 on a
+    /// 256-wide texture gives 0.25.
+    /// </summary>
+    [System.ComponentModel.EditorBrowsable( System.ComponentModel.EditorBrowsableState.Never )]
+    public void RenderManualTextureCoords( RectangleF rcDraw, RectangleF rcTexture, float fZ )
+    {
+      // Without a current texture, only vertices are sent and no texture coordinates are emitted.
+      if( null == m_pDevice.CurrentTexture )
+      {
+        C_OpenGl.glBegin( (uint)All.TriangleStrip );
+        C_OpenGl.glVertex3f( rcDraw.Left, rcDraw.Bottom, fZ );
+        C_OpenGl.glVertex3f( rcDraw.Right, rcDraw.Bottom, fZ );
+        C_OpenGl.glVertex3f( rcDraw.Left, rcDraw.Top, fZ );
+        C_OpenGl.glVertex3f( rcDraw.Right, rcDraw.Top, fZ );
+        C_OpenGl.glEnd();
+      }
+      else
+      {
+        float fInverseTextureWidth, fInverseTextureHeight, fTextureWidth, fTextureHeight;
+        fTextureWidth = m_pDevice.CurrentTexture.TextureWidth;
+        fTextureHeight = m_pDevice.CurrentTexture.TextureHeight;
+
+        C_OpenGl.glBegin( (uint)All.TriangleStrip );
+        fInverseTextureHeight = 1f / fTextureHeight;
+        fInverseTextureWidth = 1f / fTextureWidth;
+        C_OpenGl.glTexCoord2f( rcTexture.Left * fInverseTextureWidth, rcTexture.Bottom * fInverseTextureHeight );
+        C_OpenGl.glVertex3f( rcDraw.Left, rcDraw.Bottom, fZ );
+        C_OpenGl.glTexCoord2f( rcTexture.Right * fInverseTextureWidth, rcTexture.Bottom * fInverseTextureHeight );
+        C_OpenGl.glVertex3f( rcDraw.Right, rcDraw.Bottom, fZ );
+        C_OpenGl.glTexCoord2f( rcTexture.Left * fInverseTextureWidth, rcTexture.Top * fInverseTextureHeight );
+        C_OpenGl.glVertex3f( rcDraw.Left, rcDraw.Top, fZ );
+        C_OpenGl.glTexCoord2f( rcTexture.Right * fInverseTextureWidth, rcTexture.Top * fInverseTextureHeight );
+        C_OpenGl.glVertex3f( rcDraw.Right, rcDraw.Top, fZ );
+        C_OpenGl.glEnd();
+      }
+    }
+    #endregion
+  }
+}

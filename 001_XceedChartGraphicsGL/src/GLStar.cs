@@ -1,0 +1,11 @@
+namespace Xceed.Chart.GraphicsGL
+{
+  public class GLStar : GLAxisParallelPrimitive
+  {
+    //CONSTRUCTORS
+
+    public GLStar()
+    {
+    }
+  }
+}

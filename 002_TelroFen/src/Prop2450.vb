@@ -1,0 +1,127 @@
+Option Compare Text
+Public Class Prop2450
+    Private valid As Boolean
+    Private Sub Prop2450_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' While DeviceController.Swich is True, OK is disabled and only Cancel can close the
+        ' dialog.
+        If DeviceController.Swich = True Then
+            OK_Button.Enabled = False
+        End If
+        ' The selected tree node's Tag must hold a TMDevice whose DevPropertyes is a Dev2450;
+        ' otherwise the assignment fails.
+        Dim AsP As MinMode.TMDevice = My.Forms.frmTopTree.trvTop.SelectedNode.Tag
+        Dim strTmp As MinMode.Dev2450 = AsP.DevPropertyes
+        Text = "АСП " & AsP.strROM
+        txtChAConst.Text = strTmp.constanta(0).ToString
+        txtChBConst.Text = strTmp.constanta(1).ToString
+        txtChCConst.Text = strTmp.constanta(2).ToString
+        txtChDConst.Text = strTmp.constanta(3).ToString
+
+        txtChAKoeff.Text = strTmp.koeficient(0).ToString
+        txtChBKoeff.Text = strTmp.koeficient(1).ToString
+        txtChCKoeff.Text = strTmp.koeficient(2).ToString
+        txtChDKoeff.Text = strTmp.koeficient(3).ToString
+
+        lblChAValue.Text = strTmp.result(0).ToString
+        lblChBValue.Text = strTmp.result(1).ToString
+        lblChCValue.Text = strTmp.result(2).ToString
+        lblChDValue.Text = strTmp.result(3).ToString
+
+        ' Assigning a scale outside the Minimum..Maximum set in the designer makes NumericUpDown
+        ' throw.
+        nudScaleA.Value = strTmp.scale(0)
+        nudScaleB.Value = strTmp.scale(1)
+        nudScaleC.Value = strTmp.scale(2)
+        nudScaleD.Value = strTmp.scale(3)
+
+        chkEnabled.Checked = AsP.enabled
+        If AsP.online Then
+            lblOnline.Text = "OnLine"
+            lblOnline.ForeColor = Color.Black
+        Else
+            lblOnline.Text = "OffLine"
+            lblOnline.ForeColor = Color.Red
+        End If
+        ' The loaded values count as valid, so OK works without any edits.
+        valid = True
+    End Sub
+    Private Sub Cancel_Button_Click(ByVal sender As System.Object, _
+                           ByVal e As System.EventArgs) _
+                           Handles Cancel_Button.Click
+        Close()
+    End Sub
+
+    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
+        ' valid is one flag for all eight boxes, set by whichever box was validated last; when it
+        ' is False, OK does nothing.
+        If valid = False Then Exit Sub
+
+        ' The device is read again from the node that is selected when OK is pressed.
+        Dim AsP As MinMode.TMDevice = My.Forms.frmTopTree.trvTop.SelectedNode.Tag
+        Dim mDev As MinMode.Dev2450 = AsP.DevPropertyes
+
+        mDev.constanta(0) = Convert.ToDouble(CStr(txtChAConst.Text))
+        mDev.constanta(1) = Convert.ToDouble(CStr(txtChBConst.Text))
+        mDev.constanta(2) = Convert.ToDouble(CStr(txtChCConst.Text))
+        mDev.constanta(3) = Convert.ToDouble(CStr(txtChDConst.Text))
+
+        mDev.koeficient(0) = Convert.ToDouble(CStr(txtChAKoeff.Text))
+        mDev.koeficient(1) = Convert.ToDouble(CStr(txtChBKoeff.Text))
+        mDev.koeficient(2) = Convert.ToDouble(CStr(txtChCKoeff.Text))
+        mDev.koeficient(3) = Convert.ToDouble(CStr(txtChDKoeff.Text))
+
+        mDev.scale(0) = Convert.ToDecimal(nudScaleA.Value)
+        mDev.scale(1) = Convert.ToDecimal(nudScaleB.Value)
+        mDev.scale(2) = Convert.ToDecimal(nudScaleC.Value)
+        mDev.scale(3) = Convert.ToDecimal(nudScaleD.Value)
+        AsP.enabled = chkEnabled.Checked
+
+        ' The edited properties go back on the device, and the device goes back on the node's Tag.
+        AsP.DevPropertyes = mDev
+        My.Forms.frmTopTree.trvTop.SelectedNode.Tag = AsP
+        Me.Close()
+    End Sub
+
+    Private Sub txtValid(ByVal txtSample As TextBox)
+        txtSample.Text = txtSample.Text.Replace(".", ",")
+        If IsNumeric(txtSample.Text) = False Then
+            MessageBox.Show("Введите значение в числовом формате, разделитель - запятая")
+            txtSample.Focus()
+            valid = False
+        Else
+            valid = True
+        End If
+    End Sub
+
+    Private Sub txtChAConst_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtChAConst.Validating
+        txtValid(sender)
+    End Sub
+
+    Private Sub txtChAKoeff_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtChAKoeff.Validating
+        txtValid(sender)
+    End Sub
+
+    Private Sub txtChBConst_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtChBConst.Validating
+        txtValid(sender)
+    End Sub
+
+    Private Sub txtChBKoeff_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtChBKoeff.Validating
+        txtValid(sender)
+    End Sub
+
+    Private Sub txtChCConst_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtChCConst.Validating
+        txtValid(sender)
+    End Sub
+
+    Private Sub txtChCKoeff_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtChCKoeff.Validating
+        txtValid(sender)
+    End Sub
+
+    Private Sub txtChDConst_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtChDConst.Validating
+        txtValid(sender)
+    End Sub
+
+    Private Sub txtChDKoeff_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtChDKoeff.Validating
+        txtValid(sender)
+    End Sub
+End Class
