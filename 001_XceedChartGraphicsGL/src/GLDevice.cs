@@ -1667,6 +1667,175 @@ namespace Xceed.Chart.GraphicsGL
     }
 
 
+    //
+    //Internal: query the limits of the current context
+    internal unsafe void ObtainDeviceParams()
+    {
+      int nValue = 0;
+      Gl.glGetIntegerv( Gl.GL_MAX_TEXTURE_SIZE, &nValue );
+      m_nMaxTextureSize = nValue;
+
+      nValue = 0;
+      Gl.glGetIntegerv( Gl.GL_MAX_LIGHTS, &nValue );
+      m_nMaxLightsCount = nValue;
+    }
+
+    //
+    //Internal: initialize the device on a surface like the one described
+    internal void Init( ref GLRenderSurfaceInfo pRenderSurfaceInfo )
+    {
+      Init( pRenderSurfaceInfo.m_bRenderToBitmap, pRenderSurfaceInfo.m_pOuterControl, pRenderSurfaceInfo.m_SurfaceDimensions,
+            pRenderSurfaceInfo.m_nBitsPerPixel, pRenderSurfaceInfo.m_bTransparentBackground );
+    }
+
+    //
+    //Internal: render the bitmap surface into pBitmap, one bitmap-sized tile at a time. For each
+    //tile the viewport is shifted so that the tile's part of the surface falls on the rendered
+    //bitmap, which is then read back into the tile's place.
+    internal void RenderLargeBitmap( Bitmap pBitmap )
+    {
+      GLBitmapRenderSurface pSurface = (GLBitmapRenderSurface)m_RenderSurface;
+      Size szSurface = pSurface.SurfaceDimensions;
+      int nTileWidth = Math.Min( pSurface.MaxBitmapWidth, szSurface.Width );
+      int nTileHeight = Math.Min( pSurface.MaxBitmapHeight, szSurface.Height );
+
+      try
+      {
+        SelectContext( true );
+
+        for( int nTop = 0; nTop < szSurface.Height; nTop += nTileHeight )
+        {
+          for( int nLeft = 0; nLeft < szSurface.Width; nLeft += nTileWidth )
+          {
+            // GL counts rows from the bottom, so the tile's top row goes to the bitmap's top row.
+            pSurface.ViewportOffsetX = -nLeft;
+            pSurface.ViewportOffsetY = nTop + nTileHeight - szSurface.Height;
+
+            RenderFrame();
+            pSurface.ReadPixels( pBitmap, nLeft, nTop );
+          }
+        }
+      }
+      finally
+      {
+        pSurface.ViewportOffsetX = 0;
+        pSurface.ViewportOffsetY = 0;
+        SelectContext( false );
+      }
+    }
+
+    //
+    //Internal: render one frame. With jittering on (in window rendering), the frame is drawn once
+    //for each jitter offset of the camera and the passes are averaged in the accumulation buffer.
+    internal void RenderFrame()
+    {
+      if( !EnableJittering || m_nRenderMode != DeviceRenderMode.WINDOW_RENDERING )
+      {
+        InnerRender();
+        return;
+      }
+
+      for( int nPass = 0; nPass < GLJitterOffsetManager.PassCount; nPass++ )
+      {
+        m_fJitterOffsetX = GLJitterOffsetManager.GetOffsetX( nPass );
+        m_fJitterOffsetY = GLJitterOffsetManager.GetOffsetY( nPass );
+        InnerRender();
+        Gl.glAccum( ( nPass == 0 ) ? Gl.GL_LOAD : Gl.GL_ACCUM, 1.0f / GLJitterOffsetManager.PassCount );
+      }
+      Gl.glAccum( Gl.GL_RETURN, 1.0f );
+
+      m_fJitterOffsetX = 0;
+      m_fJitterOffsetY = 0;
+    }
+
+    //
+    // Set the material for lit polygons. A null material leaves the current one.
+    public unsafe void SetMaterialNF( ref Material pMaterial )
+    {
+      if( pMaterial == null )
+      {
+        return;
+      }
+
+      float* arrValues = stackalloc float[4];
+
+      GetColorValues( ref pMaterial.Ambient, arrValues );
+      Gl.glMaterialfv( Gl.GL_FRONT_AND_BACK, Gl.GL_AMBIENT, arrValues );
+      GetColorValues( ref pMaterial.Diffuse, arrValues );
+      Gl.glMaterialfv( Gl.GL_FRONT_AND_BACK, Gl.GL_DIFFUSE, arrValues );
+      GetColorValues( ref pMaterial.Specular, arrValues );
+      Gl.glMaterialfv( Gl.GL_FRONT_AND_BACK, Gl.GL_SPECULAR, arrValues );
+      GetColorValues( ref pMaterial.Emission, arrValues );
+      Gl.glMaterialfv( Gl.GL_FRONT_AND_BACK, Gl.GL_EMISSION, arrValues );
+      arrValues[0] = pMaterial.Shininess;
+      Gl.glMaterialfv( Gl.GL_FRONT_AND_BACK, Gl.GL_SHININESS, arrValues );
+    }
+
+    //
+    // Set the material and the same colour for unlit polygons
+    public void SetColorMaterialNF( ref Material pMaterial )
+    {
+      if( pMaterial == null )
+      {
+        return;
+      }
+
+      SetColorNF( pMaterial.Diffuse.R, pMaterial.Diffuse.G, pMaterial.Diffuse.B, pMaterial.Diffuse.A );
+      SetMaterialNF( ref pMaterial );
+    }
+
+    //
+    // Turn on the lights of the light model (as many as OpenGL offers). The light positions are
+    // in scene coordinates, so this must follow the activation of the 3D camera. Polygons are lit
+    // from then on if the model enables lighting.
+    public unsafe void ActivateLightModel( LightModel pLightModel )
+    {
+      float* arrValues = stackalloc float[4];
+
+      m_bLightsEnabled = pLightModel.m_bEnableLighting;
+
+      GetColorValues( ref pLightModel.m_GlobalAmbient, arrValues );
+      Gl.glLightModelfv( Gl.GL_LIGHT_MODEL_AMBIENT, arrValues );
+
+      for( int nLight = 0; nLight < m_nMaxLightsCount; nLight++ )
+      {
+        if( nLight >= pLightModel.m_Lights.Count )
+        {
+          Gl.glDisable( Gl.GL_LIGHT0 + nLight );
+          continue;
+        }
+
+        LightSource pLight = pLightModel.m_Lights[nLight];
+
+        // A w of 0 makes the light directional, shining from the position's direction.
+        arrValues[0] = pLight.m_vPosition.x;
+        arrValues[1] = pLight.m_vPosition.y;
+        arrValues[2] = pLight.m_vPosition.z;
+        arrValues[3] = pLight.m_bDirectional ? 0.0f : 1.0f;
+        Gl.glLightfv( Gl.GL_LIGHT0 + nLight, Gl.GL_POSITION, arrValues );
+
+        GetColorValues( ref pLight.m_Ambient, arrValues );
+        Gl.glLightfv( Gl.GL_LIGHT0 + nLight, Gl.GL_AMBIENT, arrValues );
+        GetColorValues( ref pLight.m_Diffuse, arrValues );
+        Gl.glLightfv( Gl.GL_LIGHT0 + nLight, Gl.GL_DIFFUSE, arrValues );
+        GetColorValues( ref pLight.m_Specular, arrValues );
+        Gl.glLightfv( Gl.GL_LIGHT0 + nLight, Gl.GL_SPECULAR, arrValues );
+
+        Gl.glEnable( Gl.GL_LIGHT0 + nLight );
+      }
+
+      // Primitives are scaled to their dimensions, so their normals are rescaled to unit length.
+      Gl.glEnable( Gl.GL_NORMALIZE );
+    }
+
+    static unsafe void GetColorValues( ref InternalColor c, float* arrValues )
+    {
+      arrValues[0] = c.R;
+      arrValues[1] = c.G;
+      arrValues[2] = c.B;
+      arrValues[3] = c.A;
+    }
+
     internal GLTexture GetTextureFromFillEffect( FillEffectBase pFillEffect )
     {
       // Textures are looked up by fast key first. When the slow-key lookup returns 0, no texture

@@ -89,6 +89,38 @@ namespace Xceed.Chart.GraphicsGL
 
 
     //*******************************************************************
+    // Returns the colour under which the object's part nID is drawn. Each object gets a unique
+    // number when first seen, and each new (object, ID) pair the next colour, counted from 0.
+    public uint AddEventSink ( IObjectEventSink pObjectEventSink, int nID )
+    {
+      int nUniqueNumber;
+      int nIndex = m_pmapUN2Object.IndexOfValue ( pObjectEventSink );
+
+      if ( nIndex < 0 )
+      {
+        nUniqueNumber = m_nObjectCounter;
+        m_pmapUN2Object.Add ( nUniqueNumber, pObjectEventSink );
+        IncreaseObjectCounter ();
+      }
+      else
+      {
+        nUniqueNumber = (int) m_pmapUN2Object.GetKey ( nIndex );
+      }
+
+      long nKey = GetKeyFromUniqueNumberAndID ( nUniqueNumber, nID );
+      nIndex = m_pmapUNAndID2Color.IndexOfKey ( nKey );
+      if ( nIndex >= 0 )
+      {
+        return (uint) m_pmapUNAndID2Color.GetByIndex ( nIndex );
+      }
+
+      uint nColor = (uint) m_pmapColor2UNAndID.Count;
+      m_pmapColor2UNAndID.Add ( nKey );
+      m_pmapUNAndID2Color.Add ( nKey, nColor );
+      return nColor;
+    }
+
+    //*******************************************************************
     public void Init ( Size szDimensions )
     {
       if ( m_pBitmap != null )

@@ -1,4 +1,5 @@
 using System;
+using System.Runtime.InteropServices;
 
 namespace Xceed.Chart.GraphicsGL
 {
@@ -10,12 +11,18 @@ namespace Xceed.Chart.GraphicsGL
   {
     internal Xceed.Chart.GraphicsCore.Vector[] m_pArrVertexGC;
     internal unsafe GLInternalVector* m_pArrVertex;
+    internal GCHandle m_hArrVertexGC;
     internal int m_nLinesCount;
     internal int m_nMaxLines;
 
     public unsafe GLLineArray()
     {
       m_pArrVertex = null;
+    }
+
+    ~GLLineArray()
+    {
+      FreeUnmanagedResources();
     }
 
     public virtual void Dispose()
@@ -54,6 +61,12 @@ namespace Xceed.Chart.GraphicsGL
       m_nMaxLines = nMaxLines;
       m_nLinesCount = 0;
       m_pArrVertexGC = new Xceed.Chart.GraphicsCore.Vector[nMaxLines * 2];
+      // The vertices are written and drawn through a pointer, so the array stays pinned.
+      m_hArrVertexGC = GCHandle.Alloc( m_pArrVertexGC, GCHandleType.Pinned );
+      unsafe
+      {
+        m_pArrVertex = (GLInternalVector*)m_hArrVertexGC.AddrOfPinnedObject();
+      }
     }
 
     [System.ComponentModel.EditorBrowsable( System.ComponentModel.EditorBrowsableState.Never )]
@@ -101,6 +114,7 @@ namespace Xceed.Chart.GraphicsGL
     {
       if( m_pArrVertex != null )
       {
+        m_hArrVertexGC.Free();
         m_pArrVertex = null;
       }
     }

@@ -1,4 +1,5 @@
 using System;
+using System.Runtime.InteropServices;
 
 namespace Xceed.Chart.GraphicsGL
 {
@@ -9,6 +10,7 @@ namespace Xceed.Chart.GraphicsGL
   {
     internal Xceed.Chart.GraphicsCore.Vector[] m_pArrVertexGC;
     internal unsafe GLInternalVector* m_pArrVertex;
+    internal GCHandle m_hArrVertexGC;
     internal int m_nVertexCount;
     internal int m_nMaxVertices;
 
@@ -17,9 +19,15 @@ namespace Xceed.Chart.GraphicsGL
       m_pArrVertex = null;
     }
 
+    ~GLLineStrip()
+    {
+      FreeUnmanagedResources();
+    }
+
     public virtual void Dispose()
     {
       GC.SuppressFinalize( this );
+      FreeUnmanagedResources();
     }
 
     public override unsafe void RenderBorder()
@@ -50,6 +58,42 @@ namespace Xceed.Chart.GraphicsGL
       m_nMaxVertices = nMaxVertices;
       m_nVertexCount = 0;
       m_pArrVertexGC = new Xceed.Chart.GraphicsCore.Vector[nMaxVertices];
+      // The vertices are written and drawn through a pointer, so the array stays pinned.
+      m_hArrVertexGC = GCHandle.Alloc( m_pArrVertexGC, GCHandleType.Pinned );
+      unsafe
+      {
+        m_pArrVertex = (GLInternalVector*)m_hArrVertexGC.AddrOfPinnedObject();
+      }
+    }
+
+    /// <summary>
+    /// Appends a vertex to the strip. A full strip is drawn first and goes on from its last
+    /// vertex, so the line stays joined.
+    /// </summary>
+    public unsafe void AddPoint( float x, float y, float z )
+    {
+      if( m_nVertexCount == m_nMaxVertices )
+      {
+        GLInternalVector vLast = m_pArrVertex[m_nVertexCount - 1];
+        RenderBorder();
+        m_pArrVertex[0] = vLast;
+        m_nVertexCount = 1;
+      }
+
+      GLInternalVector* v = m_pArrVertex + m_nVertexCount;
+      v->x = x;
+      v->y = y;
+      v->z = z;
+      m_nVertexCount++;
+    }
+
+    internal unsafe void FreeUnmanagedResources()
+    {
+      if( m_pArrVertex != null )
+      {
+        m_hArrVertexGC.Free();
+        m_pArrVertex = null;
+      }
     }
   }
 }

@@ -1,4 +1,5 @@
 using System.Drawing;
+using Xceed.Chart.GraphicsCore;
 
 namespace Xceed.Chart.GraphicsGL
 {
@@ -7,6 +8,23 @@ namespace Xceed.Chart.GraphicsGL
   {
     //METHODS
     #region EditorBrowsableState.Never Methods
+
+    /// <summary>
+    /// Draws the rectangle; a texture with a mapping is first laid over it, its lower-left corner
+    /// at the rectangle's.
+    /// </summary>
+    [System.ComponentModel.EditorBrowsable( System.ComponentModel.EditorBrowsableState.Never )]
+    public void Render( RectangleF rcDraw, float fZ )
+    {
+      if( null != m_pDevice.CurrentTexture && null != m_pDevice.TextureMapper )
+      {
+        Vector vLowerLeft = new Vector( rcDraw.Left, rcDraw.Bottom, fZ );
+        Vector vUpperLeft = new Vector( rcDraw.Left, rcDraw.Top, fZ );
+        Vector vLowerRight = new Vector( rcDraw.Right, rcDraw.Bottom, fZ );
+        m_pDevice.CurrentTexture.SetTextureGenerationPlanes( ref vLowerLeft, ref vUpperLeft, ref vLowerRight );
+      }
+      RenderNoTextureUpdate( rcDraw, fZ );
+    }
 
     [System.ComponentModel.EditorBrowsable( System.ComponentModel.EditorBrowsableState.Never )]
     public void RenderNoTextureUpdate( RectangleF rcDraw, float fZ )

@@ -1,3 +1,4 @@
+using System.Runtime.InteropServices;
 using Xceed.Chart.GraphicsCore;
 using static Xceed.Chart.GraphicsGL.Module1;
 
@@ -50,6 +51,21 @@ public class GLBar : GLAxisParallelPrimitive
 			m_BarVertexIndices[21]	= 0;
 			m_BarVertexIndices[22]	= 6;
 			m_BarVertexIndices[23]	= 4;
+
+			// Both tables are read through pointers, so they stay pinned.
+			m_hBarVertexIndices = GCHandle.Alloc(m_BarVertexIndices, GCHandleType.Pinned);
+			m_hBarNormalVectors = GCHandle.Alloc(m_BarNormalVectors, GCHandleType.Pinned);
+			unsafe
+			{
+				m_pBarVertexIndices = (byte*)m_hBarVertexIndices.AddrOfPinnedObject();
+				m_pBarNormalVectors = (GLInternalVector*)m_hBarNormalVectors.AddrOfPinnedObject();
+			}
+		}
+
+		~GLBar()
+		{
+			m_hBarVertexIndices.Free();
+			m_hBarNormalVectors.Free();
 		}
 		// ==========================================================================
 		// methods
@@ -65,6 +81,8 @@ public class GLBar : GLAxisParallelPrimitive
         internal unsafe byte* m_pBarVertexIndices;
 		internal Vector[]	m_BarNormalVectors;
 		internal unsafe GLInternalVector*	m_pBarNormalVectors;
+		internal GCHandle	m_hBarVertexIndices;
+		internal GCHandle	m_hBarNormalVectors;
 
 		/// <summary>
 		/// Fills eight corners: even indices are at the bottom and odd at the top, and the x sign

@@ -1,4 +1,5 @@
 using System;
+using System.Runtime.InteropServices;
 using Xceed.Chart.GraphicsCore;
 using static Xceed.Chart.GraphicsGL.Module1;
 
@@ -34,6 +35,7 @@ public class GLSphere : GLAxisParallelPrimitive , IDisposable
 {
 		internal	Vector[]	m_pArrVertexGC;
 		internal unsafe GLInternalVector* m_pArrVertex;
+		internal GCHandle m_hArrVertexGC;
 
 		internal static GLSphereIndirections[]	c_arrtindirecs;
 		internal static Vector[] c_arrvdata;
@@ -98,9 +100,47 @@ public class GLSphere : GLAxisParallelPrimitive , IDisposable
 			c_arrtindirecs[19].SetABC(7, 2, 11);
 		}
 
+		~GLSphere()
+		{
+			FreeUnmanagedResources();
+		}
+
 		public virtual void Dispose()
 		{
 			GC.SuppressFinalize(this);
+			FreeUnmanagedResources();
+		}
+
+		/// <summary>
+		/// Builds the unit sphere of the given level (1 is the icosahedron itself) as triangles in
+		/// m_pArrVertex: each of the 20 faces is split into 4^(level-1) triangles of 3 vertices.
+		/// </summary>
+		public unsafe void Init(GLDevice pDevice, int nLevel)
+		{
+			int nCurrentVertex = 0;
+
+			base.Init(pDevice);
+			FreeUnmanagedResources();
+
+			m_pArrVertexGC = new Vector[60 << (2 * (nLevel - 1))];
+			for (int i = 0; i < 20; i++)
+			{
+				Subdivide(ref c_arrvdata[c_arrtindirecs[i].a], ref c_arrvdata[c_arrtindirecs[i].b], ref c_arrvdata[c_arrtindirecs[i].c], nLevel, &nCurrentVertex);
+			}
+			m_nVertexCount = nCurrentVertex;
+
+			// The vertices are drawn through a pointer, so the array stays pinned.
+			m_hArrVertexGC = GCHandle.Alloc(m_pArrVertexGC, GCHandleType.Pinned);
+			m_pArrVertex = (GLInternalVector*)m_hArrVertexGC.AddrOfPinnedObject();
+		}
+
+		internal unsafe void FreeUnmanagedResources()
+		{
+			if (m_pArrVertex != null)
+			{
+				m_hArrVertexGC.Free();
+				m_pArrVertex = null;
+			}
 		}
 
 		/// <summary>

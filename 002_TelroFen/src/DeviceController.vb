@@ -1,5 +1,5 @@
 Imports System.Threading
-Imports TMEXLIB
+Imports TMEX.LIB.TMEXLIB
 
 ''' <summary>
 ''' Shared run state for the polling cycle. The worker thread keeps going only while Swich stays

@@ -1,4 +1,5 @@
 Option Compare Text
+Imports TMEX.LIB.TMEXLIB
 Imports Xceed.Chart
 Imports Xceed.Ftp
 
@@ -183,6 +184,33 @@ Module MinMode
     Structure DevOthers
         Dim Zaglushka As Integer
     End Structure
+    ''' <summary>
+    ''' TMDevice.devType codes. D18B20...AIPort are the same codes under the names that
+    ''' PropFunction uses, in ascending order.
+    ''' </summary>
+    Enum DevType
+        ds18b20 = 4
+        ds2438 = 5
+        ds2405 = 6
+        ds2450 = 8
+        D18B20 = 4
+        DS2438BT = 5
+        Psyh = 7
+        IFPreobr = 8
+        Ap = 10
+        AIPort = 11
+    End Enum
+    Enum DevTypes
+        TMP = 4
+        FUNC = 11
+    End Enum
+    ''' <summary>
+    ''' Dev2405.over: UP switches the key on above onValue, DOWN below it.
+    ''' </summary>
+    Enum O_over
+        UP = 0
+        DOWN = 1
+    End Enum
     '======================================================================
     Public varFrmTopTree As frmTopTree
     Public Shan As Integer

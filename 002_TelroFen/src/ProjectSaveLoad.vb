@@ -297,11 +297,11 @@ Module ProjectSaveLoad
             Dim res As Short
             ' A TMEX session is opened only around the presence check. The return codes in res are
             ' not examined.
-            Shan = TMEXLIB.TMExtendedStartSession(PN, PT, vbNullString)
-            res = TMEXLIB.TMSetup(Shan)
+            Shan = TMEX.LIB.TMEXLIB.TMExtendedStartSession(PN, PT, vbNullString)
+            res = TMEX.LIB.TMEXLIB.TMSetup(Shan)
             NetworkService.CheckExist(frmTopTree.trvTop.Nodes.Item(0))
-            res = TMEXLIB.TMClose(Shan)
-            res = TMEXLIB.TMEndSession(Shan)
+            res = TMEX.LIB.TMEXLIB.TMClose(Shan)
+            res = TMEX.LIB.TMEXLIB.TMEndSession(Shan)
         End If
         frmTopTree.trvTop.ExpandAll()
         ListFill()
@@ -377,11 +377,11 @@ Module ProjectSaveLoad
         TreeFillF(frmTopTree.trvTop.Nodes.Item(0))
         If CheckFlag Then
             Dim res As Short
-            Shan = TMEXLIB.TMExtendedStartSession(PN, PT, vbNullString)
-            res = TMEXLIB.TMSetup(Shan)
+            Shan = TMEX.LIB.TMEXLIB.TMExtendedStartSession(PN, PT, vbNullString)
+            res = TMEX.LIB.TMEXLIB.TMSetup(Shan)
             NetworkService.CheckExist(frmTopTree.trvTop.Nodes.Item(0))
-            res = TMEXLIB.TMClose(Shan)
-            res = TMEXLIB.TMEndSession(Shan)
+            res = TMEX.LIB.TMEXLIB.TMClose(Shan)
+            res = TMEX.LIB.TMEXLIB.TMEndSession(Shan)
         End If
 
         frmTopTree.trvTop.ExpandAll()

@@ -1,4 +1,5 @@
 Option Compare Text
+Imports TMEX.LIB.TMEXLIB
 Module ds2405mod
     ''' <summary>
     ''' Does nothing when the tree is empty.

@@ -1,4 +1,5 @@
 Option Compare Text
+Imports TMEX.LIB.TMEXLIB
 
 Module ds2438mod
     ''' <summary>

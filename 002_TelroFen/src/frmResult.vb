@@ -14,7 +14,7 @@ Public Class frmResult
             WindowState = FormWindowState.Normal
             Me.Visible = False
             e.Cancel = True
-            mdiMain.mnuViewErrors.Checked = False
+            mdiMain.mnuResultTable.Checked = False
         End If
     End Sub
 

@@ -1,0 +1,102 @@
+using System;
+using System.Drawing;
+using System.Drawing.Imaging;
+
+namespace Xceed.Chart.GraphicsGL
+{
+	public partial class GLBitmapRenderSurface
+	{
+		/// <summary>
+		/// A bottom-up DIB section (rows in GL order) of the given depth; at 8 bits per pixel it
+		/// gets a 256-entry colour table, filled later from the palette.
+		/// </summary>
+		unsafe protected HBITMAP__* CreateDIB(Size Size, int nBitsPerPixel)
+		{
+			byte* pBuffer = stackalloc byte[sizeof(tagBITMAPINFOHEADER) + 256 * sizeof(tagRGBQUAD)];
+			tagBITMAPINFO* pBitmapInfo = (tagBITMAPINFO*)pBuffer;
+			void* pBits;
+
+			for (int i = 0; i < sizeof(tagBITMAPINFOHEADER) + 256 * sizeof(tagRGBQUAD); i++)
+				pBuffer[i] = 0;
+
+			pBitmapInfo->bmiHeader.biSize = (uint)sizeof(tagBITMAPINFOHEADER);
+			pBitmapInfo->bmiHeader.biWidth = Size.Width;
+			pBitmapInfo->bmiHeader.biHeight = Size.Height;
+			pBitmapInfo->bmiHeader.biPlanes = 1;
+			pBitmapInfo->bmiHeader.biBitCount = (ushort)nBitsPerPixel;
+			pBitmapInfo->bmiHeader.biCompression = 0/*BI_RGB*/;
+			pBitmapInfo->bmiHeader.biClrUsed = (nBitsPerPixel == 8) ? 256u : 0u;
+
+			return Module1.CreateDIBSection(m_hMemDC, pBitmapInfo, 0/*DIB_RGB_COLORS*/, &pBits, null, 0);
+		}
+
+		/// <summary>
+		/// Chooses and sets an RGBA pixel format with the bitmap's colour depth, a depth buffer,
+		/// an accumulation buffer for jittering and, for a transparent background, alpha.
+		/// </summary>
+		unsafe protected void SetupPixelFormat(HDC__* hDC, uint dwFlags)
+		{
+			m_PixelFormatDescriptor = new tagPIXELFORMATDESCRIPTOR();
+			m_PixelFormatDescriptor.nSize = (ushort)sizeof(tagPIXELFORMATDESCRIPTOR);
+			m_PixelFormatDescriptor.nVersion = 1;
+			m_PixelFormatDescriptor.dwFlags = dwFlags;
+			m_PixelFormatDescriptor.iPixelType = 0/*PFD_TYPE_RGBA*/;
+			m_PixelFormatDescriptor.cColorBits = (byte)m_nBitsPerPixel;
+			m_PixelFormatDescriptor.cAlphaBits = (byte)(m_bTransparentBackground ? 8 : 0);
+			m_PixelFormatDescriptor.cAccumBits = 64;
+			m_PixelFormatDescriptor.cDepthBits = 32;
+			m_PixelFormatDescriptor.iLayerType = 0/*PFD_MAIN_PLANE*/;
+
+			fixed (tagPIXELFORMATDESCRIPTOR* pPixelFormatDescriptor = &m_PixelFormatDescriptor)
+			{
+				m_nPixelFormat = Module1.ChoosePixelFormat(hDC, pPixelFormatDescriptor);
+				Module1.SetPixelFormat(hDC, m_nPixelFormat, pPixelFormatDescriptor);
+				Module1.DescribePixelFormat(hDC, m_nPixelFormat, (uint)sizeof(tagPIXELFORMATDESCRIPTOR), pPixelFormatDescriptor);
+			}
+		}
+
+		/// <summary>
+		/// Renders the device and copies the result, with its alpha, into the transparent bitmap
+		/// that OnPaint draws.
+		/// </summary>
+		protected void UpdateTransparentBitmap()
+		{
+			m_pDevice.Render();
+
+			Activate();
+			try
+			{
+				ReadPixels(m_pTransparentBitmap, 0, 0);
+			}
+			finally
+			{
+				Deactivate();
+			}
+		}
+
+		/// <summary>
+		/// Copies the rendered bitmap (a tile of the surface) into pBitmap at nLeft, nTop, as much
+		/// of it as fits. The context must be current. Alpha is copied only for a transparent
+		/// background.
+		/// </summary>
+		internal unsafe void ReadPixels(Bitmap pBitmap, int nLeft, int nTop)
+		{
+			int nTileHeight = Math.Min(SurfaceDimensions.Height, m_nMaxBitmapHeight);
+			int nWidth = Math.Min(Math.Min(SurfaceDimensions.Width, m_nMaxBitmapWidth), pBitmap.Width - nLeft);
+			int nHeight = Math.Min(nTileHeight, pBitmap.Height - nTop);
+			PixelFormat nFormat = m_bTransparentBackground ? PixelFormat.Format32bppArgb : PixelFormat.Format24bppRgb;
+
+			BitmapData data = pBitmap.LockBits(new Rectangle(nLeft, nTop, nWidth, nHeight), ImageLockMode.WriteOnly, nFormat);
+			try
+			{
+				// GL rows count from the bottom, so the top bitmap row is the top GL row.
+				for (int y = 0; y < nHeight; y++)
+					Module1.glReadPixels(0, nTileHeight - 1 - y, nWidth, 1, m_bTransparentBackground ? 0x80E1u/*GL_BGRA_EXT*/ : 0x80E0u/*GL_BGR_EXT*/, 5121/*GL_UNSIGNED_BYTE*/, (byte*)data.Scan0 + y * data.Stride);
+			}
+			finally
+			{
+				pBitmap.UnlockBits(data);
+			}
+		}
+	}
+}

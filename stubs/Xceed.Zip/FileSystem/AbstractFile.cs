@@ -1,0 +1,23 @@
+// Stand-in for the zip component's file abstraction (see the README): a file known by its full
+// name that can be deleted or copied into a zip archive.
+using System.IO;
+
+namespace Xceed.FileSystem
+{
+    public abstract class AbstractFile
+    {
+        public abstract string FullName { get; }
+
+        public abstract bool Exists { get; }
+
+        public string Name => Path.GetFileName(FullName);
+
+        public abstract void Delete();
+
+        /// <summary>
+        /// Adds this file to the archive under its name; replaceExisting false keeps an entry of
+        /// that name and throws.
+        /// </summary>
+        public void CopyTo(Zip.ZipArchive destination, bool replaceExisting) => destination.Add(this, replaceExisting);
+    }
+}
