@@ -189,6 +189,15 @@ namespace Xceed.Chart.GraphicsGL
     public virtual void OnRender()
     {}
 
+    //
+    // Draw one frame on the current surface, with its GL context selected.
+    public override void Render()
+    {
+      SelectContext(true);
+      RenderFrame();
+      SelectContext(false);
+    }
+
     [return: MarshalAs(UnmanagedType.U1)]
     public bool SelectContext( 
       [MarshalAs(UnmanagedType.U1)]bool bSelect )

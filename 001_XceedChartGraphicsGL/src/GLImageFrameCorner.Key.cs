@@ -8,7 +8,8 @@ namespace Xceed.Chart.GraphicsGL
 	{
 		/// <summary>
 		/// The key of the corner bitmap in the device's texture cache: everything the drawer paints
-		/// the corner from, so equal corners of equal frames share one texture.
+		/// the corner from (the corner, the frame's rectangle and its properties), so equal
+		/// corners of equal frames share one texture.
 		/// </summary>
 		protected string GetCornerTextureKey(ImageFrameDrawerBase pImageFrameDrawer)
 		{
@@ -21,6 +22,7 @@ namespace Xceed.Chart.GraphicsGL
 			keyCreator.AddString(m_TubeSize.ToString());
 			keyCreator.AddString(m_fTopEdgePercent.ToString());
 			keyCreator.AddString(m_fBottomEdgePercent.ToString());
+			keyCreator.AddString(pImageFrameDrawer.m_Rect.Size.ToString());
 			keyCreator.AddString(pFrame.m_nType.ToString());
 			keyCreator.AddString(pFrame.m_BackgroundColor.ToArgb().ToString());
 			keyCreator.AddKey(pFrame.m_FillEffect.GetKey(true));

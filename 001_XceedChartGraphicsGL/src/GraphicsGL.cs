@@ -364,7 +364,7 @@ namespace Xceed.Chart.GraphicsGL
 			Graphics GraphicsDeviceGDIback;
 			
 			objGraphics = e.Graphics;
-			hDC = (HDC__*)objGraphics.GetHdc().ToInt32();
+			hDC = (HDC__*)objGraphics.GetHdc().ToPointer();
 			
 			// Returns the memory DC to the state saved in Init and reselects the output bitmap.
 			// Origins are reset so the blit reads from the bitmap's top-left corner.

@@ -100,14 +100,9 @@ namespace Xceed.Chart.GraphicsCore
             m_bTransparentBackground = bTransparentBackground;
         }
 
-        // Draws one frame: OnRender holds what it shows. A device that must prepare its surface
-        // around the drawing overrides Render.
+        // Draws one frame on the device's surface. The base device has nothing to draw; each device
+        // overrides Render.
         public virtual void Render()
-        {
-            OnRender();
-        }
-
-        public virtual void OnRender()
         {
         }
 
