@@ -347,9 +347,9 @@ nxti:
             col = (CType(Item.Tag, channInfo)).LineColor
             For Each Itm As ListViewItem In lsvFiles.Items
                 FData = CType(Itm.Tag, FileData)
-                ' NameFnd gives 0 when this file lacks the device, and column 0 holds the dates.
+                ' NameFnd gives 0 when this file lacks the device, and such a file adds no line.
                 ValNum = NameFnd(FData.ROMArr, Name)
-                PointsAdd(FData.dateArr, FData.ResultArr(ValNum).arr, col, Name)
+                If ValNum > 0 Then PointsAdd(FData.dateArr, FData.ResultArr(ValNum).arr, col, Name)
             Next
         Next
         TChart.Update()

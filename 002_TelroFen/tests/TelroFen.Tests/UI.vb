@@ -45,6 +45,12 @@ Module UI
         Return True
     End Function
 
+    ''' <summary>Ends the UI thread and the program's forms on it; the next Run starts the program anew on a new thread.</summary>
+    Public Sub Restart()
+        invoker.Invoke(Sub() Application.ExitThread())
+        invoker = Nothing
+    End Sub
+
     Private Sub Start()
         Dim ready As New ManualResetEvent(False)
         Dim t As New Thread(Sub()

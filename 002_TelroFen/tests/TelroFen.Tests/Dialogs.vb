@@ -1,0 +1,27 @@
+''' <summary>
+''' Answers the program's file, folder and colour dialogs, and moves the mouse, as a user does.
+''' </summary>
+Module Dialogs
+    ''' <summary>
+    ''' Presses OK in the next dialog that the program opens, after choose has made the choice in it.
+    ''' Call it on the UI thread (in UI.Run) before the click that opens the dialog.
+    ''' </summary>
+    Public Sub AcceptNext(Optional ByVal choose As Action = Nothing)
+        Dim t As New Windows.Forms.Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim f = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType().Name = "DialogForm")
+                               If f Is Nothing Then Return
+                               t.Dispose()
+                               If choose IsNot Nothing Then choose()
+                               f.Controls.OfType(Of Button)().First(Function(b) b Is f.AcceptButton Or b.Text = "OK").PerformClick()
+                           End Sub
+        t.Start()
+    End Sub
+
+    ''' <summary>Runs xdotool (mouse moves, presses and releases on the screen of the tests) and waits for it.</summary>
+    Public Sub Mouse(ByVal ParamArray args() As Object)
+        Using p = Process.Start(New ProcessStartInfo("xdotool", String.Join(" ", args)) With {.UseShellExecute = False})
+            p.WaitForExit()
+        End Using
+    End Sub
+End Module
