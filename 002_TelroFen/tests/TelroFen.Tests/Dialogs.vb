@@ -1,5 +1,5 @@
 ''' <summary>
-''' Answers the program's file, folder and colour dialogs, and moves the mouse, as a user does.
+''' Answers the program's file, folder and colour dialogs, and works the mouse and keys, as a user does.
 ''' </summary>
 Module Dialogs
     ''' <summary>
@@ -18,7 +18,7 @@ Module Dialogs
         t.Start()
     End Sub
 
-    ''' <summary>Runs xdotool (mouse moves, presses and releases on the screen of the tests) and waits for it.</summary>
+    ''' <summary>Runs xdotool with these words (mouse and keys on the tests' screen) and waits for it.</summary>
     Public Sub Mouse(ByVal ParamArray args() As Object)
         Using p = Process.Start(New ProcessStartInfo("xdotool", String.Join(" ", args)) With {.UseShellExecute = False})
             p.WaitForExit()

@@ -43,6 +43,7 @@ Public Class FtpTests
             Threading.Thread.Sleep(500)
             ProjSett = sett
             ProjSett11 = sett11
+            Directory.Delete(dir, True)
         End Try
     End Function
 
