@@ -3,14 +3,8 @@
 ''' stand-in network (stubs/TMEX/network.txt).
 ''' </summary>
 Public Class ProgramFixture
-    Implements IDisposable
     Public Sub New()
         UI.Run(Sub() UI.Forms.mdiMain.Show())
-    End Sub
-
-    ''' <summary>Disposes the windows on their thread: left to the finalizers at exit, Mono's WinForms throws and the run ends without its summary.</summary>
-    Public Sub Dispose() Implements IDisposable.Dispose
-        UI.Run(Sub() Application.OpenForms.Cast(Of Form)().ToList().ForEach(Sub(f) f.Dispose()))
     End Sub
 End Class
 
