@@ -1,6 +1,7 @@
 using System;
 using Xceed.Chart.GraphicsCore;
 using System.Runtime.InteropServices;
+using static Xceed.Chart.GraphicsGL.Module1;
 
 namespace Xceed.Chart.GraphicsGL
 {
@@ -30,6 +31,130 @@ namespace Xceed.Chart.GraphicsGL
       m_nEdgePercent = 25;
       m_bHasTopEdge = true;
       m_bHasBottomEdge = true;
+    }
+
+    [System.ComponentModel.EditorBrowsable( System.ComponentModel.EditorBrowsableState.Never )]
+    public override unsafe void Render()
+    {
+      GLEdgeBarRenderInfo r;
+      GLInternalVector* v = stackalloc GLInternalVector[32];
+      bool bTexture = m_pDevice.CurrentTexture != null;
+
+      InitRenderInfo ( &r );
+      InitCorners ( &r, v );
+
+      // Each group of walls takes the texture planes of the box face it turns to.
+      if ( bTexture )
+      {
+        m_pArray.FlushArrays();
+        GLCylinder.SetBoxTextureFace ( m_pDevice, Center, Dimensions, 0 );
+      }
+      GL.glBegin ( OpenGL.GL_QUADS );
+        FrontFace ( &r );
+        BackFace ( &r );
+        FrontMiddleEdges ( &r );
+        BackMiddleEdges ( &r );
+      GL.glEnd();
+
+      if ( bTexture )
+        GLCylinder.SetBoxTextureFace ( m_pDevice, Center, Dimensions, 2 );
+      GL.glBegin ( OpenGL.GL_QUADS );
+        LeftFace ( &r );
+        RightFace ( &r );
+      GL.glEnd();
+
+      if ( bTexture )
+        GLCylinder.SetBoxTextureFace ( m_pDevice, Center, Dimensions, 1 );
+      GL.glBegin ( OpenGL.GL_QUADS );
+        TopFace ( &r );
+        BottomFace ( &r );
+      GL.glEnd();
+
+      // The cut edges from the walls to the top and bottom faces; where a face has no edge they
+      // lie flat and fill it out to the walls.
+      for ( int k = 0; k < 8; k++ )
+      {
+        int n = ( k + 1 ) % 8;
+        GLPyramid.DrawFace ( m_pDevice, Center, Dimensions, 1, v, k, n, n + 8, k + 8 );
+        GLPyramid.DrawFace ( m_pDevice, Center, Dimensions, 1, v, n + 16, k + 16, k + 24, n + 24 );
+      }
+    }
+
+    [System.ComponentModel.EditorBrowsable( System.ComponentModel.EditorBrowsableState.Never )]
+    public override unsafe void RenderBorder()
+    {
+      GLEdgeBarRenderInfo r;
+      GLInternalVector* v = stackalloc GLInternalVector[32];
+
+      InitRenderInfo ( &r );
+      InitCorners ( &r, v );
+
+      if ( m_pDevice.m_bRenderLinesOnTwoStages )
+      {
+        EnableLineColorPass();
+        WireBorders ( &r, v );
+        EnableLineDepthPass();
+      }
+
+      WireBorders ( &r, v );
+    }
+
+    /// <summary>
+    /// The corners of the octagon that the walls stand on, round from the front left, at the top
+    /// (0..7) and bottom (16..23) of the walls, and the corners of the top (8..15) and bottom
+    /// (24..31) faces that each is cut towards.
+    /// </summary>
+    protected unsafe void InitCorners ( GLEdgeBarRenderInfo* r, GLInternalVector* v )
+    {
+      float[] arrX = { r->x2, r->x4, r->x5, r->x5, r->x4, r->x2, r->x1, r->x1 };
+      float[] arrZ = { r->z1, r->z1, r->z2, r->z4, r->z5, r->z5, r->z4, r->z2 };
+
+      for ( int k = 0; k < 8; k++ )
+      {
+        float fX = Math.Min ( Math.Max ( arrX[k], r->x2 ), r->x4 );
+        float fZ = Math.Min ( Math.Max ( arrZ[k], r->z4 ), r->z2 );
+
+        cy ( v + k, arrX[k], r->y5, arrZ[k] );
+        cy ( v + k + 8, fX, r->y6, fZ );
+        cy ( v + k + 16, arrX[k], r->y2, arrZ[k] );
+        cy ( v + k + 24, fX, r->y1, fZ );
+      }
+    }
+
+    /// <summary>
+    /// The octagons at the top and bottom of the walls and the outlines of the top and bottom faces
+    /// where they have an edge, the vertical edges between the walls and the edges of the cuts.
+    /// </summary>
+    protected unsafe void WireBorders ( GLEdgeBarRenderInfo* r, GLInternalVector* v )
+    {
+      for ( int nLoop = 0; nLoop < 32; nLoop += 8 )
+      {
+        if ( ( nLoop == 8 && r->fRightEdge == 0 ) || ( nLoop == 24 && r->fBottomEdge == 0 ) )
+          continue;
+
+        GL.glBegin ( GL_LINE_LOOP );
+        for ( int k = 0; k < 8; k++ )
+          dk ( v + nLoop + k );
+        GL.glEnd();
+      }
+
+      GL.glBegin ( GL_LINES );
+      for ( int k = 0; k < 8; k++ )
+      {
+        dk ( v + k );
+        dk ( v + k + 16 );
+        if ( r->fRightEdge > 0 )
+        {
+          dk ( v + k );
+          dk ( v + k + 8 );
+        }
+        if ( r->fBottomEdge > 0 )
+        {
+          dk ( v + k + 16 );
+          dk ( v + k + 24 );
+        }
+      }
+      GL.glEnd();
     }
 
     protected unsafe void InitRenderInfo ( GLEdgeBarRenderInfo* r )

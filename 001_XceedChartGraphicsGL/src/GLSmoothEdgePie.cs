@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using Xceed.Chart.GraphicsCore;
 
 
@@ -41,6 +42,206 @@ namespace Xceed.Chart.GraphicsGL
           value = 50;
         }
         m_nEdgePercent = value;
+      }
+    }
+
+    [System.ComponentModel.EditorBrowsable( System.ComponentModel.EditorBrowsableState.Never )]
+    public override unsafe void Render()
+    {
+      GLInternalVector v1, v2, v3;
+      float fIncrementAngle = GetIncrementAngleFromLOD();
+      bool bTexture = m_pDevice.CurrentTexture != null;
+
+      SetEdgeRadii();
+
+      if ( bTexture )
+      {
+        m_pArray.FlushArrays();
+        GLCylinder.SetBoxTextureFace ( m_pDevice, Center, new Vector ( m_fRadius * 2, m_fRadius * 2, m_fDepth ), 0 );
+      }
+      DrawFaces ( fIncrementAngle );
+      DrawEdges ( fIncrementAngle );
+
+      if ( bTexture )
+      {
+        GetVectorFromAngle ( &v1, m_fBeginAngle );
+        GetVectorFromAngle ( &v3, ( m_fBeginAngle + m_fEndAngle ) * 0.5f );
+        SetOuterSidesTextureFace ( &v1, &v2, &v3 );
+      }
+      DrawOuterSide ( fIncrementAngle );
+
+      for ( int nSide = 0; nSide < 2; nSide++ )
+      {
+        if ( bTexture )
+        {
+          v1.x = Center.x;
+          v1.y = Center.y;
+          v1.z = Center.z;
+          GetVectorFromAngle ( &v3, ( nSide == 0 ) ? m_fBeginAngle : m_fEndAngle );
+          SetOuterSidesTextureFace ( &v1, &v2, &v3 );
+        }
+        if ( nSide == 0 )
+          DrawBeginAngleInnerSides();
+        else
+          DrawEndAngleInnerSides();
+      }
+    }
+
+    [System.ComponentModel.EditorBrowsable( System.ComponentModel.EditorBrowsableState.Never )]
+    public override void RenderBorder()
+    {
+      float fIncrementAngle = GetIncrementAngleFromLOD();
+
+      SetEdgeRadii();
+
+      if ( m_pDevice.m_bRenderLinesOnTwoStages )
+      {
+        EnableLineColorPass();
+        WirePieBorders ( fIncrementAngle );
+        EnableLineDepthPass();
+      }
+
+      WirePieBorders ( fIncrementAngle );
+    }
+
+    /// <summary>
+    /// The rounded edges take EdgePercent of the smaller of depth and radius, as the edges of the
+    /// bars; radius1 is where they start on the faces.
+    /// </summary>
+    protected void SetEdgeRadii()
+    {
+      this.m_fRadius2 = m_nEdgePercent * Math.Min ( m_fDepth, m_fRadius ) * 0.01f;
+      this.m_fRadius1 = m_fRadius - this.m_fRadius2;
+    }
+
+    /// <summary>
+    /// Makes the torus segment the top (nEdge 1, +z) or bottom (-1) rounded edge: its elevations,
+    /// and its centre radius2 inside the face that it rounds, from fCenterZ, the pie's centre.
+    /// </summary>
+    protected void SetEdge ( int nEdge, float fCenterZ )
+    {
+      if ( nEdge > 0 )
+        SetTopEdgeElevations();
+      else
+        SetBottomEdgeElevations();
+      Center.z = fCenterZ + ( m_fDepth * 0.5f - this.m_fRadius2 ) * nEdge;
+    }
+
+    /// <summary>
+    /// The angles that DrawSmoothEdge steps through, from the begin to the end angle.
+    /// </summary>
+    protected List<float> GetContourAngles ( float fIncrementAngle )
+    {
+      List<float> arrAngles = new List<float>();
+
+      for ( float fAngle = m_fBeginAngle; fAngle < m_fEndAngle; fAngle += fIncrementAngle )
+        arrAngles.Add ( fAngle );
+      arrAngles.Add ( m_fEndAngle );
+      return arrAngles;
+    }
+
+    /// <summary>
+    /// The front and back faces out to radius1, as fans from the centre.
+    /// </summary>
+    protected unsafe void DrawFaces ( float fIncrementAngle )
+    {
+      GLInternalVector v;
+      List<float> arrAngles = GetContourAngles ( fIncrementAngle );
+
+      for ( int nFace = 1; nFace >= -1; nFace -= 2 )
+      {
+        float fZ = Center.z + m_fDepth * 0.5f * nFace;
+
+        GL.glNormal3f ( 0, 0, nFace );
+        GL.glBegin ( OpenGL.GL_TRIANGLE_FAN );
+          GL.glVertex3f ( Center.x, Center.y, fZ );
+          for ( int i = 0; i < arrAngles.Count; i++ )
+          {
+            GetFaceVectorFromAngle ( &v, arrAngles[( nFace > 0 ) ? i : arrAngles.Count - 1 - i] );
+            GL.glVertex3f ( v.x, v.y, fZ );
+          }
+        GL.glEnd();
+      }
+    }
+
+    /// <summary>
+    /// The top and bottom rounded edges, each with the taps that close it at the begin and end
+    /// angles.
+    /// </summary>
+    protected void DrawEdges ( float fIncrementAngle )
+    {
+      float fCenterZ = Center.z;
+
+      for ( int nEdge = 1; nEdge >= -1; nEdge -= 2 )
+      {
+        SetEdge ( nEdge, fCenterZ );
+        DrawSmoothEdge ( fIncrementAngle );
+        DrawBeginAngleTap();
+        DrawEndAngleTap();
+      }
+      Center.z = fCenterZ;
+    }
+
+    /// <summary>
+    /// The outer side at the theoretical radius, between the rounded edges.
+    /// </summary>
+    protected unsafe void DrawOuterSide ( float fIncrementAngle )
+    {
+      GLInternalVector v;
+      float fEdgeZ = m_fDepth * 0.5f - this.m_fRadius2;
+
+      GL.glBegin ( 5/*GL_TRIANGLE_STRIP*/ );
+      foreach ( float fAngle in GetContourAngles ( fIncrementAngle ) )
+      {
+        GetVectorFromAngle ( &v, fAngle );
+        GL.glNormal3f ( (float)Math.Cos ( fAngle ), (float)Math.Sin ( fAngle ), 0f );
+        GL.glVertex3f ( v.x, v.y, v.z + fEdgeZ );
+        GL.glVertex3f ( v.x, v.y, v.z - fEdgeZ );
+      }
+      GL.glEnd();
+    }
+
+    /// <summary>
+    /// The rims of the front and back faces, and the outline of the cut at the begin and end
+    /// angles: from the centre of the front face out over the rounded edges and the outer side to
+    /// the centre of the back face.
+    /// </summary>
+    protected unsafe void WirePieBorders ( float fIncrementAngle )
+    {
+      GLInternalVector v, n;
+      float fDepth = m_fDepth * 0.5f;
+      float fCenterZ = Center.z;
+
+      for ( int nFace = 1; nFace >= -1; nFace -= 2 )
+      {
+        GL.glBegin ( 3/*GL_LINE_STRIP*/ );
+        foreach ( float fAngle in GetContourAngles ( fIncrementAngle ) )
+        {
+          GetFaceVectorFromAngle ( &v, fAngle );
+          GL.glVertex3f ( v.x, v.y, v.z + fDepth * nFace );
+        }
+        GL.glEnd();
+      }
+
+      for ( int nSide = 0; nSide < 2; nSide++ )
+      {
+        GL.glBegin ( 2/*GL_LINE_LOOP*/ );
+        GL.glVertex3f ( Center.x, Center.y, fCenterZ + fDepth );
+        for ( int nEdge = 1; nEdge >= -1; nEdge -= 2 )
+        {
+          SetEdge ( nEdge, fCenterZ );
+          int nSteps = GetElevationSteps();
+          float fStep = ( m_fElevationAngleEnd - m_fElevationAngleBegin ) / nSteps;
+
+          for ( int i = 0; i <= nSteps; i++ )
+          {
+            GetTorusVector ( &v, &n, ( nSide == 0 ) ? m_fBeginAngle : m_fEndAngle, fStep * i + m_fElevationAngleBegin );
+            GL.glVertex3f ( v.x, v.y, v.z );
+          }
+        }
+        Center.z = fCenterZ;
+        GL.glVertex3f ( Center.x, Center.y, fCenterZ - fDepth );
+        GL.glEnd();
       }
     }
 

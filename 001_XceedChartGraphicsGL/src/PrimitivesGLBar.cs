@@ -1,3 +1,4 @@
+using System.ComponentModel;
 using System.Runtime.InteropServices;
 using Xceed.Chart.GraphicsCore;
 using static Xceed.Chart.GraphicsGL.Module1;
@@ -70,6 +71,61 @@ public class GLBar : GLAxisParallelPrimitive
 		// ==========================================================================
 		// methods
 		// ==========================================================================
+
+		[EditorBrowsable(EditorBrowsableState.Never)]
+		public override unsafe void Render()
+		{
+			GLInternalVector* v = stackalloc GLInternalVector[8];
+			InitVertices(v);
+
+			for (int nFace = 0; nFace < 6; nFace++)
+			{
+				// Front and back take the texture planes of the front, the sides those of the
+				// side and top and bottom those of the top.
+				if (m_pDevice.CurrentTexture != null)
+				{
+					m_pArray.FlushArrays();
+					GLCylinder.SetBoxTextureFace(m_pDevice, Center, Dimensions, (nFace >= 4) ? 1 : nFace % 2 * 2);
+				}
+
+				glBegin(7/*GL_QUADS*/);
+				dl(m_pBarNormalVectors + nFace);
+				for (int i = 0; i < 4; i++)
+					dk(v + m_pBarVertexIndices[nFace * 4 + i]);
+				glEnd();
+			}
+		}
+
+		[EditorBrowsable(EditorBrowsableState.Never)]
+		public override unsafe void RenderBorder()
+		{
+			GLInternalVector* v = stackalloc GLInternalVector[8];
+			InitVertices(v);
+
+			if(m_pDevice.m_bRenderLinesOnTwoStages)
+			{
+				EnableLineColorPass();
+				WireBorders(v);
+				EnableLineDepthPass();
+			}
+
+			WireBorders(v);
+		}
+
+		/// <summary>
+		/// The outlines of the front and back faces, and of the right and left faces the edges along
+		/// the depth.
+		/// </summary>
+		protected unsafe void WireBorders(GLInternalVector* v)
+		{
+			for (int nFace = 0; nFace < 4; nFace++)
+			{
+				glBegin((nFace % 2 == 0) ? GL_LINE_LOOP : GL_LINES);
+				for (int i = 0; i < 4; i++)
+					dk(v + m_pBarVertexIndices[nFace * 4 + i]);
+				glEnd();
+			}
+		}
 		// ==========================================================================
 		// etc...
 		// ==========================================================================
@@ -159,6 +215,104 @@ public class GLPyramid : GLAxisParallelPrimitive
     // ==========================================================================
     // methods
     // ==========================================================================
+
+    [EditorBrowsable(EditorBrowsableState.Never)]
+    public override unsafe void Render()
+    {
+        GLInternalVector* v = stackalloc GLInternalVector[5];
+        InitVertices(v);
+        DrawPyramid(m_pDevice, Center, Dimensions, v, false);
+    }
+
+    [EditorBrowsable(EditorBrowsableState.Never)]
+    public override unsafe void RenderBorder()
+    {
+        GLInternalVector* v = stackalloc GLInternalVector[5];
+        InitVertices(v);
+
+        if (m_pDevice.m_bRenderLinesOnTwoStages)
+        {
+            EnableLineColorPass();
+            WirePyramid(v);
+            EnableLineDepthPass();
+        }
+
+        WirePyramid(v);
+    }
+
+    /// <summary>
+    /// The four sides from the square v[0..3] to the apex v[4], and the square. The apex of an
+    /// inverted pyramid is below the square, so its faces wind the other way.
+    /// </summary>
+    internal static unsafe void DrawPyramid(GLDevice pDevice, Vector vCenter, Vector vDimensions, GLInternalVector* v, bool bInverted)
+    {
+        for (int i = 0; i < 4; i++)
+        {
+            if (bInverted)
+                DrawFace(pDevice, vCenter, vDimensions, i % 2 * 2, v, (i + 1) % 4, i, 4);
+            else
+                DrawFace(pDevice, vCenter, vDimensions, i % 2 * 2, v, i, (i + 1) % 4, 4);
+        }
+
+        if (bInverted)
+            DrawFace(pDevice, vCenter, vDimensions, 1, v, 0, 1, 2, 3);
+        else
+            DrawFace(pDevice, vCenter, vDimensions, 1, v, 0, 3, 2, 1);
+    }
+
+    /// <summary>
+    /// The square v[0..3] and the edges from it to the apex v[4].
+    /// </summary>
+    internal static unsafe void WirePyramid(GLInternalVector* v)
+    {
+        glBegin(GL_LINE_LOOP);
+        for (int i = 0; i < 4; i++)
+            dk(v + i);
+        glEnd();
+
+        glBegin(GL_LINES);
+        for (int i = 0; i < 4; i++)
+        {
+            dk(v + i);
+            dk(v + 4);
+        }
+        glEnd();
+    }
+
+    /// <summary>
+    /// A flat face through the corners of v at the indices given, counterclockwise seen from
+    /// outside. Its normal is Newell's, which holds when corners meet (a cut at the apex). With a
+    /// texture the face takes the planes of the box face nTextureFace (see
+    /// GLCylinder.SetBoxTextureFace).
+    /// </summary>
+    internal static unsafe void DrawFace(GLDevice pDevice, Vector vCenter, Vector vDimensions, int nTextureFace, GLInternalVector* v, params int[] arrCorners)
+    {
+        GLInternalVector vNormal;
+
+        cz(&vNormal);
+        for (int i = 0; i < arrCorners.Length; i++)
+        {
+            GLInternalVector* p = v + arrCorners[i];
+            GLInternalVector* q = v + arrCorners[(i + 1) % arrCorners.Length];
+
+            vNormal.x += (p->y - q->y) * (p->z + q->z);
+            vNormal.y += (p->z - q->z) * (p->x + q->x);
+            vNormal.z += (p->x - q->x) * (p->y + q->y);
+        }
+        dh(&vNormal);
+
+        if (pDevice.CurrentTexture != null)
+        {
+            pDevice.m_pVertexArray.FlushArrays();
+            GLCylinder.SetBoxTextureFace(pDevice, vCenter, vDimensions, nTextureFace);
+        }
+
+        glBegin(9/*GL_POLYGON*/);
+        dl(&vNormal);
+        for (int i = 0; i < arrCorners.Length; i++)
+            dk(v + arrCorners[i]);
+        glEnd();
+    }
     // ==========================================================================
     // etc...
     // ==========================================================================
@@ -217,6 +371,30 @@ public class GLInvertedPyramid : GLAxisParallelPrimitive
     // ==========================================================================
     // methods
     // ==========================================================================
+
+    [EditorBrowsable(EditorBrowsableState.Never)]
+    public override unsafe void Render()
+    {
+        GLInternalVector* v = stackalloc GLInternalVector[5];
+        InitVertices(v);
+        GLPyramid.DrawPyramid(m_pDevice, Center, Dimensions, v, true);
+    }
+
+    [EditorBrowsable(EditorBrowsableState.Never)]
+    public override unsafe void RenderBorder()
+    {
+        GLInternalVector* v = stackalloc GLInternalVector[5];
+        InitVertices(v);
+
+        if (m_pDevice.m_bRenderLinesOnTwoStages)
+        {
+            EnableLineColorPass();
+            GLPyramid.WirePyramid(v);
+            EnableLineDepthPass();
+        }
+
+        GLPyramid.WirePyramid(v);
+    }
     // ==========================================================================
     // etc...
     // ==========================================================================
@@ -273,6 +451,49 @@ public class GLIntersectedPyramid : GLIntersectedPrimitive
 // Public member functions
 // =======================
 
+[EditorBrowsable(EditorBrowsableState.Never)]
+public override unsafe void Render()
+{
+  GLIntersectedPyramidInfo ri;
+  GLInternalVector* v = stackalloc GLInternalVector[8];
+
+  PrepareRenderInfo((GLIntersectedPrimitiveInfo*)&ri);
+  PrepareCoordinates(&ri);
+
+  // The corners of the lower cut (0..3) and of the upper cut (4..7), round from the front left
+  // as the pyramid's base.
+  for (int i = 0; i < 4; i++)
+  {
+    bool bRight = (i == 1 || i == 2);
+
+    cy(v + i, bRight ? ri.m_fXMax3 : ri.m_fXMin3, ri.m_fIntersect1, (i < 2) ? ri.m_fZMax3 : ri.m_fZMin3);
+    cy(v + i + 4, bRight ? ri.m_fXMax4 : ri.m_fXMin4, ri.m_fIntersect2, (i < 2) ? ri.m_fZMax4 : ri.m_fZMin4);
+  }
+
+  for (int i = 0; i < 4; i++)
+    GLPyramid.DrawFace(m_pDevice, Center, Dimensions, i % 2 * 2, v, i, (i + 1) % 4, (i + 1) % 4 + 4, i + 4);
+  GLPyramid.DrawFace(m_pDevice, Center, Dimensions, 1, v, 0, 3, 2, 1);
+  GLPyramid.DrawFace(m_pDevice, Center, Dimensions, 1, v, 4, 5, 6, 7);
+}
+
+[EditorBrowsable(EditorBrowsableState.Never)]
+public override unsafe void RenderBorder()
+{
+  GLIntersectedPyramidInfo ri;
+
+  PrepareRenderInfo((GLIntersectedPrimitiveInfo*)&ri);
+  PrepareCoordinates(&ri);
+
+  if (m_pDevice.m_bRenderLinesOnTwoStages)
+  {
+    EnableLineColorPass();
+    WireBorders(&ri);
+    EnableLineDepthPass();
+  }
+
+  WireBorders(&ri);
+}
+
 
 
 // Public operators
@@ -326,6 +547,13 @@ protected unsafe void WireLowRect(GLIntersectedPyramidInfo* p)
   glVertex3f(p->m_fXMin3, p->m_fIntersect1, p->m_fZMin3);
 
   glEnd();
+}
+
+protected unsafe void WireBorders(GLIntersectedPyramidInfo* p)
+{
+  WireLowRect(p);
+  WireHiRect(p);
+  WireSideLines(p);
 }
 
 /// <summary>

@@ -2,7 +2,9 @@ using static Xceed.Chart.GraphicsGL.Module1;
 
 namespace Xceed.Chart.GraphicsGL
 {
+	using System;
 	using System.ComponentModel;
+	using Xceed.Chart.GraphicsCore;
 
 	public partial class GLCone : GLAxisParallelPrimitive
 	{
@@ -150,6 +152,48 @@ namespace Xceed.Chart.GraphicsGL
 			m_nLevelOfDetail = 17;
 		}
 		// ==========================================================================
+		// methods
+		// ==========================================================================
+
+		[EditorBrowsable(EditorBrowsableState.Never)]
+		public override unsafe void Render()
+		{
+			GLIntersectedPrimitiveInfo ri;
+			float fIncrementAngle = GetIncrementAngleFromLOD();
+
+			PrepareRenderInfo(&ri);
+
+			if(m_pDevice.CurrentTexture != null)
+			{
+				m_pArray.FlushArrays();
+				GLCylinder.SetBoxTextureFace(m_pDevice, Center, Dimensions, 0);
+			}
+			DrawSide(&ri, fIncrementAngle);
+
+			if(m_pDevice.CurrentTexture != null)
+				GLCylinder.SetBoxTextureFace(m_pDevice, Center, Dimensions, 1);
+			GLCylinder.DrawDisk(Center, new Vector(ri.m_fIntersectMulX2 * 2, 0, ri.m_fIntersectMulZ2 * 2), ri.m_fIntersect1, -1, fIncrementAngle);
+			GLCylinder.DrawDisk(Center, new Vector(ri.m_fIntersectMulX1 * 2, 0, ri.m_fIntersectMulZ1 * 2), ri.m_fIntersect2, 1, fIncrementAngle);
+		}
+
+		[EditorBrowsable(EditorBrowsableState.Never)]
+		public override unsafe void RenderBorder()
+		{
+			GLIntersectedPrimitiveInfo ri;
+			float fIncrementAngle = GetIncrementAngleFromLOD();
+
+			PrepareRenderInfo(&ri);
+
+			if(m_pDevice.m_bRenderLinesOnTwoStages)
+			{
+				EnableLineColorPass();
+				WireBorders(&ri, fIncrementAngle);
+				EnableLineDepthPass();
+			}
+
+			WireBorders(&ri, fIncrementAngle);
+		}
+		// ==========================================================================
 		// properties
 		// ==========================================================================
 
@@ -174,6 +218,39 @@ namespace Xceed.Chart.GraphicsGL
 			{
 				return 3.14159265f / m_nLevelOfDetail;
 			}
+
+		/// <summary>
+		/// The slanted side from the lower cut (radii Mul*2) to the upper cut (radii Mul*1), a strip
+		/// round the y axis as GLCylinder.DrawTube; the normal at each step is across the turn round
+		/// the axis and the slope from the lower to the upper cut.
+		/// </summary>
+		protected unsafe void DrawSide(GLIntersectedPrimitiveInfo* ri, float fIncrementAngle)
+		{
+			GLInternalVector vRound, vSlope, vNormal;
+
+			glBegin(5/*GL_TRIANGLE_STRIP*/);
+			for (int i = 0; i <= m_nLevelOfDetail * 2; i++)
+			{
+				float fCos = (float)Math.Cos(i * fIncrementAngle);
+				float fSin = (float)Math.Sin(i * fIncrementAngle);
+
+				cy(&vRound, -(ri->m_fIntersectMulX1 + ri->m_fIntersectMulX2) * fSin, 0, -(ri->m_fIntersectMulZ1 + ri->m_fIntersectMulZ2) * fCos);
+				cy(&vSlope, (ri->m_fIntersectMulX1 - ri->m_fIntersectMulX2) * fCos, ri->m_fIntersect2 - ri->m_fIntersect1, (ri->m_fIntersectMulZ2 - ri->m_fIntersectMulZ1) * fSin);
+				dm(&vNormal, &vRound, &vSlope);
+				dh(&vNormal);
+				dl(&vNormal);
+
+				glVertex3f(ri->m_fIntersectMulX1 * fCos + Center.x, ri->m_fIntersect2, Center.z - ri->m_fIntersectMulZ1 * fSin);
+				glVertex3f(ri->m_fIntersectMulX2 * fCos + Center.x, ri->m_fIntersect1, Center.z - ri->m_fIntersectMulZ2 * fSin);
+			}
+			glEnd();
+		}
+
+		protected unsafe void WireBorders(GLIntersectedPrimitiveInfo* ri, float fIncrementAngle)
+		{
+			GLCylinder.WireEllipse(Center, new Vector(ri->m_fIntersectMulX2 * 2, 0, ri->m_fIntersectMulZ2 * 2), ri->m_fIntersect1, fIncrementAngle);
+			GLCylinder.WireEllipse(Center, new Vector(ri->m_fIntersectMulX1 * 2, 0, ri->m_fIntersectMulZ1 * 2), ri->m_fIntersect2, fIncrementAngle);
+		}
 		// ==========================================================================
 		// members
 		// ==========================================================================

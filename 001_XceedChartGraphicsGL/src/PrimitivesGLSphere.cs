@@ -180,6 +180,49 @@ public class GLSphere : GLAxisParallelPrimitive , IDisposable
 				Subdivide(ref v12, ref v23, ref v31, nComplexity, nCurrentVertex);
 			}
 		}
+		/// <summary>
+		/// The unit vertices, which are also the normals, scaled by half the dimensions about the
+		/// centre.
+		/// </summary>
+		[System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Never)]
+		public override unsafe void Render()
+		{
+			GLInternalVector v;
+			GLInternalVector* p = m_pArrVertex;
+
+			if (m_pDevice.CurrentTexture != null)
+			{
+				m_pArray.FlushArrays();
+				GLCylinder.SetBoxTextureFace(m_pDevice, Center, Dimensions, 0);
+			}
+
+			glBegin(4/*GL_TRIANGLES*/);
+			for (int i = 0; i < m_nVertexCount; i++, p++)
+			{
+				cy(&v, Dimensions.x * 0.5f * p->x + Center.x, Dimensions.y * 0.5f * p->y + Center.y, Dimensions.z * 0.5f * p->z + Center.z);
+				dl(p);
+				dk(&v);
+			}
+			glEnd();
+		}
+
+		/// <summary>
+		/// The equator.
+		/// </summary>
+		[System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Never)]
+		public override void RenderBorder()
+		{
+			float fIncrementAngle = (float)Math.PI / 16;
+
+			if (m_pDevice.m_bRenderLinesOnTwoStages)
+			{
+				EnableLineColorPass();
+				GLCylinder.WireEllipse(Center, Dimensions, Center.y, fIncrementAngle);
+				EnableLineDepthPass();
+			}
+
+			GLCylinder.WireEllipse(Center, Dimensions, Center.y, fIncrementAngle);
+		}
 		// ==========================================================================
 		// etc...
 		// ==========================================================================
