@@ -121,6 +121,41 @@ namespace Xceed.Chart.GraphicsGL
     }
 
     //*******************************************************************
+    public override IObjectEventSink GetObjectFromColor ( int nColor, out int nID )
+    {
+      int nUniqueNumber;
+      int nPartID;
+
+      nID = 0;
+      if ( nColor < 0 || nColor >= m_pmapColor2UNAndID.Count )
+      {
+        return null;
+      }
+      unsafe
+      {
+        GetUniqueNumberAndIDFromKey ( (long) m_pmapColor2UNAndID [nColor], &nUniqueNumber, &nPartID );
+      }
+      nID = nPartID;
+      return (IObjectEventSink) m_pmapUN2Object [nUniqueNumber];
+    }
+
+    //*******************************************************************
+    // The colour of the pixel holds the index of its object's colour, red in the low byte (see
+    // GLDevice.SetEventSink).
+    public override IObjectEventSink GetObjectFromPoint ( Point pt, out int nID )
+    {
+      Color color = m_pBitmap.GetPixel ( pt.X, pt.Y );
+
+      return GetObjectFromColor ( color.R | color.G << 8 | color.B << 16, out nID );
+    }
+
+    //*******************************************************************
+    public override ArrayList GetColorToShapeArray ( HTMLMapContext pMapContext )
+    {
+      return InitColorToShapeArray ( pMapContext );
+    }
+
+    //*******************************************************************
     public void Init ( Size szDimensions )
     {
       if ( m_pBitmap != null )
@@ -199,7 +234,7 @@ namespace Xceed.Chart.GraphicsGL
       ArrayList					parrColorToShape;
       BitmapData				pBitmapData = null;
       unsafe{
-        sbyte*					lpBits;
+        byte*					lpBits;
         int						nStride;
 
         parrColorToShape = CreateColorToShapeArray ( pMapContext );
@@ -212,7 +247,7 @@ namespace Xceed.Chart.GraphicsGL
         try
         {
           pBitmapData = m_pBitmap.LockBits ( new System.Drawing.Rectangle ( 0, 0, m_pBitmap.Width, m_pBitmap.Height ), System.Drawing.Imaging.ImageLockMode.ReadWrite, System.Drawing.Imaging.PixelFormat.Format24bppRgb );
-          lpBits = (sbyte*) pBitmapData.Scan0.ToPointer() ;
+          lpBits = (byte*) pBitmapData.Scan0.ToPointer() ;
           nStride = pBitmapData.Stride;
           for ( nOuterLoopIndex = 0; nOuterLoopIndex < nHeight; nOuterLoopIndex += nGridCellSize )
           {
@@ -222,7 +257,7 @@ namespace Xceed.Chart.GraphicsGL
             nEndX = 0;
             for ( nInnerLoopIndex = 0; nInnerLoopIndex < nWidth; nInnerLoopIndex += nGridCellSize )
             {
-              sbyte*	lpColor;
+              byte*	lpColor;
               int		nCurrentX;
               // The last column and row of cells are clipped to the bitmap. Example: width 10 and
               // cell size 4 give cells of 4, 4 and 2.
@@ -247,8 +282,7 @@ namespace Xceed.Chart.GraphicsGL
               // the cell's centre pixel.
               lpColor = lpBits + (nCurrentX / 2 + nInnerLoopIndex) * 3 + ( nCurrentY / 2  + nOuterLoopIndex) * nStride;
 
-              // The bytes are read through sbyte, so a channel value of 128 or more sign-extends,
-              // and the combined integer is what is compared as the colour index.
+              // The pixel's bytes (blue, green, red) combine into the colour index.
               nColor =	lpColor[0] << 16 |
                 lpColor[1] << 8 |
                 lpColor[2];

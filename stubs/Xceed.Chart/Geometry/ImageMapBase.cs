@@ -2,7 +2,9 @@
 // (which object lies under which pixel) and the shapes it gives the HTML map.
 using System;
 using System.Collections;
+using System.Drawing;
 using System.Drawing.Drawing2D;
+using Xceed.Chart.GraphicsCore;
 
 namespace Xceed.Chart.Geometry
 {
@@ -55,6 +57,27 @@ namespace Xceed.Chart.Geometry
         public virtual UNandIDToObject GetUNandIDToObjectSinkMap()
         {
             return new UNandIDToObject();
+        }
+
+        // The object drawn in a colour of the map (see CreateColorToShapeArray) and the ID of its
+        // part; null for a colour that no object has.
+        public virtual IObjectEventSink GetObjectFromColor(int nColor, out int nID)
+        {
+            nID = 0;
+            return null;
+        }
+
+        // The object under a pixel of the map and the ID of its part, or null.
+        public virtual IObjectEventSink GetObjectFromPoint(Point pt, out int nID)
+        {
+            nID = 0;
+            return null;
+        }
+
+        // For the HTML map: the area of each colour in the last render.
+        public virtual ArrayList GetColorToShapeArray(HTMLMapContext context)
+        {
+            return CreateColorToShapeArray(context);
         }
 
         // One empty shape for each colour that the map hands out (one for each key of an object

@@ -40,7 +40,7 @@ namespace Xceed.Chart.GraphicsCore
         // viewport's width and height); an empty one stands for the whole viewport.
         public RectangleF m_CameraViewportMargin;
         protected DeviceRenderMode m_nRenderMode = DeviceRenderMode.WINDOW_RENDERING;
-        protected ImageMapBase m_ImageMap;
+        public ImageMapBase m_ImageMap;
         protected bool m_bEnableJittering;
         protected bool m_bRenderLargeBitmapsOnPortions;
 
