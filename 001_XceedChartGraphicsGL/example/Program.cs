@@ -1,11 +1,14 @@
 // The one short example of the OpenGL back end (see the README). It does the charting core's part
 // and no more: it creates a device for the scene that its first argument names, renders it into a
-// Bitmap with RenderToBitmap and saves that as a PNG.
-// Usage: mono GLExample.exe <scene> <file.png> [width height]; with no arguments it lists the scenes.
+// Bitmap with RenderToBitmap and saves that as a PNG. A mode renders another way: gray
+// (RenderToGrayBitmap), print (RenderToBitmapAndLeaveSurface), tiles (in quarters),
+// transparent (with alpha), map (also prints the image map's objects and areas).
+// Usage: mono GLExample.exe <scene> <file.png> [width height [mode]]; with no arguments it lists the scenes.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
 using System.Drawing.Imaging;
+using Xceed.Chart.Geometry;
 using Xceed.Chart.GraphicsCore;
 using Xceed.Chart.GraphicsGL;
 
@@ -56,16 +59,36 @@ namespace GLExample
     {
       if (args.Length < 2 || !Scenes.All.ContainsKey(args[0]))
       {
-        Console.WriteLine("usage: GLExample <scene> <file.png> [width height]");
+        Console.WriteLine("usage: GLExample <scene> <file.png> [width height [gray|print|tiles|transparent|map]]");
         Console.WriteLine("scenes: " + string.Join(" ", Scenes.All.Keys));
         return 1;
       }
       Size size = args.Length > 3 ? new Size(int.Parse(args[2]), int.Parse(args[3])) : new Size(400, 300);
+      string mode = args.Length > 4 ? args[4] : "";
       GLDevice device = Scenes.All[args[0]]();
-      using (Bitmap bitmap = new Bitmap(size.Width, size.Height, PixelFormat.Format24bppRgb))
+      device.m_bTransparentBackground = mode == "transparent";
+      if (mode == "tiles")
       {
-        device.RenderToBitmap(bitmap);
+        device.RenderLargeBitmapsOnPortions = true;
+        device.MaxBitmapWidth = (size.Width + 1) / 2;
+        device.MaxBitmapHeight = (size.Height + 1) / 2;
+      }
+      using (Bitmap bitmap = new Bitmap(size.Width, size.Height, mode == "transparent" ? PixelFormat.Format32bppArgb : PixelFormat.Format24bppRgb))
+      {
+        if (mode == "gray")
+          device.RenderToGrayBitmap(bitmap);
+        else if (mode == "print")
+          device.RenderToBitmapAndLeaveSurface(bitmap);
+        else
+          device.RenderToBitmap(bitmap);
         bitmap.Save(args[1], ImageFormat.Png);
+      }
+      if (mode == "map")
+      {
+        device.CreateImageMap();
+        device.UpdateImageMap(size);
+        foreach (ShapeToSink shape in device.m_ImageMap.GetColorToShapeArray(new HTMLMapContext()))
+          Console.WriteLine(device.m_ImageMap.GetObjectFromColor(shape.m_nColor, out int nID) + " " + nID + ": " + shape.m_Shape.GetBounds());
       }
       device.Dispose();
       return 0;
