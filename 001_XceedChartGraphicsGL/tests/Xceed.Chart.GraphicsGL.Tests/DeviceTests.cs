@@ -94,7 +94,7 @@ namespace Xceed.Chart.GraphicsGL.Tests
         GLDevice device = Device();
         device.Init(false, control, control.ClientSize, 24, false);
         form.Show();
-        Application.DoEvents();
+        control.Refresh();
         byte* arrColor = stackalloc byte[3];
         ((GLRenderSurface)device.m_RenderSurface).GetPixelColor(100, 150, arrColor);
         Assert.True(arrColor[0] == 255 && arrColor[1] == 0 && arrColor[2] == 0);
