@@ -32,7 +32,7 @@ namespace GLExample
         d.Activate2DPolygons(false);
         Rect(d, Left, 0, Red, 2 * w, 3 * h, 16 * w, 24 * h);
         for (int i = 0; i < 160; i++)
-          Rect(d, Right, i, Blue, (20 + i % 16) * w, (3 + i / 16 * 2.4f) * h, 1.0001f * w, 2.4001f * h);
+          Rect(d, Right, i, Blue, (20 + i % 16) * w, (3 + i / 16 * 2.4f) * h, w, 2.4f * h);
         d.Deactivate2DPolygons();
         d.Deactivate2DRendering();
       });
