@@ -36,6 +36,31 @@ namespace Xceed.Chart.GraphicsGL
 
     //METHODS
 
+    [System.ComponentModel.EditorBrowsable( System.ComponentModel.EditorBrowsableState.Never )]
+    public override void Render()
+    {
+      GLRectangle.DrawOutline( m_pDevice, Center, Dimensions, GetOutline(), 1, 1, 1, true );
+    }
+
+    [System.ComponentModel.EditorBrowsable( System.ComponentModel.EditorBrowsableState.Never )]
+    public override void RenderBorder()
+    {
+      GLRectangle.DrawOutline( m_pDevice, Center, Dimensions, GetOutline(), 1, 1, 1, false );
+    }
+
+    /// <summary>
+    /// The two points on each side where the cuts begin, counterclockwise from the bottom side.
+    /// </summary>
+    protected float[] GetOutline()
+    {
+      float fEdge = CalcEdgeSize();
+      float x = Dimensions.x * 0.5f;
+      float y = Dimensions.y * 0.5f;
+
+      return new float[] { fEdge - x, -y, x - fEdge, -y, x, fEdge - y, x, y - fEdge,
+                           x - fEdge, y, fEdge - x, y, -x, y - fEdge, -x, fEdge - y };
+    }
+
     protected float CalcEdgeSize()
     {
       float fMin = Math.Min( Dimensions.x, Dimensions.y ) * 0.5f;

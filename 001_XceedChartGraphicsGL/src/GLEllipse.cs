@@ -41,6 +41,34 @@ namespace Xceed.Chart.GraphicsGL
       }
     }
 
+    [System.ComponentModel.EditorBrowsable( System.ComponentModel.EditorBrowsableState.Never )]
+    public override void Render()
+    {
+      GLRectangle.DrawOutline( m_pDevice, Center, Dimensions, GetOutline(), Dimensions.x, Dimensions.y, 1, true );
+    }
+
+    [System.ComponentModel.EditorBrowsable( System.ComponentModel.EditorBrowsableState.Never )]
+    public override void RenderBorder()
+    {
+      GLRectangle.DrawOutline( m_pDevice, Center, Dimensions, GetOutline(), Dimensions.x, Dimensions.y, 1, false );
+    }
+
+    /// <summary>
+    /// The outline of a circle one unit across, in 2 * LevelOfDetail steps.
+    /// </summary>
+    internal float[] GetOutline()
+    {
+      float fIncrementAngle = GetIncrementAngleFromLOD();
+      float[] arrOutline = new float[m_nLevelOfDetail * 4];
+
+      for( int i = 0; i < m_nLevelOfDetail * 2; i++ )
+      {
+        arrOutline[i * 2] = 0.5f * (float)Math.Cos( i * fIncrementAngle );
+        arrOutline[i * 2 + 1] = 0.5f * (float)Math.Sin( i * fIncrementAngle );
+      }
+      return arrOutline;
+    }
+
     internal unsafe void GetVectorFromAngle( GLInternalVector* v, float fAngle )
     {
       // The radii are half the dimensions. For example, a 20x10 ellipse at angle 0 lands at

@@ -10,5 +10,19 @@ namespace Xceed.Chart.GraphicsGL
     public GLEllipse2D()
     {
     }
+
+    //METHODS
+
+    [System.ComponentModel.EditorBrowsable( System.ComponentModel.EditorBrowsableState.Never )]
+    public override void Render()
+    {
+      GLRectangle.DrawOutline( m_pDevice, Center, Dimensions, GetOutline(), Dimensions.x, Dimensions.y, -1, true );
+    }
+
+    [System.ComponentModel.EditorBrowsable( System.ComponentModel.EditorBrowsableState.Never )]
+    public override void RenderBorder()
+    {
+      GLRectangle.DrawOutline( m_pDevice, Center, Dimensions, GetOutline(), Dimensions.x, Dimensions.y, -1, false );
+    }
   }
 }

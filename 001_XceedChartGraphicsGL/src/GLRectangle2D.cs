@@ -9,6 +9,18 @@ namespace Xceed.Chart.GraphicsGL
     //METHODS
     #region EditorBrowsableState.Never Methods
 
+    [System.ComponentModel.EditorBrowsable( System.ComponentModel.EditorBrowsableState.Never )]
+    public override void Render()
+    {
+      Render( new RectangleF( Center.x - Dimensions.x * 0.5f, Center.y - Dimensions.y * 0.5f, Dimensions.x, Dimensions.y ), Center.z );
+    }
+
+    [System.ComponentModel.EditorBrowsable( System.ComponentModel.EditorBrowsableState.Never )]
+    public override void RenderBorder()
+    {
+      GLRectangle.DrawOutline( m_pDevice, Center, Dimensions, GLRectangle.s_arrOutline, Dimensions.x, Dimensions.y, -1, false );
+    }
+
     /// <summary>
     /// Draws the rectangle; a texture with a mapping is first laid over it, its lower-left corner
     /// at the rectangle's.

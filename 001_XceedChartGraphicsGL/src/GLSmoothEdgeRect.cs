@@ -23,6 +23,7 @@ namespace Xceed.Chart.GraphicsGL
     [System.ComponentModel.EditorBrowsable( System.ComponentModel.EditorBrowsableState.Never )]
     public override void Render()
     {
+      GLRectangle.DrawOutline( m_pDevice, Center, Dimensions, GetRoundedOutline(), 1, 1, 1, true );
     }
 
     //METHODS
@@ -30,6 +31,32 @@ namespace Xceed.Chart.GraphicsGL
     [System.ComponentModel.EditorBrowsable( System.ComponentModel.EditorBrowsableState.Never )]
     public override void RenderBorder()
     {
+      GLRectangle.DrawOutline( m_pDevice, Center, Dimensions, GetRoundedOutline(), 1, 1, 1, false );
+    }
+
+    /// <summary>
+    /// A quarter circle at each corner, as wide as the edge, counterclockwise from the right side;
+    /// each takes half of LevelOfDetail steps.
+    /// </summary>
+    protected float[] GetRoundedOutline()
+    {
+      float fRadius = CalcEdgeSize();
+      float x = Dimensions.x * 0.5f - fRadius;
+      float y = Dimensions.y * 0.5f - fRadius;
+      int nSteps = Math.Max( 1, m_nLevelOfDetail / 2 );
+      float[] arrOutline = new float[( nSteps + 1 ) * 8];
+      int n = 0;
+
+      for( int nCorner = 0; nCorner < 4; nCorner++ )
+      {
+        for( int i = 0; i <= nSteps; i++ )
+        {
+          double fAngle = ( nCorner + i / (double)nSteps ) * Math.PI * 0.5;
+          arrOutline[n++] = ( ( nCorner == 0 || nCorner == 3 ) ? x : -x ) + fRadius * (float)Math.Cos( fAngle );
+          arrOutline[n++] = ( ( nCorner < 2 ) ? y : -y ) + fRadius * (float)Math.Sin( fAngle );
+        }
+      }
+      return arrOutline;
     }
 
     #region EditorBrowsableState.Never Properties
