@@ -62,7 +62,8 @@ namespace Xceed.Chart.GraphicsGL
 
 			if (pView == null)
 			{
-				Module1.glOrtho(0, szSurface.Width, szSurface.Height, 0, -10000, 10000);
+				// Whole coordinates fall on pixel centres, where the 2D lines and frames put them.
+				Module1.glOrtho(-0.5, szSurface.Width - 0.5, szSurface.Height - 0.5, -0.5, -10000, 10000);
 				Module1.glMatrixMode(0x1700/*GL_MODELVIEW*/);
 				Module1.glLoadIdentity();
 				return;
