@@ -158,8 +158,8 @@ namespace Xceed.Chart.GraphicsGL
 
 				pRectangle.Render (rect, m_fZ);
 
-				rect.X = this.m_Rect.Right;
-				rect.Y = this.m_Rect.Y - this.m_ImageFrameProperties.GetRightTubeSize();
+				rect.X = this.m_Rect.Right - this.m_ImageFrameProperties.GetRightTubeSize();
+				rect.Y = this.m_Rect.Y;
 				rect.Width = this.m_BackgroundRect.Right - this.m_Rect.Right + this.m_ImageFrameProperties.GetRightTubeSize();
 				rect.Height = this.m_Rect.Height;
 

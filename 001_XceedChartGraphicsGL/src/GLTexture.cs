@@ -152,6 +152,9 @@ namespace Xceed.Chart.GraphicsGL
 			Module1.glPixelStorei(3317/*GL_UNPACK_ALIGNMENT*/, 1);
 			Module1.glTexParameteri(3553/*GL_TEXTURE_2D*/, 10241/*GL_TEXTURE_MIN_FILTER*/, 9729/*GL_LINEAR*/);
 			Module1.glTexParameteri(3553/*GL_TEXTURE_2D*/, 10240/*GL_TEXTURE_MAG_FILTER*/, 9729/*GL_LINEAR*/);
+			// A texture is laid once over what it fills; at its edges it must not wrap round.
+			Module1.glTexParameteri(3553/*GL_TEXTURE_2D*/, 10242/*GL_TEXTURE_WRAP_S*/, 0x812F/*GL_CLAMP_TO_EDGE*/);
+			Module1.glTexParameteri(3553/*GL_TEXTURE_2D*/, 10243/*GL_TEXTURE_WRAP_T*/, 0x812F/*GL_CLAMP_TO_EDGE*/);
 
 			fixed (byte* pPixels = m_arrPixels)
 				Module1.glTexImage2D(3553/*GL_TEXTURE_2D*/, 0, 4, m_nTextureWidth, m_nTextureHeight, 0, 6408/*GL_RGBA*/, 5121/*GL_UNSIGNED_BYTE*/, pPixels);

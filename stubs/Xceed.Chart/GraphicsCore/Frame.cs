@@ -108,26 +108,27 @@ namespace Xceed.Chart.GraphicsCore
             return rcInner;
         }
 
-        public void GetColorsFromOuterStyle(ref Color light, ref Color dark)
+        // The colours of a bevel's bottom and right sides, then of its top and left sides.
+        public void GetColorsFromOuterStyle(ref Color bottomRight, ref Color topLeft)
         {
-            GetColorsFromStyle(m_nOuterStyle, ref light, ref dark);
+            GetColorsFromStyle(m_nOuterStyle, ref bottomRight, ref topLeft);
         }
 
-        public void GetColorsFromInnerStyle(ref Color light, ref Color dark)
+        public void GetColorsFromInnerStyle(ref Color bottomRight, ref Color topLeft)
         {
-            GetColorsFromStyle(m_nInnerStyle, ref light, ref dark);
+            GetColorsFromStyle(m_nInnerStyle, ref bottomRight, ref topLeft);
         }
 
         // A raised bevel is lit on its top and left sides; a sunken one the other way round.
-        void GetColorsFromStyle(FrameBevelStyle nStyle, ref Color light, ref Color dark)
+        void GetColorsFromStyle(FrameBevelStyle nStyle, ref Color bottomRight, ref Color topLeft)
         {
-            light = ControlPaint.LightLight(m_Color);
-            dark = ControlPaint.Dark(m_Color);
+            bottomRight = ControlPaint.Dark(m_Color);
+            topLeft = ControlPaint.LightLight(m_Color);
             if (nStyle == FrameBevelStyle.FRAME_BEVEL_STYLE_SUNKEN)
             {
-                Color swap = light;
-                light = dark;
-                dark = swap;
+                Color swap = bottomRight;
+                bottomRight = topLeft;
+                topLeft = swap;
             }
         }
     }
