@@ -243,12 +243,13 @@ namespace Xceed.Chart.Graphics2D
             ImageFrameBase frame = m_ImageFrameProperties;
             if (m_bDrawFrameBackground)
             {
-                using (GraphicsPath outer = CreateFramePath(m_Rect, true))
-                using (Region band = new Region(m_BackgroundRect))
+                // The band between the two outlines (a region cut by a path would lose, on the
+                // graphics host stand-in's device contexts, what GL drew under its hole).
+                using (GraphicsPath band = CreateFramePath(m_Rect, true))
                 using (Brush brush = new SolidBrush(frame.m_BackgroundColor))
                 {
-                    band.Exclude(outer);
-                    g.FillRegion(brush, band);
+                    band.AddRectangle(m_BackgroundRect);
+                    g.FillPath(brush, band);
                 }
             }
             if (frame.m_Shadow.m_nType != ShadowType.None)
