@@ -508,6 +508,7 @@ namespace Xceed.Chart.GraphicsGL
 					break;
 
 				fLineWidth += GetKernAmount( (UInt16)nPrevCharacter, (UInt16)wc );
+				nPrevCharacter = wc;
 
 				int nCharacterBlockKey;
 
