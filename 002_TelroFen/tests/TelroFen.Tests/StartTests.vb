@@ -3,8 +3,20 @@
 ''' stand-in network (stubs/TMEX/network.txt).
 ''' </summary>
 Public Class ProgramFixture
+    Implements IDisposable
+
     Public Sub New()
         UI.Run(Sub() UI.Forms.mdiMain.Show())
+    End Sub
+
+    ' Disposes the windows while the UI thread still runs, so that no finalizer of theirs runs
+    ' after the display is gone.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        UI.Run(Sub()
+                   For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                       f.Dispose()
+                   Next
+               End Sub)
     End Sub
 End Class
 
