@@ -264,11 +264,15 @@ Module LogWorks
         Next
 
         fifAppLine = New System.IO.FileInfo(fileName)
+        ' Mono has no creation time and gives the last write time for it, so the write time is set
+        ' back to the creation time: LogDaysInLog and LogOlder count from the file's creation.
+        Dim created As Date = System.IO.File.GetCreationTime(fileName)
 
         Try
             sw = fifAppLine.AppendText()
             sw.WriteLine(dataLine)
             sw.Close()
+            System.IO.File.SetLastWriteTime(fileName, created)
         Catch ex As Exception
             AlertAdd("Ошибка при работе с файлом журналом", True, False)
         End Try

@@ -121,12 +121,13 @@ Public Class PollingRuleTests
                    ProjSett11.LogActive = True : ProjSett11.LogFolder = dir : ProjSett11.LogFileName = "t" : ProjSett11.LogInterval = 0
                    ProjSett11.LogDaysInLog = 1 : ProjSett11.LogDeleteOldFiles = True : ProjSett11.LogOlder = 10
                    LogWorks.LogWorksStart()
-                   LogWorks.LogWorksStart()
                End Sub)
-        Dim first As String = Directory.GetFiles(dir)(0)
-        Assert.Equal(3, File.ReadAllLines(first).Length)
         ' Mono takes the last write time for the creation time; a new name comes each second.
-        File.SetLastWriteTime(first, Now.AddDays(-2))
+        Dim first As String = Directory.GetFiles(dir)(0)
+        File.SetLastWriteTime(first, Now.AddDays(-0.9))
+        UI.Run(Sub() LogWorks.LogWorksStart())
+        Assert.Equal(3, File.ReadAllLines(first).Length)
+        File.SetLastWriteTime(first, File.GetCreationTime(first).AddDays(-0.2))
         Thread.Sleep(1000)
         UI.Run(Sub() LogWorks.LogWorksStart())
         Assert.Equal(2, count())
