@@ -7,6 +7,8 @@ Imports System.Threading
 ''' </summary>
 <Collection("Program")>
 Public Class PollingRuleTests
+    Inherits Polling
+
     <Fact>
     Public Sub StartIsRefusedOnAnEmptyTreeAndPastTheDemoLimit()
         Dim before As Integer = UI.Messages.Count

@@ -6,20 +6,20 @@ Imports TMEX.LIB
 ''' What the polling tests share: the devices of the shipped network, its file, a folder for the
 ''' output files, and starting and stopping through the toolbar.
 ''' </summary>
-Module Poll
-    Public Const TRoot = "5C000004BB302528", TMain = "6D00000423D6DE28", TAux = "050000041F723F28"
-    Public Const Monitor = "9E0000177119CB26", Adc = "59000049D6944420", KeyRoot = "880000345C9D3C05"
-    Public ReadOnly NetFile As String = If(Environment.GetEnvironmentVariable("TMEX_NETWORK"),
+Public Class Polling
+    Protected Const TRoot = "5C000004BB302528", TMain = "6D00000423D6DE28", TAux = "050000041F723F28"
+    Protected Const Monitor = "9E0000177119CB26", Adc = "59000049D6944420", KeyRoot = "880000345C9D3C05"
+    Protected Shared ReadOnly NetFile As String = If(Environment.GetEnvironmentVariable("TMEX_NETWORK"),
         Path.Combine(Path.GetDirectoryName(GetType(TMEXLIB).Assembly.Location), "network.txt"))
 
-    Function TempDir() As String
+    Protected Shared Function TempDir() As String
         Dim d As String = Path.Combine(Path.GetTempPath(), "telrofen-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(d)
         Return d
     End Function
 
     ''' <summary>Polls every second, the results file in dir (joined with a backslash, as the program joins paths).</summary>
-    Sub Start(ByVal dir As String)
+    Protected Shared Sub Start(ByVal dir As String)
         UI.Run(Sub()
                    ProjSett.ReadInterval = 1
                    ProjSett.OutFileName = dir & "\results.txt"
@@ -28,36 +28,36 @@ Module Poll
     End Sub
 
     ''' <summary>Stops through the toolbar and gives the worker the time to end its pass.</summary>
-    Sub [Stop]()
+    Protected Shared Sub [Stop]()
         If Not DeviceController.Swich Then Exit Sub
         UI.Run(Sub() Forms.mdiMain.tsbStop.PerformClick())
         Threading.Thread.Sleep(2000)
     End Sub
 
-    Function Node(ByVal name As String) As TreeNode
+    Protected Shared Function Node(ByVal name As String) As TreeNode
         Return MinMode.nodeSearch(Forms.frmTopTree.trvTop.Nodes(0), name)
     End Function
 
-    Function Value(ByVal name As String, Optional ByVal index As Integer = 0) As Double
+    Protected Shared Function Value(ByVal name As String, Optional ByVal index As Integer = 0) As Double
         Return UI.Eval(Function() ResultWorks.lstFill(name, index, ""))
     End Function
 
     ''' <summary>The stand-in reads the changed file at the next session.</summary>
-    Sub Net(ByVal what As String, ByVal [with] As String)
+    Protected Shared Sub Net(ByVal what As String, ByVal [with] As String)
         File.WriteAllText(NetFile, File.ReadAllText(NetFile).Replace(what, [with]))
     End Sub
 
     ''' <summary>Reads the switch on the bus as KeyOperate does: 0 in the read slot is on.</summary>
-    Function KeyOn(ByVal rom As String) As Boolean
+    Protected Shared Function KeyOn(ByVal rom As String) As Boolean
         Dim s As Byte() = BitConverter.GetBytes(Convert.ToUInt64(rom, 16))
         TMEXLIB.TMStrongAccess(0, s(0))
         Return TMEXLIB.TMTouchBit(0, 1) = 0
     End Function
 
-    Delegate Sub Change(Of T)(ByRef p As T)
+    Protected Delegate Sub Change(Of T)(ByRef p As T)
 
     ''' <summary>Changes the Dev* structure of a node and stores it back, as the property dialogs do.</summary>
-    Sub Edit(Of T)(ByVal n As TreeNode, ByVal c As Change(Of T))
+    Protected Shared Sub Edit(Of T)(ByVal n As TreeNode, ByVal c As Change(Of T))
         Dim d As TMDevice = n.Tag
         Dim p As T = d.DevPropertyes
         c(p)
@@ -65,12 +65,12 @@ Module Poll
         n.Tag = d
     End Sub
 
-    Function Results(ByVal n As TreeNode) As Double()
+    Protected Shared Function Results(ByVal n As TreeNode) As Double()
         Return CObj(CType(n.Tag, TMDevice).DevPropertyes).result
     End Function
 
     ''' <summary>Adds a computed node under Root through the tree's menu item and names it.</summary>
-    Function AddNode(ByVal item As ToolStripItem, ByVal name As String) As TreeNode
+    Protected Shared Function AddNode(ByVal item As ToolStripItem, ByVal name As String) As TreeNode
         Dim tree As TreeView = Forms.frmTopTree.trvTop
         tree.SelectedNode = tree.Nodes(0)
         item.PerformClick()
@@ -78,13 +78,15 @@ Module Poll
         Return tree.Nodes(0).LastNode
     End Function
 
-    Sub Raise(ByVal c As Control, ByVal handler As String, ByVal e As EventArgs)
+    Protected Shared Sub Raise(ByVal c As Control, ByVal handler As String, ByVal e As EventArgs)
         c.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
     End Sub
-End Module
+End Class
 
 <Collection("Program")>
 Public Class PollingTests
+    Inherits Polling
+
     <Fact>
     Public Sub StartShowsEachDevicesValueInTheResultsTable()
         Dim want As New Dictionary(Of String, Double) From {{TRoot & 0, 21.5}, {TMain & 0, 4.25}, {TAux & 0, -7.5},
