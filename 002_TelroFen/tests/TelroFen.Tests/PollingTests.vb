@@ -259,7 +259,9 @@ Public Class PollingTests
         UI.Run(Sub()
                    ProjSett11.AlertAnyErr = True
                    ProjSett11.AlertSoundFile = wav
+                   ProjSett.AlertLogLen = 5
                    Forms.mdiMain.sstAlertLight.ForeColor = Color.Gray
+                   Forms.mdiMain.tsbAlerts.PerformClick()
                End Sub)
         Net(TRoot, "#" & TRoot)
         Start(dir)
@@ -267,6 +269,8 @@ Public Class PollingTests
             Assert.True(UI.WaitFor(Function() Value(TRoot) = -99, 10))
             Assert.True(UI.WaitFor(Function() Forms.frmAlerts.lsvAlerts.Items.Cast(Of ListViewItem).Any(Function(i) i.SubItems(1).Text.Contains("Не удалось прочесть температуру с устройства Термометр " & TRoot)), 5))
             UI.Run(Sub()
+                       Assert.True(Forms.frmAlerts.Visible)
+                       Assert.Equal(5, Forms.frmAlerts.lsvAlerts.Items.Count)
                        Assert.Equal(Color.Red, Forms.mdiMain.sstAlertLight.ForeColor)
                        Forms.mdiMain.sstAlertLight.PerformClick()
                        Assert.Equal(Color.Gray, Forms.mdiMain.sstAlertLight.ForeColor)
@@ -280,6 +284,8 @@ Public Class PollingTests
             File.WriteAllText(NetFile, shipped)
             UI.Run(Sub()
                        ProjSett11.AlertAnyErr = False
+                       ProjSett.AlertLogLen = 100
+                       Forms.mdiMain.tsbAlerts.PerformClick()
                        Forms.mdiMain.mnuCheckOnline.PerformClick()
                    End Sub)
         End Try
