@@ -12,10 +12,15 @@ Public Class Polling
     Protected Shared ReadOnly NetFile As String = If(Environment.GetEnvironmentVariable("TMEX_NETWORK"),
         Path.Combine(Path.GetDirectoryName(GetType(TMEXLIB).Assembly.Location), "network.txt"))
 
+    Private Shared ReadOnly Temp As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "telrofen-" & Guid.NewGuid().ToString("N"))).FullName
+
+    Shared Sub New()
+        AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() Directory.Delete(Temp, True)
+    End Sub
+
+    ''' <summary>A new folder for output files; the run's folders go when it ends.</summary>
     Protected Shared Function TempDir() As String
-        Dim d As String = Path.Combine(Path.GetTempPath(), "telrofen-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(d)
-        Return d
+        Return Directory.CreateDirectory(Path.Combine(Temp, Guid.NewGuid().ToString("N"))).FullName
     End Function
 
     ''' <summary>Polls every second, the results file in dir (joined with a backslash, as the program joins paths).</summary>
