@@ -313,6 +313,6 @@ Public Class PollingTests
         Dim lines As String() = File.ReadAllLines(Directory.GetFiles(dir, "*.log")(0))
         Assert.StartsWith("log;" & Monitor & "0(Монитор0_t'C);", lines(0))
         Assert.Equal(14, lines(0).Split(";"c).Length)
-        Assert.Contains("21.5", lines(2).Split(";"c))
+        Assert.Contains(21.5.ToString(), lines(2).Split(";"c))
     End Sub
 End Class
