@@ -3,19 +3,8 @@
 ''' stand-in network (stubs/TMEX/network.txt).
 ''' </summary>
 Public Class ProgramFixture
-    Implements IDisposable
-
     Public Sub New()
         UI.Run(Sub() UI.Forms.mdiMain.Show())
-    End Sub
-
-    ''' <summary>Disposes the forms on the UI thread, so that no finalizer reaches X11 after the run.</summary>
-    Public Sub Dispose() Implements IDisposable.Dispose
-        UI.Run(Sub()
-                   For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-                       f.Dispose()
-                   Next
-               End Sub)
     End Sub
 End Class
 
