@@ -12,7 +12,7 @@ Public Class Polling
     Protected Shared ReadOnly NetFile As String = If(Environment.GetEnvironmentVariable("TMEX_NETWORK"),
         Path.Combine(Path.GetDirectoryName(GetType(TMEXLIB).Assembly.Location), "network.txt"))
 
-    Private Shared ReadOnly Temp As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "telrofen-" & Guid.NewGuid().ToString("N"))).FullName
+    Private Shared ReadOnly Temp As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "telrofen-polling-" & Guid.NewGuid().ToString("N"))).FullName
 
     Shared Sub New()
         AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() Directory.Delete(Temp, True)
