@@ -16,7 +16,7 @@ Public Class WindowTests
 
     <Fact>
     Public Sub ExitSavesTheLayoutAndTheNextStartRestoresIt()
-        Dim s = TelroFen.My.MySettings.Default
+        Dim s = TelroFen.My.MySettings.Default, shown = UI.Eval(Function() Forms.frmResult.Visible)
         UI.Run(Sub()
                    Forms.frmResult.Visible = True
                    Forms.frmResult.Location = New Point(30, 40)
@@ -42,6 +42,7 @@ Public Class WindowTests
             Assert.Equal(ProcessPriorityClass.BelowNormal, Process.GetCurrentProcess().PriorityClass)
         Finally
             Process.GetCurrentProcess().PriorityClass = ProcessPriorityClass.Normal
+            UI.Run(Sub() Forms.frmResult.Visible = shown)
         End Try
     End Sub
 
