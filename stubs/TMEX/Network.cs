@@ -17,8 +17,9 @@ namespace TMEX.LIB
     public static List<Dev> Devs = new List<Dev>();
     public static bool Found;
     static readonly Stopwatch clock = Stopwatch.StartNew();
-    static readonly string path = Environment.GetEnvironmentVariable( "TMEX_NETWORK" ) ??
+    static string path => Environment.GetEnvironmentVariable( "TMEX_NETWORK" ) ??
       Path.Combine( Path.GetDirectoryName( typeof( Net ).Assembly.Location ), "network.txt" );
+    static string read;
     static DateTime stamp;
 
     public static double Ms => clock.Elapsed.TotalMilliseconds;
@@ -26,12 +27,13 @@ namespace TMEX.LIB
     /// <summary>A device answers when it hangs on the root or on a switched-on branch of a reachable coupler.</summary>
     public static bool Reach( Dev d ) => d.UpId == 0 || d.Up != null && d.Up.Branch == d.UpBranch && Reach( d.Up );
 
-    /// <summary>Reads the file again if its time has changed. Returns false when it can't be read.</summary>
+    /// <summary>Reads the file again if it or its time has changed. Returns false when it can't be read.</summary>
     public static bool Check()
     {
       DateTime t = File.GetLastWriteTimeUtc( path );
-      if( t == stamp ) return Found;
+      if( t == stamp && path == read ) return Found;
       stamp = t;
+      read = path;
       string[] lines;
       try { lines = File.ReadAllLines( path ); }
       catch( IOException ) { Devs = new List<Dev>(); return Found = false; }
