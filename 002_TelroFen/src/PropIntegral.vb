@@ -68,11 +68,10 @@ Public Class PropIntegral
         ' Node name is "INT" plus the source device, e.g. source "D5" gives "INTD5".
         thisNode.Name = "INT" & thisInt.sourseDevice
 
-        ' Only rename when a result entry keyed by the old name exists, since Items(oldName) finds
-        ' nothing otherwise.
-        If frmResult.lstResultTable.Items.Find(oldName, False).Length > 0 Then
-            frmResult.lstResultTable.Items(oldName).Name = thisNode.Name
-        End If
+        ' Every result entry keyed by the old name follows the node.
+        For Each itm As ListViewItem In frmResult.lstResultTable.Items.Find(oldName, False)
+            itm.Name = thisNode.Name
+        Next
 
         frmTopTree.Text = "Дерево " & thisNode.Name
 

@@ -59,18 +59,18 @@ Public Class PropPsih
                     oNode.Name = "PS" & oPsih.TSName & oPsih.TMName
 
                     ' The old node name is the result-table key, so it is kept before renaming and
-                    ' used to rekey that entry; Find searches top-level items only.
-                    If frmResult.lstResultTable.Items.Find(DevName, False).Length > 0 Then
-                        frmResult.lstResultTable.Items.Item(DevName).Name = oNode.Name
-                    End If
+                    ' used to rekey every entry of the node; Find searches top-level items only.
+                    For Each itm As ListViewItem In frmResult.lstResultTable.Items.Find(DevName, False)
+                        itm.Name = oNode.Name
+                    Next
                 End If
             Case 1
                 If Not (oPsih.HIHName = "") Then
                     DevHIH = oNode.Name
                     oNode.Name = "PS" & oPsih.HIHName
-                    If frmResult.lstResultTable.Items.Find(DevHIH, False).Length > 0 Then
-                        frmResult.lstResultTable.Items.Item(DevHIH).Name = oNode.Name
-                    End If
+                    For Each itm As ListViewItem In frmResult.lstResultTable.Items.Find(DevHIH, False)
+                        itm.Name = oNode.Name
+                    Next
                 End If
         End Select
 
