@@ -3,8 +3,25 @@
 ''' stand-in network (stubs/TMEX/network.txt).
 ''' </summary>
 Public Class ProgramFixture
+    Implements IDisposable
+
     Public Sub New()
         UI.Run(Sub() UI.Forms.mdiMain.Show())
+    End Sub
+
+    ''' <summary>
+    ''' Ends the program as its user does and disposes what is left open, then lets the finalizers run
+    ''' while the display is there: Mono's WinForms throws from finalizers run at exit.
+    ''' </summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        UI.Run(Sub()
+                   UI.Forms.mdiMain.mnuFileExit.PerformClick()
+                   For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                       f.Dispose()
+                   Next
+               End Sub)
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
     End Sub
 End Class
 

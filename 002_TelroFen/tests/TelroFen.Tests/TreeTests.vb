@@ -1,0 +1,269 @@
+''' <summary>
+''' The tree window's context menu: each device's properties dialog, adding computed nodes,
+''' removing and renaming nodes, adding their values to the results table.
+''' </summary>
+<Collection("Program")>
+Public Class TreeTests
+    Const Coupler As String = "040000DAFE691E1F", Tmp As String = "5C000004BB302528", Tmp2 As String = "6D00000423D6DE28"
+    Const Mon As String = "9E0000177119CB26", Key As String = "880000345C9D3C05", Adc As String = "59000049D6944420"
+
+    ''' <summary>Validates the dialog's fields, as leaving a field does, and reports whether a message refused the input.</summary>
+    Private Function Refused(ByVal f As Form) As Boolean
+        Dim n As Integer = UI.Messages.Count
+        UI.Run(Sub() f.ValidateChildren())
+        Return UI.Messages.Count > n
+    End Function
+
+    Private Function Added(ByVal item As ToolStripMenuItem) As String
+        Pick("Root")
+        Return UI.Eval(Function()
+                           item.PerformClick()
+                           Return UI.Forms.frmTopTree.trvTop.Nodes(0).LastNode.Name
+                       End Function)
+    End Function
+
+    Private Function Rows(ByVal name As String) As ListViewItem()
+        Return UI.Eval(Function() UI.Forms.frmResult.lstResultTable.Items.Find(name, False))
+    End Function
+
+    <Fact>
+    Public Sub CouplerAndUnknownDevicePropertiesShowTheirStateAndClose()
+        Rescan()
+        Props(Coupler)
+        Assert.Equal("OnLine", UI.Eval(Function() UI.Forms.PropCoup.lblOnline.Text))
+        UI.Run(Sub() UI.Forms.PropCoup.OK_Button.PerformClick())
+        Props("7E0000B9E8EEA001")
+        Assert.Equal("Неизвестное устройство   7E0000B9E8EEA001", UI.Eval(Function() UI.Forms.PropOthers.Text))
+        UI.Run(Sub() UI.Forms.PropOthers.OK_Button.PerformClick())
+        Assert.False(UI.Eval(Function() Application.OpenForms.OfType(Of PropCoup).Any() Or Application.OpenForms.OfType(Of PropOthers).Any()))
+    End Sub
+
+    <Fact>
+    Public Sub BranchPropertiesRefuseABadTimeAndSaveResolutionTimeAndEnabled()
+        Rescan()
+        Props("MIN" & Coupler)
+        Dim f As PropBranch = UI.Eval(Function() UI.Forms.PropBranch)
+        Assert.Equal("Main", UI.Eval(Function() f.lblBranchName.Text))
+        UI.Run(Sub() f.txtTConvert.Text = "7000")
+        Assert.True(Refused(f))
+        UI.Run(Sub() f.OK_Button.PerformClick())
+        Assert.True(UI.Eval(Function() f.Visible))
+        UI.Run(Sub()
+                   f.chkAutoTConvert.Checked = True
+                   f.nudResolution.Value = 10
+                   f.chkAutoTConvert.Checked = False
+                   f.nudResolution.Value = 9
+                   f.chkEnabled.Checked = False
+               End Sub)
+        Assert.False(Refused(f))
+        UI.Run(Sub() f.OK_Button.PerformClick())
+        Dim b As MinMode.DevBranch = Dev("MIN" & Coupler).DevPropertyes
+        Assert.Equal({9, 188}, {b.tmpResolution, b.tConv})
+        Assert.False(Dev("MIN" & Coupler).enabled)
+    End Sub
+
+    <Fact>
+    Public Sub ThermometerPropertiesRefuseTextAndSaveTheCorrection()
+        Rescan()
+        Props(Tmp)
+        Dim f As PropTMP = UI.Eval(Function() UI.Forms.PropTMP)
+        UI.Run(Sub() f.txtCorrection.Text = "abc")
+        Assert.True(Refused(f))
+        UI.Run(Sub() f.OK_Button.PerformClick())
+        Assert.True(UI.Eval(Function() f.Visible))
+        UI.Run(Sub() f.txtCorrection.Text = "-2")
+        Assert.False(Refused(f))
+        UI.Run(Sub() f.OK_Button.PerformClick())
+        Assert.Equal(-2.0, CType(Dev(Tmp).DevPropertyes, MinMode.DevTMP).convert(0))
+    End Sub
+
+    <Fact>
+    Public Sub MonitorPropertiesKeepTheFlagDependenciesAndSaveTheFormula()
+        Rescan()
+        Props(Mon)
+        Dim f As Prop2438 = UI.Eval(Function() UI.Forms.Prop2438)
+        UI.Run(Sub() f.txtKoefficient.Text = "x")
+        Assert.True(Refused(f))
+        UI.Run(Sub()
+                   f.txtKoefficient.Text = "3"
+                   f.cbxT.Checked = False
+                   f.cbxHIH.Checked = True
+                   f.cbxVAD.Checked = False
+               End Sub)
+        Assert.False(Refused(f))
+        UI.Run(Sub() f.OK_Button.PerformClick())
+        Dim m As MinMode.Dev2438 = Dev(Mon).DevPropertyes
+        Assert.Equal(3.0, m.koefficient)
+        Assert.Equal({True, True, False, False, False}, {m.mTmp, m.mVDD, m.mVAD, m.mHIH, m.mUser})
+    End Sub
+
+    <Fact>
+    Public Sub KeyPropertiesRefuseTextAndSaveTheControlDevice()
+        Rescan()
+        Props(Key)
+        Dim f As Prop2405 = UI.Eval(Function() UI.Forms.Prop2405)
+        UI.Run(Sub() f.cmdSoursDevChoose.PerformClick())
+        UI.Run(Sub() Choose(UI.Forms.tmpTopTree, Mon))
+        UI.Run(Sub()
+                   f.cbxControlValue.SelectedIndex = 1
+                   f.rbtContrSourseExternal.Checked = True
+                   f.rbnControlImpuls.Checked = True
+                   f.txtOnValue.Text = "abc"
+               End Sub)
+        Assert.True(Refused(f))
+        UI.Run(Sub() f.txtOnValue.Text = "25")
+        Assert.False(Refused(f))
+        UI.Run(Sub() f.OK_Button.PerformClick())
+        Dim k As MinMode.Dev2405 = Dev(Key).DevPropertyes
+        Assert.Equal(Mon, k.controlDevice)
+        Assert.Equal({1, 1, 1}, {k.controlSourse, k.controlValue, k.controlModeConst})
+        Assert.Equal(25.0, k.onValue)
+    End Sub
+
+    <Fact>
+    Public Sub PsychrometerPropertiesTakeOnlyThermometersAndRenameTheNodeAndItsRows()
+        Rescan()
+        Dim name As String = Added(UI.Eval(Function() UI.Forms.frmTopTree.cmbPsihAdd))
+        Pick(name)
+        UI.Run(Sub() UI.Forms.frmTopTree.cmbAddTs.PerformClick())
+        UI.Run(Sub() UI.Forms.frmTopTree.cmbAddTm.PerformClick())
+        Props(name)
+        Dim f As PropPsih = UI.Eval(Function() UI.Forms.PropPsih)
+        UI.Run(Sub() f.btnTsChoose.PerformClick())
+        Dim n As Integer = UI.Messages.Count
+        UI.Run(Sub() Choose(UI.Forms.tmpTopTree, Coupler))
+        Assert.True(UI.Messages.Count > n And UI.Eval(Function() UI.Forms.tmpTopTree.Visible))
+        UI.Run(Sub() Choose(UI.Forms.tmpTopTree, Tmp))
+        UI.Run(Sub() f.btnTmChoose.PerformClick())
+        UI.Run(Sub() Choose(UI.Forms.tmpTopTree, Tmp2))
+        UI.Run(Sub() f.OK_Button.PerformClick())
+        Dim p As MinMode.DevPsiho = Dev("PS" & Tmp & Tmp2).DevPropertyes
+        Assert.Equal({Tmp, Tmp2}, {p.TSName, p.TMName})
+        ' Both rows of the psychrometer follow its new name.
+        Assert.Equal(2, Rows("PS" & Tmp & Tmp2).Length)
+        UI.Run(Sub() Array.ForEach(Rows("PS" & Tmp & Tmp2), Sub(r) r.Remove()))
+        Rescan()
+    End Sub
+
+    <Fact>
+    Public Sub AdcPropertiesRefuseTextAndSaveCoefficientAndScale()
+        Rescan()
+        Props(Adc)
+        Dim f As Prop2450 = UI.Eval(Function() UI.Forms.Prop2450)
+        UI.Run(Sub() f.txtChBKoeff.Text = "x")
+        Assert.True(Refused(f))
+        UI.Run(Sub()
+                   f.txtChBKoeff.Text = "4"
+                   f.nudScaleC.Value = 2.55D
+               End Sub)
+        Assert.False(Refused(f))
+        UI.Run(Sub() f.OK_Button.PerformClick())
+        Dim a As MinMode.Dev2450 = Dev(Adc).DevPropertyes
+        Assert.Equal(4.0, a.koeficient(1))
+        Assert.Equal(2.55D, a.scale(2))
+    End Sub
+
+    <Fact>
+    Public Sub IntegratorPropertiesWarnOfTextAndSaveTheSourceUnderANewNameWithItsRow()
+        Rescan()
+        Dim name As String = Added(UI.Eval(Function() UI.Forms.frmTopTree.cmbIntegralAdd))
+        Pick(name)
+        UI.Run(Sub() UI.Forms.frmTopTree.cmbAddResult.PerformClick())
+        Props(name)
+        Dim f As PropIntegral = UI.Eval(Function() UI.Forms.PropIntegral)
+        UI.Run(Sub() f.cmdSoursDevChooseInt.PerformClick())
+        UI.Run(Sub() Choose(UI.Forms.tmpTopTree, Mon))
+        UI.Run(Sub() f.txtCountTime.Text = "x")
+        Assert.True(Refused(f))
+        UI.Run(Sub()
+                   f.cbxControlValue.SelectedIndex = 2
+                   f.txtCountTime.Text = "30"
+                   f.OK_Button.PerformClick()
+               End Sub)
+        Dim i As MinMode.DevIntegral = Dev("INT" & Mon).DevPropertyes
+        Assert.Equal({2, 30}, {i.sourseValue, i.countTime})
+        UI.Run(Sub() Rows("INT" & Mon).Single().Remove())
+        Rescan()
+    End Sub
+
+    <Fact>
+    Public Sub FunctionPropertiesTakeOnlyMeasuredValuesAndSaveTheFormula()
+        Rescan()
+        Dim name As String = Added(UI.Eval(Function() UI.Forms.frmTopTree.cmbFunctionAdd))
+        Pick(name)
+        UI.Run(Sub() UI.Forms.frmTopTree.BeginInvoke(New Action(AddressOf UI.Forms.frmTopTree.cmbProperties.PerformClick)))
+        Assert.True(UI.WaitFor(Function() UI.Forms.PropFunction.Visible, 10))
+        Dim f As PropFunction = UI.Eval(Function() UI.Forms.PropFunction)
+        Dim picker = Function() Application.OpenForms.OfType(Of tmpTopTree)().FirstOrDefault(Function(t) t.Visible)
+        Dim n As Integer = UI.Messages.Count
+        UI.Run(Sub()
+                   f.lstArgs.Items(0).Selected = True
+                   Dim click As Reflection.MethodInfo = GetType(Control).GetMethod("OnMouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                   f.BeginInvoke(New Action(Sub() click.Invoke(f.lstArgs, {New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)})))
+               End Sub)
+        Assert.True(UI.WaitFor(Function() picker() IsNot Nothing, 10))
+        UI.Run(Sub() Choose(picker(), Coupler))
+        Assert.True(UI.WaitFor(Function() UI.Messages.Count > n AndAlso picker() IsNot Nothing, 10))
+        UI.Run(Sub() Choose(picker(), Tmp))
+        Assert.True(UI.WaitFor(Function() Tmp.Equals(f.lstArgs.Items(0).Tag), 10))
+        UI.Run(Sub()
+                   f.txtFormula.Text = "X[0]*2"
+                   f.OK_Button.PerformClick()
+               End Sub)
+        Dim fx As MinMode.DevFunction = Dev(name).DevPropertyes
+        Assert.Equal("X[0]*2", fx.Fx)
+        Assert.Equal({Tmp}, fx.sourceDevices)
+        Rescan()
+    End Sub
+
+    <Fact>
+    Public Sub ComputedNodesAreAddedUnderRootOnly()
+        Rescan()
+        Dim t As frmTopTree = UI.Eval(Function() UI.Forms.frmTopTree)
+        For Each add As ToolStripMenuItem In {t.cmbPsihAdd, t.cmbIntegralAdd, t.cmbFunctionAdd}
+            Dim name As String = Added(add)
+            Assert.Equal("Root", UI.Eval(Function() Node(name).Parent.Name))
+        Next
+        Assert.Equal({7, 10, 11}, UI.Eval(Function() t.trvTop.Nodes(0).Nodes.Cast(Of TreeNode).Skip(4).Select(Function(x) CType(x.Tag, MinMode.TMDevice).devType).ToArray()))
+        Pick(Tmp)
+        Assert.False(UI.Eval(Function() t.cmbPsihAdd.Enabled Or t.cmbIntegralAdd.Enabled Or t.cmbFunctionAdd.Enabled))
+        Rescan()
+    End Sub
+
+    <Fact>
+    Public Sub RemoveDropsTheNodeAfterConfirmation()
+        Rescan()
+        Pick(Coupler)
+        UI.Run(Sub() UI.Forms.frmTopTree.cmbRemove.PerformClick())
+        Assert.Null(Node(Coupler))
+        Assert.Null(Node(Mon))
+        Rescan()
+    End Sub
+
+    <Fact>
+    Public Sub AddToTableAddsTheChosenValueOfTheNode()
+        Rescan()
+        Pick(Mon)
+        Dim t As frmTopTree = UI.Eval(Function() UI.Forms.frmTopTree)
+        Assert.Equal({True, False}, UI.Eval(Function() {t.cmbAddVDD.Available, t.cmbAddChA.Available}))
+        UI.Run(Sub() t.cmbAddVDD.PerformClick())
+        Dim row As ListViewItem = Rows(Mon).Single()
+        Assert.Equal({"2", "VDD"}, UI.Eval(Function() {row.Tag.ToString, row.SubItems("ValType").Text}))
+        UI.Run(Sub() row.Remove())
+    End Sub
+
+    <Fact>
+    Public Sub LabelEditRenamesTheNodeAndItsRows()
+        Rescan()
+        Pick(Tmp)
+        UI.Run(Sub()
+                   UI.Forms.frmTopTree.cmbAddTemp.PerformClick()
+                   Node(Tmp).BeginEdit()
+                   UI.Forms.frmTopTree.trvTop.Controls.OfType(Of TextBox)().Single().Text = "Улица"
+                   Node(Tmp).EndEdit(False)
+               End Sub)
+        Assert.Equal({"Улица", "Улица"}, UI.Eval(Function() {Node(Tmp).Text, Rows(Tmp).Single().Text}))
+        UI.Run(Sub() Rows(Tmp).Single().Remove())
+        Rescan()
+    End Sub
+End Class
