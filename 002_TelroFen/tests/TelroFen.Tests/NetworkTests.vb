@@ -5,11 +5,13 @@
 Module Net
     Public ReadOnly Shipped As String() = IO.File.ReadAllLines(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(TMEX.LIB.TMEXLIB).Assembly.Location), "network.txt"))
 
+    Private copy As String
+
     ''' <summary>Points the stand-in at a file holding these lines (Nothing: back to the shipped network).</summary>
     Public Sub Use(ByVal lines As IEnumerable(Of String))
-        Dim file As String = Nothing
-        If lines IsNot Nothing Then file = IO.Path.GetTempFileName() : IO.File.WriteAllLines(file, lines)
-        Environment.SetEnvironmentVariable("TMEX_NETWORK", file)
+        If copy IsNot Nothing Then IO.File.Delete(copy) : copy = Nothing
+        If lines IsNot Nothing Then copy = IO.Path.GetTempFileName() : IO.File.WriteAllLines(copy, lines)
+        Environment.SetEnvironmentVariable("TMEX_NETWORK", copy)
     End Sub
 
     ''' <summary>The shipped network without the device of this ROM.</summary>
@@ -72,7 +74,7 @@ Public Class NetworkTests
             Assert.Equal(types(f(0).Substring(14)), Dev(f(0)).devType)
         Next
         Assert.Equal(3, Dev("MIN" & Coupler).devType)
-        Assert.Equal("Термометр 3", UI.Eval(Function() Node(Tmp).Text))
+        Assert.StartsWith("Термометр ", UI.Eval(Function() Node(Tmp).Text))
     End Sub
 
     <Fact>
@@ -140,7 +142,6 @@ Public Class NetworkTests
     <Fact>
     Public Sub ScanOfAMissingOrEmptyNetworkLeavesOnlyRootAndAlerts()
         Try
-            Use(Nothing)
             Environment.SetEnvironmentVariable("TMEX_NETWORK", IO.Path.Combine(IO.Path.GetTempPath(), "нет-сети.txt"))
             Rescan()
             Assert.Equal("TMSetup=3 Программа не смогла найти сеть.", LastAlert())

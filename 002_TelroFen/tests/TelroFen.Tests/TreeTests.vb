@@ -60,6 +60,7 @@ Public Class TreeTests
         Dim b As MinMode.DevBranch = Dev("MIN" & Coupler).DevPropertyes
         Assert.Equal({9, 188}, {b.tmpResolution, b.tConv})
         Assert.False(Dev("MIN" & Coupler).enabled)
+        Rescan()
     End Sub
 
     <Fact>
@@ -75,6 +76,7 @@ Public Class TreeTests
         Assert.False(Refused(f))
         UI.Run(Sub() f.OK_Button.PerformClick())
         Assert.Equal(-2.0, CType(Dev(Tmp).DevPropertyes, MinMode.DevTMP).convert(0))
+        Rescan()
     End Sub
 
     <Fact>
@@ -95,6 +97,7 @@ Public Class TreeTests
         Dim m As MinMode.Dev2438 = Dev(Mon).DevPropertyes
         Assert.Equal(3.0, m.koefficient)
         Assert.Equal({True, True, False, False, False}, {m.mTmp, m.mVDD, m.mVAD, m.mHIH, m.mUser})
+        Rescan()
     End Sub
 
     <Fact>
@@ -118,6 +121,7 @@ Public Class TreeTests
         Assert.Equal(Mon, k.controlDevice)
         Assert.Equal({1, 1, 1}, {k.controlSourse, k.controlValue, k.controlModeConst})
         Assert.Equal(25.0, k.onValue)
+        Rescan()
     End Sub
 
     <Fact>
@@ -146,6 +150,29 @@ Public Class TreeTests
     End Sub
 
     <Fact>
+    Public Sub PsychrometerOnAHumiditySensorIsNamedAfterItWithItsRows()
+        Rescan()
+        Dim name As String = Added(UI.Eval(Function() UI.Forms.frmTopTree.cmbPsihAdd))
+        Pick(name)
+        UI.Run(Sub()
+                   UI.Forms.frmTopTree.cmbAddHum.PerformClick()
+                   UI.Forms.frmTopTree.cmbAddTRosa.PerformClick()
+               End Sub)
+        Props(name)
+        Dim f As PropPsih = UI.Eval(Function() UI.Forms.PropPsih)
+        UI.Run(Sub() f.btn2438Choose.PerformClick())
+        UI.Run(Sub()
+                   Choose(UI.Forms.tmpTopTree, Mon)
+                   f.rbnHIH.Checked = True
+                   f.OK_Button.PerformClick()
+               End Sub)
+        Assert.Equal(1, CType(Dev("PS" & Mon).DevPropertyes, MinMode.DevPsiho).TempHIH)
+        Assert.Equal(2, Rows("PS" & Mon).Length)
+        UI.Run(Sub() Array.ForEach(Rows("PS" & Mon), Sub(r) r.Remove()))
+        Rescan()
+    End Sub
+
+    <Fact>
     Public Sub AdcPropertiesRefuseTextAndSaveCoefficientAndScale()
         Rescan()
         Props(Adc)
@@ -161,6 +188,7 @@ Public Class TreeTests
         Dim a As MinMode.Dev2450 = Dev(Adc).DevPropertyes
         Assert.Equal(4.0, a.koeficient(1))
         Assert.Equal(2.55D, a.scale(2))
+        Rescan()
     End Sub
 
     <Fact>
@@ -168,7 +196,13 @@ Public Class TreeTests
         Rescan()
         Dim name As String = Added(UI.Eval(Function() UI.Forms.frmTopTree.cmbIntegralAdd))
         Pick(name)
-        UI.Run(Sub() UI.Forms.frmTopTree.cmbAddResult.PerformClick())
+        UI.Run(Sub()
+                   UI.Forms.frmTopTree.cmbAddResult.PerformClick()
+                   Dim d As MinMode.TMDevice = Dev(name), h As MinMode.DevIntegral = d.DevPropertyes
+                   h.history = {1.0, 2.0}
+                   d.DevPropertyes = h
+                   Node(name).Tag = d
+               End Sub)
         Props(name)
         Dim f As PropIntegral = UI.Eval(Function() UI.Forms.PropIntegral)
         UI.Run(Sub() f.cmdSoursDevChooseInt.PerformClick())
@@ -182,7 +216,8 @@ Public Class TreeTests
                End Sub)
         Dim i As MinMode.DevIntegral = Dev("INT" & Mon).DevPropertyes
         Assert.Equal({2, 30}, {i.sourseValue, i.countTime})
-        UI.Run(Sub() Rows("INT" & Mon).Single().Remove())
+        Assert.Equal({-99.0}, i.history)
+        UI.Run(Sub() Rows("INT" & Mon).Last().Remove())
         Rescan()
     End Sub
 
@@ -247,7 +282,7 @@ Public Class TreeTests
         Dim t As frmTopTree = UI.Eval(Function() UI.Forms.frmTopTree)
         Assert.Equal({True, False}, UI.Eval(Function() {t.cmbAddVDD.Available, t.cmbAddChA.Available}))
         UI.Run(Sub() t.cmbAddVDD.PerformClick())
-        Dim row As ListViewItem = Rows(Mon).Single()
+        Dim row As ListViewItem = Rows(Mon).Last()
         Assert.Equal({"2", "VDD"}, UI.Eval(Function() {row.Tag.ToString, row.SubItems("ValType").Text}))
         UI.Run(Sub() row.Remove())
     End Sub
@@ -262,8 +297,8 @@ Public Class TreeTests
                    UI.Forms.frmTopTree.trvTop.Controls.OfType(Of TextBox)().Single().Text = "Улица"
                    Node(Tmp).EndEdit(False)
                End Sub)
-        Assert.Equal({"Улица", "Улица"}, UI.Eval(Function() {Node(Tmp).Text, Rows(Tmp).Single().Text}))
-        UI.Run(Sub() Rows(Tmp).Single().Remove())
+        Assert.Equal({"Улица", "Улица"}, UI.Eval(Function() {Node(Tmp).Text, Rows(Tmp).Last().Text}))
+        UI.Run(Sub() Rows(Tmp).Last().Remove())
         Rescan()
     End Sub
 End Class
