@@ -9,14 +9,19 @@ Public Class ProgramFixture
         UI.Run(Sub() UI.Forms.mdiMain.Show())
     End Sub
 
-    ' Disposes the windows while the UI thread still runs, so that no finalizer of theirs runs
-    ' after the display is gone.
+    ''' <summary>
+    ''' Ends the program as its user does and disposes what is left open, then lets the finalizers run
+    ''' while the display is there: Mono's WinForms throws from finalizers run at exit.
+    ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         UI.Run(Sub()
+                   UI.Forms.mdiMain.mnuFileExit.PerformClick()
                    For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
                        f.Dispose()
                    Next
                End Sub)
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
     End Sub
 End Class
 
