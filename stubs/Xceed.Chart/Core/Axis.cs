@@ -49,7 +49,8 @@ namespace Xceed.Chart.Core
 
     public class DateTimeAxisScale : AxisScaleValue
     {
-        public TimeSpan CustomStep { get; set; }
+        // A step of a day until the program sets its own, so that stepping along the scale ends.
+        public TimeSpan CustomStep { get; set; } = TimeSpan.FromDays(1);
         public MajorTickModeDateTime MajorTickMode { get; set; }
     }
 
@@ -87,10 +88,10 @@ namespace Xceed.Chart.Core
             return (float)Math.Max(-1e6, Math.Min(1e6, from + (value - scale.Min) / (span == 0 ? 1 : span) * (to - from)));
         }
 
-        // Ticks every CustomStep from Min, else five steps from Min to Max.
+        // Ticks every CustomStep from Min on a time axis, else five steps from Min to Max.
         internal void Draw(Graphics g, RectangleF plot, Font font, bool horizontal)
         {
-            double step = scale.CustomStep > TimeSpan.Zero ? scale.CustomStep.TotalDays : (scale.Max - scale.Min) / 5;
+            double step = ValueFormatting.Format == ValueFormat.Time ? scale.CustomStep.TotalDays : (scale.Max - scale.Min) / 5;
             if (!Visible || !(step > 0)) return;
             int count = (int)Math.Min(1000, (scale.Max - scale.Min) / step + 1e-9);
             for (int i = 0; i <= count; i++)
