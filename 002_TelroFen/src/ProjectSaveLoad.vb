@@ -228,6 +228,7 @@ Module ProjectSaveLoad
 
     Public Function LoadProject(ByVal fileName As String, Optional ByVal CeckFlag As Boolean = True) As Integer
         DispProj()
+        frmTopTree.trvTop.Nodes.Clear()
         ProjectFilename = fileName
         ReDim NodeArray(0)
         ReDim ListArray(0)
