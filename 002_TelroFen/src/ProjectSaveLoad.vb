@@ -228,7 +228,6 @@ Module ProjectSaveLoad
 
     Public Function LoadProject(ByVal fileName As String, Optional ByVal CeckFlag As Boolean = True) As Integer
         DispProj()
-        frmTopTree.trvTop.Nodes.Clear()
         ProjectFilename = fileName
         ReDim NodeArray(0)
         ReDim ListArray(0)
@@ -291,6 +290,7 @@ Module ProjectSaveLoad
                 RootIdx = i
             End If
         Next
+        frmTopTree.trvTop.Nodes.Clear()
         frmTopTree.trvTop.Nodes.Add(NodeCreate(NodeArray(RootIdx)))
 
         TreeFill(frmTopTree.trvTop.Nodes.Item(0))

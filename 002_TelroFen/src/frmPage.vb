@@ -12,8 +12,14 @@ Public Class frmPage
 
     Private Sub frmPage_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' A page the user closes is dropped from the project. Pages closing with the main window
-        ' stay listed.
-        If e.CloseReason = CloseReason.UserClosing Then mdiMain.tscboxPages.Items.Remove(Me)
+        ' stay listed. The combo must not lose its selection, which mdiMain's handler activates:
+        ' another page is selected first, and the last page goes with Clear, which raises nothing.
+        If e.CloseReason <> CloseReason.UserClosing Then Exit Sub
+        With mdiMain.tscboxPages
+            If .Items.Count = 1 Then .Items.Clear() : Exit Sub
+            If .SelectedItem Is Me Then .SelectedIndex = If(.SelectedIndex = 0, 1, 0)
+            .Items.Remove(Me)
+        End With
     End Sub
 
     ''' <summary>
