@@ -1,0 +1,296 @@
+Imports System.Globalization
+Imports System.IO
+Imports System.Reflection
+Imports Xceed.Chart.Core
+
+''' <summary>
+''' What the project and page tests share: project files in their own folders, the file dialogs'
+''' OK, answers to the program's modal dialogs, and the project as it was before a test.
+''' </summary>
+Public Class Projects
+    Protected Const T1 As String = "5C000004BB302528", T2 As String = "6D00000423D6DE28", T3 As String = "050000041F723F28"
+    Private Shared ReadOnly Temp As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "telrofen-projects-" & Guid.NewGuid().ToString("N"))).FullName
+
+    Shared Sub New()
+        AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() Directory.Delete(Temp, True)
+    End Sub
+
+    ''' <summary>A project file named net.prj in a new folder; the run's folders go when it ends.</summary>
+    Protected Shared Function PrjFile() As String
+        Return Path.Combine(Directory.CreateDirectory(Path.Combine(Temp, Guid.NewGuid().ToString("N"))).FullName, "net.prj")
+    End Function
+
+    ''' <summary>Confirms file in one of the program's file dialogs, as the user's OK does.</summary>
+    Protected Shared Sub FileOk(ByVal dlg As FileDialog, ByVal file As String)
+        dlg.FileName = file
+        GetType(FileDialog).GetMethod("OnFileOk", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dlg, {New ComponentModel.CancelEventArgs()})
+    End Sub
+
+    ''' <summary>On the UI thread: runs act once a form of type T shows, as a user answers a modal dialog.</summary>
+    Protected Shared Sub OnShow(Of T As Form)(ByVal act As Action(Of T))
+        Dim tm As New Timer With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
+                                If f Is Nothing Then Return
+                                tm.Dispose()
+                                act(f)
+                            End Sub
+        tm.Start()
+    End Sub
+
+    ''' <summary>On the UI thread: chooses the named device in the next device picker.</summary>
+    Protected Shared Sub PickDevice(ByVal node As String)
+        OnShow(Of tmpTopTree)(Sub(f)
+                                  f.trvTop.SelectedNode = f.trvTop.Nodes.Find(node, True)(0)
+                                  f.OK_Button.PerformClick()
+                              End Sub)
+    End Sub
+
+    Protected Shared Sub DoubleClick(ByVal c As Control)
+        GetType(Control).GetMethod("OnMouseDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0)})
+    End Sub
+
+    ''' <summary>
+    ''' Runs body with the program in the culture of its users (the project file keeps texts in the
+    ''' system's ANSI code page), then opens again the project that was there before.
+    ''' </summary>
+    Protected Shared Sub Keep(ByVal body As Action)
+        Dim before As String = PrjFile(), caption As String = "", name As String = "", culture As CultureInfo = CultureInfo.CurrentCulture
+        ' Calls to the UI thread run in the caller's culture.
+        CultureInfo.CurrentCulture = New CultureInfo("ru-RU")
+        UI.Run(Sub()
+                   caption = Forms.mdiMain.Text
+                   name = ProjectFilename
+                   SaveProject(before)
+               End Sub)
+        Try
+            body()
+        Finally
+            UI.Run(Sub()
+                       OpenFileF(before, False)
+                       ProjectFilename = name
+                       Forms.mdiMain.Text = caption
+                   End Sub)
+            CultureInfo.CurrentCulture = culture
+        End Try
+    End Sub
+
+    Protected Shared Function Pages() As frmPage()
+        Return Forms.mdiMain.tscboxPages.Items.Cast(Of frmPage)().ToArray()
+    End Function
+
+    ''' <summary>The tree, the results rows and the pages with their charts, as text.</summary>
+    Protected Shared Function Snap() As String
+        Dim nodes As New List(Of TreeNode)
+        Dim walk As Action(Of TreeNode) = Sub(n)
+                                              nodes.Add(n)
+                                              For Each c As TreeNode In n.Nodes : walk(c) : Next
+                                          End Sub
+        For Each root As TreeNode In Forms.frmTopTree.trvTop.Nodes : walk(root) : Next
+        Return String.Join(vbLf, nodes.Select(Function(n) n.FullPath & "|" & n.Name).Concat(
+            Forms.frmResult.lstResultTable.Items.Cast(Of ListViewItem).Select(Function(i) i.Name & i.Tag.ToString & i.SubItems("ValType").Text)).Concat(
+            Pages().Select(Function(p) p.Name & p.Bounds.ToString & String.Join(";", p.cChart.Charts.SelectMany(Function(c) c.Series).Select(Function(s) s.Name & String.Join(" ", s.Values))) &
+                                       String.Join(";", p.cChart.Labels.Select(Function(l) l.Interactivity.Tooltip & l.Text)))))
+    End Function
+End Class
+
+<Collection("Program")>
+Public Class ProjectTests
+    Inherits Projects
+
+    <Fact>
+    Public Sub SaveAsNewAndOpenGiveBackTheProject()
+        Dim file As String = PrjFile(), was As String = ""
+        Keep(Sub()
+                 UI.Run(Sub()
+                            Forms.frmResult.tstbtFill.PerformClick()
+                            Forms.frmPageAddMenu.PageAdd("Цех")
+                            ProjSett.Retry = 3
+                            FileOk(Forms.mdiMain.SaveFileDialog, file)
+                            was = Snap()
+                        End Sub)
+                 Dim saved As Byte() = IO.File.ReadAllBytes(file)
+                 UI.Run(Sub()
+                            Forms.mdiMain.mnuFileNew.PerformClick()
+                            Assert.Equal("Новый проект", Forms.mdiMain.Text)
+                            Assert.Equal(0, Forms.frmTopTree.trvTop.Nodes(0).Nodes.Count)
+                            Assert.Equal(0, Forms.frmResult.lstResultTable.Items.Count)
+                            Assert.Empty(Pages())
+                            ProjSett.Retry = 10
+                            FileOk(Forms.mdiMain.OpenFileDialog, file)
+                            Assert.Equal(3, ProjSett.Retry)
+                            Assert.Equal(was, Snap())
+                            Forms.mdiMain.tsbSave.PerformClick()
+                        End Sub)
+                 Assert.Equal(saved, IO.File.ReadAllBytes(file))
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PageEditorsBindALineALabelAndABarThatFollowPollingAndComeBackAfterOpen()
+        Dim file As String = PrjFile(), page As frmPage = Nothing, was As String = ""
+        Keep(Sub()
+                 UI.Run(Sub()
+                            Forms.mdiMain.tsbPageAdd.PerformClick()
+                            Forms.frmPageAddMenu.txtPageName.Text = "Цех"
+                            Forms.frmPageAddMenu.OK_Button.PerformClick()
+                            page = Pages().Last()
+                            OnShow(Of frmPageEdit)(Sub(f)
+                                                       PickDevice(T2)
+                                                       f.btnLineAdd.PerformClick()
+                                                       f.OK_Button.PerformClick()
+                                                   End Sub)
+                            page.cmbLines.PerformClick()
+                            OnShow(Of frmLabelEdit)(Sub(f)
+                                                        f.btnAdd.PerformClick()
+                                                        PickDevice(T3)
+                                                        DoubleClick(f.lstLabels)
+                                                        f.OK_Button.PerformClick()
+                                                    End Sub)
+                            page.cmbLabels.PerformClick()
+                            OnShow(Of frmBarEdit)(Sub(f)
+                                                      f.btnAdd.PerformClick()
+                                                      f.lstBar.Items(0).Selected = True
+                                                      PickDevice(T1)
+                                                      DoubleClick(f.lstBar)
+                                                      f.OK_Button.PerformClick()
+                                                  End Sub)
+                            page.cmbBars.PerformClick()
+                            ProjSett.ReadInterval = 1
+                            ProjSett.OutFileName = Path.GetDirectoryName(file) & "\results.txt"
+                            Forms.mdiMain.tsbStart.PerformClick()
+                        End Sub)
+                 Try
+                     Assert.True(UI.WaitFor(Function() page.cChart.Labels(0).Text.Replace(",", ".") = "newLab : -7.5 V", 10))
+                 Finally
+                     UI.Run(Sub() Forms.mdiMain.tsbStop.PerformClick())
+                     Threading.Thread.Sleep(2000)
+                 End Try
+                 UI.Run(Sub()
+                            Dim line As LineSeries = page.cChart.Charts(0).Series(0), bar As BarSeries = page.cChart.Charts(1).Series(0)
+                            Assert.Equal("Термометр 1," & T2 & ",0", line.Name)
+                            Assert.Equal(4.25, line.Values.Last())
+                            Assert.InRange(Date.FromOADate(line.XValues.Last()), Now.AddSeconds(-5), Now)
+                            Assert.Equal({21.5}, bar.Values)
+                            Using bmp As New Bitmap(page.cChart.Width, page.cChart.Height)
+                                page.cChart.DrawToBitmap(bmp, New Rectangle(Point.Empty, bmp.Size))
+                                Assert.Equal(Color.CornflowerBlue.ToArgb(), bmp.GetPixel(bmp.Width - 20, bmp.Height - 30).ToArgb())
+                            End Using
+                            was = Snap()
+                            FileOk(Forms.mdiMain.SaveFileDialog, file)
+                            Forms.mdiMain.tsbNew.PerformClick()
+                            FileOk(Forms.mdiMain.OpenFileDialog, file)
+                            Assert.Equal(was, Snap())
+                        End Sub)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OpenFallsBackToTheV11Layout()
+        Dim file As String = PrjFile(), was As String = ""
+        Keep(Sub()
+                 UI.Run(Sub()
+                            Forms.frmResult.tstbtFill.PerformClick()
+                            was = Snap()
+                            ' The v1.1 nodes are the program's NodeInfo records, filled from what SaveProject collects.
+                            SaveProject(file)
+                            Dim m As Type = GetType(ProjectSaveLoad), f As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Static
+                            Dim nodesF As Array = m.GetField("NodeArrayF", f).GetValue(Nothing), info As Type = m.GetNestedType("NodeInfo", BindingFlags.NonPublic)
+                            Dim nodes As Array = Array.CreateInstance(info, nodesF.Length)
+                            For i As Integer = 0 To nodes.Length - 1
+                                Dim n As ValueType = Activator.CreateInstance(info)
+                                For Each fi As FieldInfo In info.GetFields()
+                                    fi.SetValue(n, nodesF.GetValue(i).GetType().GetField(fi.Name).GetValue(nodesF.GetValue(i)))
+                                Next
+                                nodes.SetValue(n, i)
+                            Next
+                            Dim list As Array = m.GetField("ListArray", f).GetValue(Nothing)
+                            IO.File.Delete(file)
+                            FileOpen(1, file, OpenMode.Binary)
+                            FilePut(1, nodes, , True)
+                            FilePut(1, list, , True)
+                            FilePut(1, ProjSett)
+                            FilePut(1, ProjSett11)
+                            FileClose(1)
+                            Dim shown As Integer = UI.Messages.Count
+                            FileOk(Forms.mdiMain.OpenFileDialog, file)
+                            Assert.Equal({"Ошибка: OK"}, UI.Messages.Skip(shown))
+                            Assert.Equal(was, Snap())
+                        End Sub)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OpenWithTheCheckMarksDevicesMissingFromTheNetworkRed()
+        Dim file As String = PrjFile(), net As String = If(Environment.GetEnvironmentVariable("TMEX_NETWORK"),
+            Path.Combine(Path.GetDirectoryName(GetType(TMEX.LIB.TMEXLIB).Assembly.Location), "network.txt"))
+        Dim shipped As String = IO.File.ReadAllText(net)
+        Keep(Sub()
+                 UI.Run(Sub() SaveProject(file))
+                 IO.File.WriteAllText(net, shipped.Replace(T2, "#" & T2))
+                 Try
+                     UI.Run(Sub()
+                                FileOk(Forms.mdiMain.OpenFileDialog, file)
+                                Dim tree As TreeView = Forms.frmTopTree.trvTop
+                                Assert.Equal(Color.Red, tree.Nodes.Find(T2, True)(0).BackColor)
+                                Assert.False(CType(tree.Nodes.Find(T2, True)(0).Tag, TMDevice).online)
+                                Assert.Equal(Color.White, tree.Nodes.Find(T3, True)(0).BackColor)
+                            End Sub)
+                 Finally
+                     IO.File.WriteAllText(net, shipped)
+                 End Try
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AutoloadOpensTheChosenProjectAtStart()
+        Dim file As String = PrjFile(), s As TelroFen.My.MySettings = TelroFen.My.MySettings.Default
+        Dim start As MethodInfo = GetType(MinMode).GetMethod("ExeStartSettings", BindingFlags.NonPublic Or BindingFlags.Static)
+        Keep(Sub()
+                 UI.Run(Sub()
+                            Forms.frmPageAddMenu.PageAdd("Цех")
+                            SaveProject(file)
+                            Forms.mdiMain.tsbNew.PerformClick()
+                            s.stAutoloadProject = True
+                            s.stFileToLoad = file
+                            Try
+                                start.Invoke(Nothing, Nothing)
+                                Assert.Equal(file, Forms.mdiMain.Text)
+                                Assert.Equal("Цех", Pages().Single().Name)
+                                Assert.Equal(4, Forms.frmTopTree.trvTop.Nodes(0).Nodes.Count)
+                                ' Without a file the start only alerts.
+                                s.stFileToLoad = ""
+                                start.Invoke(Nothing, Nothing)
+                                Assert.EndsWith("не выбран файл проекта", Forms.frmAlerts.lsvAlerts.Items(0).SubItems(1).Text)
+                            Finally
+                                s.stAutoloadProject = False
+                            End Try
+                        End Sub)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PagesSwitchFromTheComboTheirToolbarShowsAndHidesAndTheyClose()
+        Keep(Sub()
+                 UI.Run(Sub()
+                            Dim m As mdiMain = Forms.mdiMain
+                            Dim a As frmPage = Forms.frmPageAddMenu.PageAdd("А"), b As frmPage = Forms.frmPageAddMenu.PageAdd("Б")
+                            For Each p As frmPage In {a, b, a}
+                                m.tscboxPages.SelectedItem = p
+                                Assert.Same(p, m.ActiveMdiChild)
+                                Assert.Same(p.cChart, m.ctcMain.ChartControl)
+                            Next
+                            Dim shown As Boolean = m.ctcMain.Visible
+                            m.tsbChartEdit.PerformClick()
+                            Assert.NotEqual(shown, m.ctcMain.Visible)
+                            m.tsbChartEdit.PerformClick()
+                            Assert.Equal(shown, m.ctcMain.Visible)
+                            ' The page selected in the combo closes first, then the last one.
+                            a.Close()
+                            Assert.Equal({b}, Pages())
+                            b.Close()
+                            Assert.Empty(Pages())
+                        End Sub)
+             End Sub)
+    End Sub
+End Class
