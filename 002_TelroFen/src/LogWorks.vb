@@ -94,11 +94,12 @@ Module LogWorks
         Dim i As Integer
         Dim logName As String
         Dim firstString = "log"
-        ' Only '.', ' ' and ':' are replaced, so the current culture's Now.ToString must not
-        ' produce other characters that are invalid in file names. Two files created within one
-        ' second get the same name, and File.Create truncates the existing one.
+        ' The date separators of the current culture ('.' or '/'), ' ' and ':' are replaced. Two
+        ' files created within one second get the same name, and File.Create truncates the
+        ' existing one.
         logName = ProjSett11.LogFileName & Now.ToString
         logName = logName.Replace(".", "_")
+        logName = logName.Replace("/", "_")
         logName = logName.Replace(" ", "_")
         logName = logName.Replace(":", "_")
         logName = ProjSett11.LogFolder & "\" & logName & ".log"
@@ -263,11 +264,15 @@ Module LogWorks
         Next
 
         fifAppLine = New System.IO.FileInfo(fileName)
+        ' Mono has no creation time and gives the last write time for it, so the write time is set
+        ' back to the creation time: LogDaysInLog and LogOlder count from the file's creation.
+        Dim created As Date = System.IO.File.GetCreationTime(fileName)
 
         Try
             sw = fifAppLine.AppendText()
             sw.WriteLine(dataLine)
             sw.Close()
+            System.IO.File.SetLastWriteTime(fileName, created)
         Catch ex As Exception
             AlertAdd("Ошибка при работе с файлом журналом", True, False)
         End Try
