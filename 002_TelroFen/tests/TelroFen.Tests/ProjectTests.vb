@@ -161,17 +161,17 @@ Public Class ProjectTests
                             Forms.mdiMain.tsbStart.PerformClick()
                         End Sub)
                  Try
-                     Assert.True(UI.WaitFor(Function() page.cChart.Labels(0).Text.Replace(",", ".") = "newLab : -7.5 V", 10))
+                     Assert.True(UI.WaitFor(Function() page.cChart.Labels(0).Text.Replace(",", ".") = "newLab : -7.5 V" AndAlso
+                                                       page.cChart.Charts(1).Series(0).Values.SequenceEqual({21.5}), 10))
                  Finally
                      UI.Run(Sub() Forms.mdiMain.tsbStop.PerformClick())
                      Threading.Thread.Sleep(2000)
                  End Try
                  UI.Run(Sub()
-                            Dim line As LineSeries = page.cChart.Charts(0).Series(0), bar As BarSeries = page.cChart.Charts(1).Series(0)
+                            Dim line As LineSeries = page.cChart.Charts(0).Series(0)
                             Assert.Equal("Термометр 1," & T2 & ",0", line.Name)
                             Assert.Equal(4.25, line.Values.Last())
                             Assert.InRange(Date.FromOADate(line.XValues.Last()), Now.AddSeconds(-5), Now)
-                            Assert.Equal({21.5}, bar.Values)
                             Using bmp As New Bitmap(page.cChart.Width, page.cChart.Height)
                                 page.cChart.DrawToBitmap(bmp, New Rectangle(Point.Empty, bmp.Size))
                                 Assert.Equal(Color.CornflowerBlue.ToArgb(), bmp.GetPixel(bmp.Width - 20, bmp.Height - 30).ToArgb())
