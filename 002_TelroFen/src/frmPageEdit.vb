@@ -68,10 +68,12 @@ Public Class frmPageEdit
         lblSource.Text = ""
         If lstLines.SelectedItems.Count = 0 Then Exit Sub
         Dim lineSer As LineSeries = lstLines.SelectedItems(0).Tag
+        ' The value type is read first: cBoxInit selects the first type, which renames the line.
+        Dim valType As Integer = CInt(Split(lineSer.Name, ",")(2))
         lblSource.Text = Split(lineSer.Name, ",")(1)
         ' cBoxInit leaves the list empty when the node is no longer in the tree.
         MinMode.cBoxInit(lblSource.Text, cboxValType, "")
-        If cboxValType.Items.Count > 0 Then cboxValType.SelectedIndex = CInt(Split(lineSer.Name, ",")(2))
+        If cboxValType.Items.Count > 0 Then cboxValType.SelectedIndex = valType
     End Sub
 
     Private Sub cboxValType_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboxValType.SelectedIndexChanged

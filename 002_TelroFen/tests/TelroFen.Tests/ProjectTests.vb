@@ -8,7 +8,7 @@ Imports Xceed.Chart.Core
 ''' OK, answers to the program's modal dialogs, and the project as it was before a test.
 ''' </summary>
 Public Class Projects
-    Protected Const T1 As String = "5C000004BB302528", T2 As String = "6D00000423D6DE28", T3 As String = "050000041F723F28"
+    Protected Const T1 As String = "5C000004BB302528", T2 As String = "6D00000423D6DE28", T3 As String = "050000041F723F28", Monitor As String = "9E0000177119CB26"
     Private Shared ReadOnly Temp As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "telrofen-projects-" & Guid.NewGuid().ToString("N"))).FullName
 
     Shared Sub New()
@@ -136,8 +136,12 @@ Public Class ProjectTests
                             Forms.frmPageAddMenu.OK_Button.PerformClick()
                             page = Pages().Last()
                             OnShow(Of frmPageEdit)(Sub(f)
-                                                       PickDevice(T2)
+                                                       PickDevice(Monitor)
                                                        f.btnLineAdd.PerformClick()
+                                                       f.cboxValType.SelectedIndex = 2
+                                                       ' Selected again, the line keeps its value type.
+                                                       f.lstLines.Items(0).Selected = False
+                                                       f.lstLines.Items(0).Selected = True
                                                        f.OK_Button.PerformClick()
                                                    End Sub)
                             page.cmbLines.PerformClick()
@@ -169,8 +173,8 @@ Public Class ProjectTests
                  End Try
                  UI.Run(Sub()
                             Dim line As LineSeries = page.cChart.Charts(0).Series(0)
-                            Assert.Equal("Термометр 1," & T2 & ",0", line.Name)
-                            Assert.Equal(4.25, line.Values.Last())
+                            Assert.Equal("Монитор0," & Monitor & ",2", line.Name)
+                            Assert.Equal(5.02, line.Values.Last())
                             Assert.InRange(Date.FromOADate(line.XValues.Last()), Now.AddSeconds(-5), Now)
                             Using bmp As New Bitmap(page.cChart.Width, page.cChart.Height)
                                 page.cChart.DrawToBitmap(bmp, New Rectangle(Point.Empty, bmp.Size))
