@@ -290,6 +290,7 @@ Module ProjectSaveLoad
                 RootIdx = i
             End If
         Next
+        frmTopTree.trvTop.Nodes.Clear()
         frmTopTree.trvTop.Nodes.Add(NodeCreate(NodeArray(RootIdx)))
 
         TreeFill(frmTopTree.trvTop.Nodes.Item(0))
