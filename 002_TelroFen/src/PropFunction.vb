@@ -45,6 +45,8 @@ Public Class PropFunction
 		' The timer is stopped first so that no tick runs against a disposed form.
 		Me.tmrRefresh.Enabled = False
 		Me.curNode.Tag = Me.SaveState
+		' Closed before it is disposed, so that the modal loop ends and gives the main window back.
+		Me.Close()
 		Me.Dispose()
 	End Sub
 

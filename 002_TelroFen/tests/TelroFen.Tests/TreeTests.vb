@@ -248,6 +248,7 @@ Public Class TreeTests
         Dim fx As MinMode.DevFunction = Dev(name).DevPropertyes
         Assert.Equal("X[0]*2", fx.Fx)
         Assert.Equal({Tmp}, fx.sourceDevices)
+        Assert.True(UI.WaitFor(Function() UI.Forms.mdiMain.Enabled, 5))
         Rescan()
     End Sub
 

@@ -18,8 +18,6 @@ Public Class WindowTests
     Public Sub ExitSavesTheLayoutAndTheNextStartRestoresIt()
         Dim s = TelroFen.My.MySettings.Default, shown = UI.Eval(Function() Forms.frmResult.Visible)
         UI.Run(Sub()
-                   ' Mono refuses to close a disabled window, and a test of nested property dialogs before may leave it so.
-                   Forms.mdiMain.Enabled = True
                    Forms.frmResult.Visible = True
                    Forms.frmResult.Location = New Point(30, 40)
                    Forms.frmResult.Size = New Size(400, 300)
