@@ -44,7 +44,6 @@ int GdipGetCellDescent(GpObj *family, int style, uint16_t *v);
 int GdipGetLineSpacing(GpObj *family, int style, uint16_t *v);
 int GdipDeleteFontFamily(GpObj *family);
 int GdipGetFamilyName(GpObj *family, uint16_t name[32], uint16_t language);
-int GdipGetLogFontA(GpObj *font, GpObj *g, void *logfont);
 int GdipStringFormatGetGenericTypographic(GpObj **format);
 int GdipCloneStringFormat(GpObj *format, GpObj **clone);
 int GdipSetStringFormatFlags(GpObj *format, int flags);
@@ -474,21 +473,6 @@ int DeleteObject(void *h)
 	return 1;
 }
 
-int GetObjectA(void *h, int size, void *out)
-{
-	Bmp *b = findBmp(h);
-	Pal *p = findPal(h);
-	if (b) {
-		struct { int32_t type, w, h, widthBytes; uint16_t planes, bitsPixel; void *bits; } bm = { 0, b->w, b->h, 4 * b->w, 1, 32, b->bits };
-		if (out) memcpy(out, &bm, size < (int)sizeof bm ? size : (int)sizeof bm);
-		return sizeof bm;
-	}
-	if (p) { if (out && size >= 2) *(uint16_t *)out = p->n; return 2; }
-	if (!out) return 60;
-	init();
-	return size >= 60 && GdipGetLogFontA(h, measureG, out) == 0 ? 60 : 0;
-}
-
 int SaveDC(void *hdc)
 {
 	DC *d = findDC(hdc);
@@ -813,7 +797,6 @@ int DestroyWindow(void *hwnd)
 	return 1;
 }
 
-int IsWindow(void *hwnd) { return findWnd(hwnd) != NULL; }
 void *GetParent(void *hwnd) { Wnd *wnd = findWnd(hwnd); return wnd ? wnd->parent : NULL; }
 
 int MoveWindow(void *hwnd, int x, int y, int w, int h, int repaint)
@@ -823,8 +806,6 @@ int MoveWindow(void *hwnd, int x, int y, int w, int h, int repaint)
 	sizeWindow(wnd, w, h);
 	return 1;
 }
-
-int SetWindowLongA(void *hwnd, int index, int value) { return 0; }
 
 /* WM_PAINT is sent at once; a repaint asked for during the paint is that paint. */
 int InvalidateRect(void *hwnd, const void *rect, int erase)
