@@ -70,16 +70,6 @@ namespace Xceed.Chart.GraphicsCore
             }
         }
 
-        public bool CacheSelectionRendering
-        {
-            get { return m_bCacheSelectionRendering; }
-            set
-            {
-                m_bCacheSelectionRendering = value;
-                OnCacheSelectionRenderingChanged();
-            }
-        }
-
         // Antialiasing by rendering the scene several times, slightly moved.
         public bool EnableJittering
         {
