@@ -5,7 +5,6 @@ using System;
 using System.Drawing;
 using System.Windows.Forms;
 using Xceed.Chart.Geometry;
-using Xceed.Chart.Graphics2D;
 using Xceed.Chart.GraphicsCore.SVG;
 
 namespace Xceed.Chart.GraphicsCore
@@ -101,26 +100,18 @@ namespace Xceed.Chart.GraphicsCore
         {
         }
 
+        // Draws one frame into a bitmap: as it is, in grey, or (for printing and export) staying on
+        // the bitmap's surface afterwards. As with Render, each device overrides these.
         public virtual void RenderToBitmap(Bitmap bitmap)
         {
-            Graphics graphics = m_Graphics;
-            using (m_Graphics = Graphics.FromImage(bitmap))
-                Render();
-            m_Graphics = graphics;
         }
 
         public virtual void RenderToGrayBitmap(Bitmap bitmap)
         {
-            RenderToBitmap(bitmap);
-            BitmapFunctions functions = new BitmapFunctions(bitmap);
-            functions.ConvertToGrayScale();
-            functions.Detach();
         }
 
-        // For printing and export: the device stays on the bitmap's surface afterwards.
         public virtual void RenderToBitmapAndLeaveSurface(Bitmap bitmap)
         {
-            RenderToBitmap(bitmap);
         }
 
         // The base device writes no SVG.
