@@ -86,13 +86,6 @@ namespace Xceed.Chart.Graphics2D
             g.Restore(state);
         }
 
-        public override void Render(TextBase textProps, RectangleF rcPosition, float fZ, string sText)
-        {
-            m_Device.BackplaneRenderer.RenderNoInflate(textProps.m_Backplane, rcPosition, fZ, false);
-            using (Brush brush = textProps.m_FillEffect.CreateBrush(rcPosition))
-                m_Device.m_Graphics.DrawString(sText, GetSharedFont(textProps).m_Font, brush, rcPosition, textProps.m_StringFormat);
-        }
-
         public override SizeF MeasureString(TextBase textProps, string sText)
         {
             m_Device.TextDrawer.m_sText = sText;

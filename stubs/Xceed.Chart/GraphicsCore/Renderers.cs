@@ -74,8 +74,10 @@ namespace Xceed.Chart.GraphicsCore
         // Draws a text at ptPosition (where its alignment puts its anchor), with its backplane.
         public abstract void Render(TextBase textProps, PointF ptPosition, float fZ, string sText);
 
-        // Draws a text inside rcPosition.
-        public abstract void Render(TextBase textProps, RectangleF rcPosition, float fZ, string sText);
+        // Draws a text inside rcPosition; nothing here asks a device to.
+        public virtual void Render(TextBase textProps, RectangleF rcPosition, float fZ, string sText)
+        {
+        }
 
         public abstract SizeF MeasureString(TextBase textProps, string sText);
 
