@@ -101,17 +101,15 @@ namespace Xceed.Chart.Graphics2D.Shapes
     public class ImageFrameCorner : ImageFrameComponent
     {
         public ImageFrameCornerType m_nType;
-        // The size of the edge that the corner leads to.
-        public SizeF m_EdgeSize;
         public SizeF m_TubeSize;
         // How much of the tube is rounded on its outer and inner side.
         public float m_fTopEdgePercent;
         public float m_fBottomEdgePercent;
 
+        // size (of the edge that the corner leads to) is not needed to place the corner.
         public ImageFrameCorner(ImageFrameCornerType nType, SizeF size, SizeF tubeSize)
         {
             m_nType = nType;
-            m_EdgeSize = size;
             m_TubeSize = tubeSize;
         }
 
