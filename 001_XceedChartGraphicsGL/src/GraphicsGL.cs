@@ -226,6 +226,31 @@ namespace Xceed.Chart.GraphicsGL
 			}
 		}
 
+		/// <summary>
+		/// Chooses and sets an RGBA pixel format with the surface's colour depth, a depth buffer,
+		/// an accumulation buffer for jittering and, for a transparent background, alpha.
+		/// </summary>
+		unsafe protected void SetupPixelFormat(HDC__* hDC, uint dwFlags)
+		{
+			m_PixelFormatDescriptor = new tagPIXELFORMATDESCRIPTOR();
+			m_PixelFormatDescriptor.nSize = (ushort)sizeof(tagPIXELFORMATDESCRIPTOR);
+			m_PixelFormatDescriptor.nVersion = 1;
+			m_PixelFormatDescriptor.dwFlags = dwFlags;
+			m_PixelFormatDescriptor.iPixelType = 0/*PFD_TYPE_RGBA*/;
+			m_PixelFormatDescriptor.cColorBits = (byte)m_nBitsPerPixel;
+			m_PixelFormatDescriptor.cAlphaBits = (byte)(m_pDevice.m_bTransparentBackground ? 8 : 0);
+			m_PixelFormatDescriptor.cAccumBits = 64;
+			m_PixelFormatDescriptor.cDepthBits = 32;
+			m_PixelFormatDescriptor.iLayerType = 0/*PFD_MAIN_PLANE*/;
+
+			fixed (tagPIXELFORMATDESCRIPTOR* pPixelFormatDescriptor = &m_PixelFormatDescriptor)
+			{
+				m_nPixelFormat = Module1.ChoosePixelFormat(hDC, pPixelFormatDescriptor);
+				Module1.SetPixelFormat(hDC, m_nPixelFormat, pPixelFormatDescriptor);
+				Module1.DescribePixelFormat(hDC, m_nPixelFormat, (uint)sizeof(tagPIXELFORMATDESCRIPTOR), pPixelFormatDescriptor);
+			}
+		}
+
 		unsafe protected void GetBitmapPixelColorHDC(HDC__* hDC, int nX, int nY, byte* arrColor)
 		{
 			// GL rows count from the bottom and GDI rows from the top, so Y is flipped first. The
