@@ -38,12 +38,6 @@ namespace Xceed.Chart.GraphicsGL
 			m_pCachedGraphicsDeviceGDI.InitPrimitives();
 		}
 
-		public override void Dispose()
-		{
-			Clear();
-			GC.SuppressFinalize(this);
-		}
-
 		unsafe public override void Init(Control pOuterControl, Size rcSurfaceDimensions, int nColorDepth)
 		{
 			try
