@@ -28,13 +28,8 @@ namespace Xceed.Chart.GraphicsGL
     [System.ComponentModel.EditorBrowsable( System.ComponentModel.EditorBrowsableState.Never )]
     public void Render( RectangleF rcDraw, float fZ )
     {
-      if( null != m_pDevice.CurrentTexture && null != m_pDevice.TextureMapper )
-      {
-        Vector vLowerLeft = new Vector( rcDraw.Left, rcDraw.Bottom, fZ );
-        Vector vUpperLeft = new Vector( rcDraw.Left, rcDraw.Top, fZ );
-        Vector vLowerRight = new Vector( rcDraw.Right, rcDraw.Bottom, fZ );
-        m_pDevice.CurrentTexture.SetTextureGenerationPlanes( ref vLowerLeft, ref vUpperLeft, ref vLowerRight );
-      }
+      GLRectangle.SetTextureFace( m_pDevice, new Vector( rcDraw.X + rcDraw.Width * 0.5f, rcDraw.Y + rcDraw.Height * 0.5f, fZ ),
+                                  new Vector( rcDraw.Width, rcDraw.Height, 0 ), -1 );
       RenderNoTextureUpdate( rcDraw, fZ );
     }
 
