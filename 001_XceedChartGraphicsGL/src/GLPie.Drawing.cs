@@ -51,14 +51,6 @@ namespace Xceed.Chart.GraphicsGL
 		}
 
 		/// <summary>
-		/// Steps of at most one increment that cover the sweep from fBeginAngle to fEndAngle.
-		/// </summary>
-		protected int GetAngleSteps(float fBeginAngle, float fEndAngle, float fIncrementAngle)
-		{
-			return Math.Max(1, (int)Math.Ceiling((fEndAngle - fBeginAngle) / fIncrementAngle - 0.001f));
-		}
-
-		/// <summary>
 		/// The front and back faces as fans from the centre, wound to face +z and -z.
 		/// </summary>
 		protected unsafe void DrawFaces()

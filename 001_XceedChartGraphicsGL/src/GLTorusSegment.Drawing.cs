@@ -43,7 +43,7 @@ namespace Xceed.Chart.GraphicsGL
     /// </summary>
     protected int GetElevationSteps()
     {
-      return Math.Max( 1, (int)Math.Ceiling( ( m_fElevationAngleEnd - m_fElevationAngleBegin ) / GetIncrementAngleFromLOD() - 0.001f ) );
+      return GetAngleSteps( m_fElevationAngleBegin, m_fElevationAngleEnd, GetIncrementAngleFromLOD() );
     }
 
     /// <summary>
@@ -140,7 +140,7 @@ namespace Xceed.Chart.GraphicsGL
       GLInternalVector v, n;
       int nSteps = GetElevationSteps();
       float fStep = ( m_fElevationAngleEnd - m_fElevationAngleBegin ) / nSteps;
-      int nAngleSteps = Math.Max( 1, (int)Math.Ceiling( ( m_fEndAngle - m_fBeginAngle ) / fIncrementAngle - 0.001f ) );
+      int nAngleSteps = GetAngleSteps( m_fBeginAngle, m_fEndAngle, fIncrementAngle );
       float fAngleStep = ( m_fEndAngle - m_fBeginAngle ) / nAngleSteps;
 
       if( m_fEndAngle - m_fBeginAngle < (float)Math.PI * 2 )

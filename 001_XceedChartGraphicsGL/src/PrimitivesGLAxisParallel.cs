@@ -43,6 +43,15 @@ using Xceed.Chart.GraphicsCore;
 		// ==========================================================================
 		// etc...
 		// ==========================================================================
+
+		/// <summary>
+		/// Steps of at most one increment that cover the sweep from fBeginAngle to fEndAngle.
+		/// </summary>
+		protected static int GetAngleSteps(float fBeginAngle, float fEndAngle, float fIncrementAngle)
+		{
+			return System.Math.Max(1, (int)System.Math.Ceiling((fEndAngle - fBeginAngle) / fIncrementAngle - 0.001f));
+		}
+
 		// ==========================================================================
 		// members
 		// ==========================================================================
