@@ -99,12 +99,22 @@ namespace Xceed.Chart.GraphicsGL
 	}
 
 	/// <summary>
-	/// Textures are imported in their colours (no import mode is asked for), so no conversion
-	/// state is kept.
+	/// Converts colours as the texture import modes ask: Module1.cu gives the grey level.
 	/// </summary>
 	[StructLayout(LayoutKind.Sequential)]
 	public struct GLColorConverter
 	{
+		public static unsafe void Convert(GLTextureImportMode nMode, byte* pRed, byte* pGreen, byte* pBlue)
+		{
+			if (nMode == GLTextureImportMode.timRGB)
+				return;
+			Module1.cu(*pRed, *pGreen, *pBlue, pRed, pGreen, pBlue);
+			if (nMode == GLTextureImportMode.timGrayScaleInvert)
+			{
+				*pRed = (byte)(255 - *pRed);
+				*pGreen = *pBlue = *pRed;
+			}
+		}
 	}
 
 	/// <summary>

@@ -24,12 +24,14 @@ namespace Xceed.Chart.GraphicsGL
 		protected int m_nImageHeight;
 		protected int m_nOriginalWidth;
 		protected int m_nOriginalHeight;
+		protected GLTextureImportMode m_nImportMode;
 
 		public GLTexture(GraphicsDeviceBase pDevice)
 		{
 			m_pDevice = (GLDevice)pDevice;
 			m_nTextureName = 0;
 			m_arrPixels = null;
+			m_nImportMode = GLTextureImportMode.timRGB;
 		}
 
 		public override void Dispose()
@@ -182,6 +184,12 @@ namespace Xceed.Chart.GraphicsGL
 			get { return m_nTextureHeight * (float)m_nOriginalHeight / m_nImageHeight; }
 		}
 
+		public GLTextureImportMode ImportMode
+		{
+			get { return m_nImportMode; }
+			set { m_nImportMode = value; }
+		}
+
 		/// <summary>
 		/// Copies the source rectangle into the padded RGBA pixels, shrinking it (nearest texel)
 		/// where it exceeds the device's maximum texture size, and uploads them.
@@ -236,6 +244,7 @@ namespace Xceed.Chart.GraphicsGL
 								pTexel[1] = pSource[1];
 								pTexel[2] = pSource[0];
 								pTexel[3] = pSource[3];
+								GLColorConverter.Convert(m_nImportMode, pTexel, pTexel + 1, pTexel + 2);
 							}
 						}
 					}
