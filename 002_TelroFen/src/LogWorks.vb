@@ -94,12 +94,11 @@ Module LogWorks
         Dim i As Integer
         Dim logName As String
         Dim firstString = "log"
-        ' The date separators of the current culture ('.' or '/'), ' ' and ':' are replaced. Two
-        ' files created within one second get the same name, and File.Create truncates the
-        ' existing one.
+        ' Only '.', ' ' and ':' are replaced, so the current culture's Now.ToString must not
+        ' produce other characters that are invalid in file names. Two files created within one
+        ' second get the same name, and File.Create truncates the existing one.
         logName = ProjSett11.LogFileName & Now.ToString
         logName = logName.Replace(".", "_")
-        logName = logName.Replace("/", "_")
         logName = logName.Replace(" ", "_")
         logName = logName.Replace(":", "_")
         logName = ProjSett11.LogFolder & "\" & logName & ".log"
