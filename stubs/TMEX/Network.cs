@@ -141,7 +141,7 @@ namespace TMEX.LIB
   internal class DS18B20 : Dev
   {
     // Scratchpad as at power-up: 85 °C, TH, TL and config recalled from the EEPROM.
-    readonly byte[] sp = { 0x50, 0x05, 0x4B, 0x46, 0x7F, 0xFF, 0x0C, 0x10 }, ee = { 0x4B, 0x46, 0x7F };
+    readonly byte[] sp = { 0x50, 0x05, 0x4B, 0x46, 0x7F, 0xFF, 0x0C, 0x10 };
     double done = -1;                 // bus clock at which the running conversion ends
     int code;                         // its resolution: 0..3 for 9..12 bits
 
@@ -162,12 +162,6 @@ namespace TMEX.LIB
           break;
         case 0xBE:   // Read Scratchpad: 8 bytes, then their CRC8
           if( n >= 1 ) return n <= 8 ? sp[n - 1] : n == 9 ? Crc8( sp ) : 0xFF;
-          break;
-        case 0x48:   // Copy Scratchpad to EEPROM
-          if( n == 0 ) Array.Copy( sp, 2, ee, 0, 3 );
-          break;
-        case 0xB8:   // Recall EEPROM
-          if( n == 0 ) Array.Copy( ee, 0, sp, 2, 3 );
           break;
         case 0x44:   // Convert T: reads 0 until done; typical times 75..600 ms (the maximum is 93.75..750)
           if( n > 0 ) return done >= 0 ? 0 : 0xFF;

@@ -136,12 +136,12 @@ namespace TMEX.LIB
       return 1;
     }
 
-    /// <summary>Dallas CRC8 (crcType 0) or CRC16 of len bytes from seed.</summary>
+    /// <summary>Dallas CRC8 of len bytes from seed (the program asks for crcType 0, CRC8, only).</summary>
     public static unsafe short TMCRC( short len, ref byte buf, short seed, short crcType )
     {
       int crc = seed;
       fixed( byte* p = &buf )
-        for( int i = 0; i < len; i++ ) crc = crcType == 0 ? Dev.Crc8( crc, p[i] ) : Dev.Crc16( crc, p[i] );
+        for( int i = 0; i < len; i++ ) crc = Dev.Crc8( crc, p[i] );
       return (short)crc;
     }
 
