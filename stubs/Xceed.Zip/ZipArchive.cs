@@ -1,6 +1,5 @@
 // Stand-in for the zip component's archive (see the README): a zip file on disk, written by the
 // framework's System.IO.Compression; the file is created by the first copy into it.
-using System.IO;
 using Xceed.FileSystem;
 
 namespace Xceed.Zip
@@ -11,14 +10,11 @@ namespace Xceed.Zip
 
         public ZipArchive(AbstractFile zipFile) => this.zipFile = zipFile;
 
-        internal void Add(AbstractFile file, bool replaceExisting)
+        internal void Add(AbstractFile file)
         {
             using (System.IO.Compression.ZipArchive zip = System.IO.Compression.ZipFile.Open(zipFile.FullName, System.IO.Compression.ZipArchiveMode.Update))
             {
-                System.IO.Compression.ZipArchiveEntry entry = zip.GetEntry(file.Name);
-                if (entry != null && !replaceExisting)
-                    throw new IOException("The archive already holds " + file.Name);
-                entry?.Delete();
+                zip.GetEntry(file.Name)?.Delete();
                 System.IO.Compression.ZipFileExtensions.CreateEntryFromFile(zip, file.FullName, file.Name);
             }
         }

@@ -15,9 +15,9 @@ namespace Xceed.FileSystem
         public abstract void Delete();
 
         /// <summary>
-        /// Adds this file to the archive under its name; replaceExisting false keeps an entry of
-        /// that name and throws.
+        /// Adds this file to the archive under its name, in place of an entry of that name (the
+        /// program always copies with replaceExisting True).
         /// </summary>
-        public void CopyTo(Zip.ZipArchive destination, bool replaceExisting) => destination.Add(this, replaceExisting);
+        public void CopyTo(Zip.ZipArchive destination, bool replaceExisting) => destination.Add(this);
     }
 }
