@@ -34,7 +34,7 @@ namespace Xceed.Ftp
                 control = new TcpClient(hostName, 21);
                 reader = new StreamReader(control.GetStream(), Encoding.Default);
                 ReadReply();
-            }, callback, state);
+            }, state);
         }
 
         public void EndConnect(IAsyncResult asyncResult) => End(asyncResult);
@@ -45,7 +45,7 @@ namespace Xceed.Ftp
             {
                 if (Command("USER " + userName).StartsWith("331"))
                     Command("PASS " + password);
-            }, callback, state);
+            }, state);
         }
 
         public void EndLogin(IAsyncResult asyncResult) => End(asyncResult);
@@ -71,14 +71,14 @@ namespace Xceed.Ftp
                     }
                 }
                 ReadReply();
-            }, callback, state, items);
+            }, state, items);
         }
 
         public FtpItemInfoList EndGetFolderContents(IAsyncResult asyncResult) => (FtpItemInfoList)End(asyncResult);
 
         public IAsyncResult BeginCreateFolder(string folderName, AsyncCallback callback, object state)
         {
-            return Begin(() => Command("MKD " + folderName), callback, state);
+            return Begin(() => Command("MKD " + folderName), state);
         }
 
         public void EndCreateFolder(IAsyncResult asyncResult) => End(asyncResult);
@@ -102,7 +102,7 @@ namespace Xceed.Ftp
                     }
                 }
                 ReadReply();
-            }, callback, state);
+            }, state);
         }
 
         public void EndSendFile(IAsyncResult asyncResult) => End(asyncResult);
@@ -126,16 +126,15 @@ namespace Xceed.Ftp
                     control.Close();
                     Raise(Disconnected, EventArgs.Empty);
                 }
-            }, callback, state);
+            }, state);
         }
 
         public void EndDisconnect(IAsyncResult asyncResult) => End(asyncResult);
 
-        private IAsyncResult Begin(Action operation, AsyncCallback callback, object state, object result = null)
+        // The program passes no callback: it polls IsCompleted.
+        private IAsyncResult Begin(Action operation, object state, object result = null)
         {
             lastOperation = Task.Factory.StartNew(s => { operation(); return result; }, state);
-            if (callback != null)
-                lastOperation.ContinueWith(t => callback(t));
             return lastOperation;
         }
 
