@@ -18,6 +18,15 @@ Module Dialogs
         t.Start()
     End Sub
 
+    ''' <summary>Raises the control's event through its On... method, as the user's mouse does.</summary>
+    Public Sub Raise(ByVal c As Control, ByVal handler As String, ByVal e As EventArgs)
+        c.GetType().GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
+    End Sub
+
+    Public Sub DoubleClick(ByVal c As Control)
+        Raise(c, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0))
+    End Sub
+
     ''' <summary>Runs xdotool with these words (mouse and keys on the tests' screen) and waits for it.</summary>
     Public Sub Mouse(ByVal ParamArray args() As Object)
         Using p = Process.Start(New ProcessStartInfo("xdotool", String.Join(" ", args)) With {.UseShellExecute = False})

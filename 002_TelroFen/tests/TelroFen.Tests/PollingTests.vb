@@ -82,10 +82,6 @@ Public Class Polling
         tree.Nodes(0).LastNode.Name = name
         Return tree.Nodes(0).LastNode
     End Function
-
-    Protected Shared Sub Raise(ByVal c As Control, ByVal handler As String, ByVal e As EventArgs)
-        c.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
-    End Sub
 End Class
 
 <Collection("Program")>

@@ -46,10 +46,6 @@ Public Class Projects
                               End Sub)
     End Sub
 
-    Protected Shared Sub DoubleClick(ByVal c As Control)
-        GetType(Control).GetMethod("OnMouseDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0)})
-    End Sub
-
     ''' <summary>
     ''' Runs body with the program in the culture of its users (the project file keeps texts in the
     ''' system's ANSI code page), then opens again the project that was there before.

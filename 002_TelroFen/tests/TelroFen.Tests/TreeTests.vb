@@ -233,8 +233,7 @@ Public Class TreeTests
         Dim n As Integer = UI.Messages.Count
         UI.Run(Sub()
                    f.lstArgs.Items(0).Selected = True
-                   Dim click As Reflection.MethodInfo = GetType(Control).GetMethod("OnMouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                   f.BeginInvoke(New Action(Sub() click.Invoke(f.lstArgs, {New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)})))
+                   f.BeginInvoke(New Action(Sub() DoubleClick(f.lstArgs)))
                End Sub)
         Assert.True(UI.WaitFor(Function() picker() IsNot Nothing, 10))
         UI.Run(Sub() Choose(picker(), Coupler))
