@@ -1,6 +1,6 @@
 ''' <summary>
-''' Helpers of the network and tree tests: the shipped network or a changed copy of it, a rescan,
-''' and the tree's nodes by Name. Each works on the UI thread.
+''' Helpers of the program's tests: the shipped network or a changed copy of it, a rescan, the
+''' tree's nodes by Name and the newest alert. Each works on the UI thread.
 ''' </summary>
 Module Net
     Public ReadOnly Shipped As String() = IO.File.ReadAllLines(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(TMEX.LIB.TMEXLIB).Assembly.Location), "network.txt"))
@@ -52,6 +52,31 @@ Module Net
         picker.trvTop.SelectedNode = picker.trvTop.Nodes.Find(name, True)(0)
         picker.OK_Button.PerformClick()
     End Sub
+
+    ''' <summary>Adds a computed node under Root through the tree's menu item and names it (nodes added within a second get one name).</summary>
+    Public Function AddNode(ByVal item As ToolStripItem, ByVal name As String) As TreeNode
+        Pick("Root")
+        Return UI.Eval(Function()
+                           item.PerformClick()
+                           UI.Forms.frmTopTree.trvTop.Nodes(0).LastNode.Name = name
+                           Return UI.Forms.frmTopTree.trvTop.Nodes(0).LastNode
+                       End Function)
+    End Function
+
+    Public Delegate Sub Change(Of T)(ByRef p As T)
+
+    ''' <summary>Changes the Dev* structure of a node and stores it back, as the property dialogs do.</summary>
+    Public Sub Edit(Of T)(ByVal n As TreeNode, ByVal c As Change(Of T))
+        Dim d As MinMode.TMDevice = n.Tag
+        Dim p As T = d.DevPropertyes
+        c(p)
+        d.DevPropertyes = p
+        n.Tag = d
+    End Sub
+
+    Public Function LastAlert() As String
+        Return UI.Eval(Function() UI.Forms.frmAlerts.lsvAlerts.Items(0).SubItems(1).Text)
+    End Function
 End Module
 
 ''' <summary>The jobs of the Сеть menu and toolbar on the stand-in network.</summary>
@@ -135,10 +160,6 @@ Public Class NetworkTests
         End Try
     End Sub
 
-    Private Function LastAlert() As String
-        Return UI.Eval(Function() UI.Forms.frmAlerts.lsvAlerts.Items(0).SubItems(1).Text)
-    End Function
-
     <Fact>
     Public Sub ScanOfAMissingOrEmptyNetworkLeavesOnlyRootAndAlerts()
         Try
@@ -174,15 +195,12 @@ Public Class NetworkTests
     ''' <summary>A rescanned tree with a psychrometer under Root, on the network without the coupler.</summary>
     Private Sub LoseTheCoupler()
         Rescan()
-        UI.Run(Sub()
-                   UI.Forms.frmTopTree.trvTop.SelectedNode = Node("Root")
-                   UI.Forms.frmTopTree.cmbPsihAdd.PerformClick()
-               End Sub)
+        AddNode(UI.Eval(Function() UI.Forms.frmTopTree.cmbPsihAdd), "PSI")
         Use(Without(Coupler))
     End Sub
 
     Private Function PsychrometerOnline() As Boolean
-        Return UI.Eval(Function() CType(Node("Root").Nodes.Cast(Of TreeNode).Single(Function(n) n.Name.StartsWith("PSI")).Tag, MinMode.TMDevice).online)
+        Return Dev("PSI").online
     End Function
 
     ''' <summary>A missing coupler takes its branches and devices with it; computed nodes have no ROM and stay.</summary>

@@ -39,10 +39,6 @@ Public Class Polling
         Threading.Thread.Sleep(2000)
     End Sub
 
-    Protected Shared Function Node(ByVal name As String) As TreeNode
-        Return MinMode.nodeSearch(Forms.frmTopTree.trvTop.Nodes(0), name)
-    End Function
-
     Protected Shared Function Value(ByVal name As String, Optional ByVal index As Integer = 0) As Double
         Return UI.Eval(Function() ResultWorks.lstFill(name, index, ""))
     End Function
@@ -59,28 +55,8 @@ Public Class Polling
         Return TMEXLIB.TMTouchBit(0, 1) = 0
     End Function
 
-    Protected Delegate Sub Change(Of T)(ByRef p As T)
-
-    ''' <summary>Changes the Dev* structure of a node and stores it back, as the property dialogs do.</summary>
-    Protected Shared Sub Edit(Of T)(ByVal n As TreeNode, ByVal c As Change(Of T))
-        Dim d As TMDevice = n.Tag
-        Dim p As T = d.DevPropertyes
-        c(p)
-        d.DevPropertyes = p
-        n.Tag = d
-    End Sub
-
     Protected Shared Function Results(ByVal n As TreeNode) As Double()
         Return CObj(CType(n.Tag, TMDevice).DevPropertyes).result
-    End Function
-
-    ''' <summary>Adds a computed node under Root through the tree's menu item and names it.</summary>
-    Protected Shared Function AddNode(ByVal item As ToolStripItem, ByVal name As String) As TreeNode
-        Dim tree As TreeView = Forms.frmTopTree.trvTop
-        tree.SelectedNode = tree.Nodes(0)
-        item.PerformClick()
-        tree.Nodes(0).LastNode.Name = name
-        Return tree.Nodes(0).LastNode
     End Function
 End Class
 

@@ -28,7 +28,7 @@ Public Class ProjectRuleTests
                             IO.File.Delete(Path.Combine(Path.GetDirectoryName(file), "net", "Цех.ccl"))
                             OpenFileF(file, False)
                             Assert.Equal("Цех", Pages().Single().Name)
-                            Assert.Equal("Не удалось загрузить содержимое страницы: Цех", Forms.frmAlerts.lsvAlerts.Items(0).SubItems(1).Text)
+                            Assert.Equal("Не удалось загрузить содержимое страницы: Цех", LastAlert())
                         End Sub)
              End Sub)
     End Sub
@@ -37,7 +37,7 @@ Public Class ProjectRuleTests
     Public Sub PollingShiftsALateXAxisThinsDenseLinesAndDropsPointsBeforeTheAxis()
         Keep(Sub()
                  UI.Run(Sub()
-                            Dim node As TreeNode = Forms.frmTopTree.trvTop.Nodes.Find(T1, True)(0), dev As TMDevice = node.Tag
+                            Dim node As TreeNode = Net.Node(T1), dev As TMDevice = node.Tag
                             dev.online = True
                             node.Tag = dev
                             CType(dev.DevPropertyes, DevTMP).result(0) = 21.5

@@ -40,10 +40,7 @@ Public Class Projects
 
     ''' <summary>On the UI thread: chooses the named device in the next device picker.</summary>
     Protected Shared Sub PickDevice(ByVal node As String)
-        OnShow(Of tmpTopTree)(Sub(f)
-                                  f.trvTop.SelectedNode = f.trvTop.Nodes.Find(node, True)(0)
-                                  f.OK_Button.PerformClick()
-                              End Sub)
+        OnShow(Of tmpTopTree)(Sub(f) Choose(f, node))
     End Sub
 
     ''' <summary>
@@ -231,10 +228,9 @@ Public Class ProjectTests
                  Try
                      UI.Run(Sub()
                                 FileOk(Forms.mdiMain.OpenFileDialog, file)
-                                Dim tree As TreeView = Forms.frmTopTree.trvTop
-                                Assert.Equal(Color.Red, tree.Nodes.Find(T2, True)(0).BackColor)
-                                Assert.False(CType(tree.Nodes.Find(T2, True)(0).Tag, TMDevice).online)
-                                Assert.Equal(Color.White, tree.Nodes.Find(T3, True)(0).BackColor)
+                                Assert.Equal(Color.Red, Node(T2).BackColor)
+                                Assert.False(Dev(T2).online)
+                                Assert.Equal(Color.White, Node(T3).BackColor)
                             End Sub)
                  Finally
                      IO.File.WriteAllText(net, shipped)
@@ -261,7 +257,7 @@ Public Class ProjectTests
                                 ' Without a file the start only alerts.
                                 s.stFileToLoad = ""
                                 start.Invoke(Nothing, Nothing)
-                                Assert.EndsWith("не выбран файл проекта", Forms.frmAlerts.lsvAlerts.Items(0).SubItems(1).Text)
+                                Assert.EndsWith("не выбран файл проекта", LastAlert())
                             Finally
                                 s.stAutoloadProject = False
                             End Try

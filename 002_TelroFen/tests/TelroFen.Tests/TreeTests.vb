@@ -14,14 +14,6 @@ Public Class TreeTests
         Return UI.Messages.Count > n
     End Function
 
-    Private Function Added(ByVal item As ToolStripMenuItem) As String
-        Pick("Root")
-        Return UI.Eval(Function()
-                           item.PerformClick()
-                           Return UI.Forms.frmTopTree.trvTop.Nodes(0).LastNode.Name
-                       End Function)
-    End Function
-
     Private Function Rows(ByVal name As String) As ListViewItem()
         Return UI.Eval(Function() UI.Forms.frmResult.lstResultTable.Items.Find(name, False))
     End Function
@@ -127,7 +119,7 @@ Public Class TreeTests
     <Fact>
     Public Sub PsychrometerPropertiesTakeOnlyThermometersAndRenameTheNodeAndItsRows()
         Rescan()
-        Dim name As String = Added(UI.Eval(Function() UI.Forms.frmTopTree.cmbPsihAdd))
+        Dim name As String = AddNode(UI.Eval(Function() UI.Forms.frmTopTree.cmbPsihAdd), "PS").Name
         Pick(name)
         UI.Run(Sub() UI.Forms.frmTopTree.cmbAddTs.PerformClick())
         UI.Run(Sub() UI.Forms.frmTopTree.cmbAddTm.PerformClick())
@@ -152,7 +144,7 @@ Public Class TreeTests
     <Fact>
     Public Sub PsychrometerOnAHumiditySensorIsNamedAfterItWithItsRows()
         Rescan()
-        Dim name As String = Added(UI.Eval(Function() UI.Forms.frmTopTree.cmbPsihAdd))
+        Dim name As String = AddNode(UI.Eval(Function() UI.Forms.frmTopTree.cmbPsihAdd), "PS").Name
         Pick(name)
         UI.Run(Sub()
                    UI.Forms.frmTopTree.cmbAddHum.PerformClick()
@@ -194,14 +186,11 @@ Public Class TreeTests
     <Fact>
     Public Sub IntegratorPropertiesWarnOfTextAndSaveTheSourceUnderANewNameWithItsRow()
         Rescan()
-        Dim name As String = Added(UI.Eval(Function() UI.Forms.frmTopTree.cmbIntegralAdd))
+        Dim name As String = AddNode(UI.Eval(Function() UI.Forms.frmTopTree.cmbIntegralAdd), "INT").Name
         Pick(name)
         UI.Run(Sub()
                    UI.Forms.frmTopTree.cmbAddResult.PerformClick()
-                   Dim d As MinMode.TMDevice = Dev(name), h As MinMode.DevIntegral = d.DevPropertyes
-                   h.history = {1.0, 2.0}
-                   d.DevPropertyes = h
-                   Node(name).Tag = d
+                   Edit(Of MinMode.DevIntegral)(Node(name), Sub(ByRef h As MinMode.DevIntegral) h.history = {1.0, 2.0})
                End Sub)
         Props(name)
         Dim f As PropIntegral = UI.Eval(Function() UI.Forms.PropIntegral)
@@ -224,7 +213,7 @@ Public Class TreeTests
     <Fact>
     Public Sub FunctionPropertiesTakeOnlyMeasuredValuesAndSaveTheFormula()
         Rescan()
-        Dim name As String = Added(UI.Eval(Function() UI.Forms.frmTopTree.cmbFunctionAdd))
+        Dim name As String = AddNode(UI.Eval(Function() UI.Forms.frmTopTree.cmbFunctionAdd), "FX").Name
         Pick(name)
         UI.Run(Sub() UI.Forms.frmTopTree.BeginInvoke(New Action(AddressOf UI.Forms.frmTopTree.cmbProperties.PerformClick)))
         Assert.True(UI.WaitFor(Function() UI.Forms.PropFunction.Visible, 10))
@@ -256,7 +245,7 @@ Public Class TreeTests
         Rescan()
         Dim t As frmTopTree = UI.Eval(Function() UI.Forms.frmTopTree)
         For Each add As ToolStripMenuItem In {t.cmbPsihAdd, t.cmbIntegralAdd, t.cmbFunctionAdd}
-            Dim name As String = Added(add)
+            Dim name As String = AddNode(add, add.Name).Name
             Assert.Equal("Root", UI.Eval(Function() Node(name).Parent.Name))
         Next
         Assert.Equal({7, 10, 11}, UI.Eval(Function() t.trvTop.Nodes(0).Nodes.Cast(Of TreeNode).Skip(4).Select(Function(x) CType(x.Tag, MinMode.TMDevice).devType).ToArray()))
