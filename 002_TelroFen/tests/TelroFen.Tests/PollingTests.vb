@@ -3,14 +3,12 @@ Imports System.Reflection
 Imports TMEX.LIB
 
 ''' <summary>
-''' What the polling tests share: the devices of the shipped network, its file, a folder for the
-''' output files, and starting and stopping through the toolbar.
+''' What the polling tests share: the devices of the shipped network, a folder for the output
+''' files, and starting and stopping through the toolbar.
 ''' </summary>
 Public Class Polling
     Protected Const TRoot = "5C000004BB302528", TMain = "6D00000423D6DE28", TAux = "050000041F723F28"
     Protected Const Monitor = "9E0000177119CB26", Adc = "59000049D6944420", KeyRoot = "880000345C9D3C05"
-    Protected Shared ReadOnly NetFile As String = If(Environment.GetEnvironmentVariable("TMEX_NETWORK"),
-        Path.Combine(Path.GetDirectoryName(GetType(TMEXLIB).Assembly.Location), "network.txt"))
 
     Private Shared ReadOnly Temp As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "telrofen-polling-" & Guid.NewGuid().ToString("N"))).FullName
 
@@ -42,11 +40,6 @@ Public Class Polling
     Protected Shared Function Value(ByVal name As String, Optional ByVal index As Integer = 0) As Double
         Return UI.Eval(Function() ResultWorks.lstFill(name, index, ""))
     End Function
-
-    ''' <summary>The stand-in reads the changed file at the next session.</summary>
-    Protected Shared Sub Net(ByVal what As String, ByVal [with] As String)
-        File.WriteAllText(NetFile, File.ReadAllText(NetFile).Replace(what, [with]))
-    End Sub
 
     ''' <summary>Reads the switch on the bus as KeyOperate does: 0 in the read slot is on.</summary>
     Protected Shared Function KeyOn(ByVal rom As String) As Boolean
@@ -169,9 +162,8 @@ Public Class PollingTests
 
     <Fact>
     Public Sub PsychrometerAndIntegratorComputeFromTheThermometersTheyName()
-        Dim shipped As String = File.ReadAllText(NetFile), ps As TreeNode = Nothing, int As TreeNode = Nothing
-        Net("t=21.5", "t=20")
-        Net("t=4.25", "t=13.8")
+        Dim ps As TreeNode = Nothing, int As TreeNode = Nothing
+        Use(Shipped.Select(Function(l) l.Replace("t=21.5", "t=20").Replace("t=4.25", "t=13.8")))
         UI.Run(Sub()
                    ps = AddNode(Forms.frmTopTree.cmbPsihAdd, "PStest")
                    Edit(Of DevPsiho)(ps, Sub(ByRef p As DevPsiho)
@@ -188,7 +180,7 @@ Public Class PollingTests
             Assert.InRange(Value("PStest", 6), 9, 9.8)
         Finally
             [Stop]()
-            File.WriteAllText(NetFile, shipped)
+            Use(Nothing)
             UI.Run(Sub()
                        ps.Remove()
                        int.Remove()
@@ -198,7 +190,7 @@ Public Class PollingTests
 
     <Fact>
     Public Sub FunctionShowsTheMeanEachPollAndABrokenFormulaGivesMinus99()
-        Dim shipped As String = File.ReadAllText(NetFile), fx(1) As TreeNode
+        Dim fx(1) As TreeNode
         UI.Run(Sub()
                    fx(0) = AddNode(Forms.frmTopTree.cmbFunctionAdd, "FXmean")
                    fx(1) = AddNode(Forms.frmTopTree.cmbFunctionAdd, "FXbroken")
@@ -213,11 +205,11 @@ Public Class PollingTests
         Try
             Assert.True(UI.WaitFor(Function() Value("FXmean") = 7, 10))
             Assert.Equal(-99.0, Value("FXbroken"))
-            Net("t=21.5", "t=25.5")
+            Use(Shipped.Select(Function(l) l.Replace("t=21.5", "t=25.5")))
             Assert.True(UI.WaitFor(Function() Value("FXmean") = 9, 10))
         Finally
             [Stop]()
-            File.WriteAllText(NetFile, shipped)
+            Use(Nothing)
             UI.Run(Sub()
                        fx(0).Remove()
                        fx(1).Remove()
@@ -227,7 +219,7 @@ Public Class PollingTests
 
     <Fact>
     Public Sub DeviceErrorsReachTheAlertsWindowAndTurnTheLightRed()
-        Dim dir As String = TempDir(), shipped As String = File.ReadAllText(NetFile), wav As String = Path.Combine(dir, "alert.wav")
+        Dim dir As String = TempDir(), wav As String = Path.Combine(dir, "alert.wav")
         Using w As New BinaryWriter(File.Create(wav))
             w.Write("RIFF".ToCharArray()) : w.Write(36 + 800) : w.Write("WAVEfmt ".ToCharArray()) : w.Write(16)
             w.Write(1S) : w.Write(1S) : w.Write(8000) : w.Write(8000) : w.Write(1S) : w.Write(8S)
@@ -240,7 +232,7 @@ Public Class PollingTests
                    Forms.mdiMain.sstAlertLight.ForeColor = Color.Gray
                    Forms.mdiMain.tsbAlerts.PerformClick()
                End Sub)
-        Net(TRoot, "#" & TRoot)
+        Use(Without(TRoot))
         Start(dir)
         Try
             Assert.True(UI.WaitFor(Function() Value(TRoot) = -99, 10))
@@ -258,7 +250,7 @@ Public Class PollingTests
             Assert.False(UI.Eval(Function() CType(Node(TRoot).Tag, TMDevice).online))
         Finally
             [Stop]()
-            File.WriteAllText(NetFile, shipped)
+            Use(Nothing)
             UI.Run(Sub()
                        ProjSett11.AlertAnyErr = False
                        ProjSett.AlertLogLen = 100

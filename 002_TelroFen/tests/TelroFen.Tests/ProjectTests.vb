@@ -219,12 +219,10 @@ Public Class ProjectTests
 
     <Fact>
     Public Sub OpenWithTheCheckMarksDevicesMissingFromTheNetworkRed()
-        Dim file As String = PrjFile(), net As String = If(Environment.GetEnvironmentVariable("TMEX_NETWORK"),
-            Path.Combine(Path.GetDirectoryName(GetType(TMEX.LIB.TMEXLIB).Assembly.Location), "network.txt"))
-        Dim shipped As String = IO.File.ReadAllText(net)
+        Dim file As String = PrjFile()
         Keep(Sub()
                  UI.Run(Sub() SaveProject(file))
-                 IO.File.WriteAllText(net, shipped.Replace(T2, "#" & T2))
+                 Use(Without(T2))
                  Try
                      UI.Run(Sub()
                                 FileOk(Forms.mdiMain.OpenFileDialog, file)
@@ -233,7 +231,7 @@ Public Class ProjectTests
                                 Assert.Equal(Color.White, Node(T3).BackColor)
                             End Sub)
                  Finally
-                     IO.File.WriteAllText(net, shipped)
+                     Use(Nothing)
                  End Try
              End Sub)
     End Sub
