@@ -10,11 +10,8 @@ Public Class FtpTests
 
     ''' <summary>Polls with the FTP settings given and waits until done holds; settings are restored after.</summary>
     Private Shared Function Poll(ByVal login As String, ByVal done As Func(Of Boolean)) As Boolean
-        Dim sett = ProjSett, sett11 = ProjSett11, dir = Path.Combine(Path.GetTempPath(), "ftp" & Now.Ticks)
-        Directory.CreateDirectory(dir)
+        Dim sett = ProjSett, sett11 = ProjSett11, dir = Polling.TempDir()
         Try
-            ProjSett.OutFileName = dir & "/results.txt"
-            ProjSett.ReadInterval = 1
             ProjSett11.FTPActive = True
             ProjSett11.FTPServerAddres = "127.0.0.1"
             ProjSett11.FTPLogin = login
@@ -30,7 +27,7 @@ Public Class FtpTests
             ProjSett11.LogInterval = 100000
             FTPmod.ftpLastLogFile = dir & "/data.log"
             File.WriteAllText(FTPmod.ftpLastLogFile, "log;X0(x_t)" & vbCrLf & "1;2" & vbCrLf)
-            UI.Run(Sub() Forms.mdiMain.tsbStart.PerformClick())
+            Polling.Start(dir)
             Return UI.WaitFor(done, 20)
         Finally
             UI.Run(Sub()
@@ -43,7 +40,6 @@ Public Class FtpTests
             Threading.Thread.Sleep(500)
             ProjSett = sett
             ProjSett11 = sett11
-            Directory.Delete(dir, True)
         End Try
     End Function
 

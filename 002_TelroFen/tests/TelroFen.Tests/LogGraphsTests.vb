@@ -10,8 +10,7 @@ Public Class LogGraphsTests
     ''' 20.5 + minute, the street the minute. The second file holds the boiler only when both is set.
     ''' </summary>
     Private Shared Function OpenGraphs(ByVal both As Boolean) As LogGraphs
-        Dim dir = Path.Combine(Path.GetTempPath(), "logs" & Now.Ticks), folder = ProjSett11.LogFolder
-        Directory.CreateDirectory(dir)
+        Dim dir = Polling.TempDir(), folder = ProjSett11.LogFolder
         For f = 0 To 1
             Dim boilerToo = f = 0 Or both
             Dim lines As New List(Of String) From {"log" & If(boilerToo, ";" & Boiler, "") & ";" & Street}
@@ -32,7 +31,6 @@ Public Class LogGraphsTests
                            End Function)
         Finally
             ProjSett11.LogFolder = folder
-            Directory.Delete(dir, True)
         End Try
     End Function
 

@@ -10,19 +10,19 @@ Public Class Polling
     Protected Const TRoot = "5C000004BB302528", TMain = "6D00000423D6DE28", TAux = "050000041F723F28"
     Protected Const Monitor = "9E0000177119CB26", Adc = "59000049D6944420", KeyRoot = "880000345C9D3C05"
 
-    Private Shared ReadOnly Temp As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "telrofen-polling-" & Guid.NewGuid().ToString("N"))).FullName
+    Private Shared ReadOnly Temp As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "telrofen-tests-" & Guid.NewGuid().ToString("N"))).FullName
 
     Shared Sub New()
         AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() Directory.Delete(Temp, True)
     End Sub
 
-    ''' <summary>A new folder for output files; the run's folders go when it ends.</summary>
-    Protected Shared Function TempDir() As String
+    ''' <summary>A new folder for the files of a test; the run's folders go when it ends.</summary>
+    Public Shared Function TempDir() As String
         Return Directory.CreateDirectory(Path.Combine(Temp, Guid.NewGuid().ToString("N"))).FullName
     End Function
 
     ''' <summary>Polls every second, the results file in dir (joined with a backslash, as the program joins paths).</summary>
-    Protected Shared Sub Start(ByVal dir As String)
+    Public Shared Sub Start(ByVal dir As String)
         UI.Run(Sub()
                    ProjSett.ReadInterval = 1
                    ProjSett.OutFileName = dir & "\results.txt"
@@ -31,7 +31,7 @@ Public Class Polling
     End Sub
 
     ''' <summary>Stops through the toolbar and gives the worker the time to end its pass.</summary>
-    Protected Shared Sub [Stop]()
+    Public Shared Sub [Stop]()
         If Not DeviceController.Swich Then Exit Sub
         UI.Run(Sub() Forms.mdiMain.tsbStop.PerformClick())
         Threading.Thread.Sleep(2000)

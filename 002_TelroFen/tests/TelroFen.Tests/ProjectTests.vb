@@ -9,15 +9,9 @@ Imports Xceed.Chart.Core
 ''' </summary>
 Public Class Projects
     Protected Const T1 As String = "5C000004BB302528", T2 As String = "6D00000423D6DE28", T3 As String = "050000041F723F28", Monitor As String = "9E0000177119CB26"
-    Private Shared ReadOnly Temp As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "telrofen-projects-" & Guid.NewGuid().ToString("N"))).FullName
-
-    Shared Sub New()
-        AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() Directory.Delete(Temp, True)
-    End Sub
-
-    ''' <summary>A project file named net.prj in a new folder; the run's folders go when it ends.</summary>
+    ''' <summary>A project file named net.prj in a new folder.</summary>
     Protected Shared Function PrjFile() As String
-        Return Path.Combine(Directory.CreateDirectory(Path.Combine(Temp, Guid.NewGuid().ToString("N"))).FullName, "net.prj")
+        Return Path.Combine(Polling.TempDir(), "net.prj")
     End Function
 
     ''' <summary>Confirms file in one of the program's file dialogs, as the user's OK does.</summary>
@@ -153,16 +147,13 @@ Public Class ProjectTests
                                                       f.OK_Button.PerformClick()
                                                   End Sub)
                             page.cmbBars.PerformClick()
-                            ProjSett.ReadInterval = 1
-                            ProjSett.OutFileName = Path.GetDirectoryName(file) & "\results.txt"
-                            Forms.mdiMain.tsbStart.PerformClick()
                         End Sub)
+                 Polling.Start(Path.GetDirectoryName(file))
                  Try
                      Assert.True(UI.WaitFor(Function() page.cChart.Labels(0).Text.Replace(",", ".") = "newLab : -7.5 V" AndAlso
                                                        page.cChart.Charts(1).Series(0).Values.SequenceEqual({21.5}), 10))
                  Finally
-                     UI.Run(Sub() Forms.mdiMain.tsbStop.PerformClick())
-                     Threading.Thread.Sleep(2000)
+                     Polling.Stop()
                  End Try
                  UI.Run(Sub()
                             Dim line As LineSeries = page.cChart.Charts(0).Series(0)

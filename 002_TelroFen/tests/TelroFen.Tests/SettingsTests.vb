@@ -5,8 +5,7 @@ Public Class SettingsTests
     <Fact>
     Public Sub SettingsWindowShowsTheSettingsAndOkWritesThemBack()
         Dim sett = ProjSett, sett11 = ProjSett11, autoload = TelroFen.My.MySettings.Default.stAutoloadProject
-        Dim dir = Path.Combine(Path.GetTempPath(), "sett" & Now.Ticks), wav = dir & "/a.wav"
-        Directory.CreateDirectory(dir)
+        Dim dir = Polling.TempDir(), wav = dir & "/a.wav"
         File.WriteAllText(wav, "")
         Try
             UI.Run(Sub()
@@ -46,7 +45,6 @@ Public Class SettingsTests
             TelroFen.My.MySettings.Default.stAutoloadProject = autoload
             ProjSett = sett
             ProjSett11 = sett11
-            Directory.Delete(dir, True)
         End Try
     End Sub
 
