@@ -70,7 +70,9 @@ Public Class PropSettings
         cbxLogActive.Checked = ProjSett11.LogActive
         lblLogFolder.Text = ProjSett11.LogFolder
         txtLogDaysInLog.Text = ProjSett11.LogDaysInLog.ToString
-        txtLogFileName.Text = ProjSett11.LogFileName
+        ' An opened project gives Nothing for an empty name (FileGet), and Mono's MaskedTextBox
+        ' throws on Nothing.
+        txtLogFileName.Text = ProjSett11.LogFileName & ""
         cbxLogDelete.Checked = ProjSett11.LogDeleteOldFiles
         txtLogDeleteDays.Text = ProjSett11.LogOlder.ToString
         txtLogInterval.Text = ProjSett11.LogInterval.ToString

@@ -106,6 +106,10 @@ Public Class ProjectTests
                             ProjSett.Retry = 10
                             FileOk(Forms.mdiMain.OpenFileDialog, file)
                             Assert.Equal(3, ProjSett.Retry)
+                            ' The settings window opens on the opened project's settings.
+                            Forms.mdiMain.tsbSettings.PerformClick()
+                            Assert.True(Forms.PropSettings.Visible)
+                            Forms.PropSettings.Close()
                             Assert.Equal(was, Snap())
                             Forms.mdiMain.tsbSave.PerformClick()
                         End Sub)
