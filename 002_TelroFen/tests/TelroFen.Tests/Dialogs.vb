@@ -7,15 +7,22 @@ Module Dialogs
     ''' Call it on the UI thread (in UI.Run) before the click that opens the dialog.
     ''' </summary>
     Public Sub AcceptNext(Optional ByVal choose As Action = Nothing)
-        Dim t As New Windows.Forms.Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType().Name = "DialogForm")
-                               If f Is Nothing Then Return
-                               t.Dispose()
-                               If choose IsNot Nothing Then choose()
-                               f.Controls.OfType(Of Button)().First(Function(b) b Is f.AcceptButton Or b.Text = "OK").PerformClick()
-                           End Sub
-        t.Start()
+        OnShow(Of Form)(Sub(f)
+                            If choose IsNot Nothing Then choose()
+                            f.Controls.OfType(Of Button)().First(Function(b) b Is f.AcceptButton Or b.Text = "OK").PerformClick()
+                        End Sub, "DialogForm")
+    End Sub
+
+    ''' <summary>On the UI thread: runs act once a form of type T (and of this type name, if given) shows, as a user answers a modal dialog.</summary>
+    Public Sub OnShow(Of T As Form)(ByVal act As Action(Of T), Optional ByVal typeName As String = Nothing)
+        Dim tm As New Windows.Forms.Timer With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible And (typeName Is Nothing OrElse x.GetType().Name = typeName))
+                                If f Is Nothing Then Return
+                                tm.Dispose()
+                                act(f)
+                            End Sub
+        tm.Start()
     End Sub
 
     ''' <summary>Raises the control's event through its On... method, as the user's mouse does.</summary>

@@ -11,7 +11,7 @@ Public Class ProjectRuleTests
         Keep(Sub()
                  UI.Run(Sub()
                             Dim shown As Integer = UI.Messages.Count
-                            FileOk(Forms.mdiMain.OpenFileDialog, file)
+                            Open(file)
                             Assert.Equal({"Ошибка: OK", "Ошибка: OK"}, UI.Messages.Skip(shown))
                             Assert.Equal("Root", Forms.frmTopTree.trvTop.Nodes.Cast(Of TreeNode).Single().Name)
                         End Sub)

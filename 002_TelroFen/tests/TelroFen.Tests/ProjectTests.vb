@@ -14,22 +14,18 @@ Public Class Projects
         Return Path.Combine(Polling.TempDir(), "net.prj")
     End Function
 
-    ''' <summary>Confirms file in one of the program's file dialogs, as the user's OK does.</summary>
-    Protected Shared Sub FileOk(ByVal dlg As FileDialog, ByVal file As String)
-        dlg.FileName = file
-        GetType(FileDialog).GetMethod("OnFileOk", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dlg, {New ComponentModel.CancelEventArgs()})
+    ''' <summary>On the UI thread: File → Save as, with file chosen in its dialog.</summary>
+    Protected Shared Sub SaveAs(ByVal file As String)
+        Forms.mdiMain.SaveFileDialog.FileName = file
+        AcceptNext()
+        Forms.mdiMain.mnuFileSaveAs.PerformClick()
     End Sub
 
-    ''' <summary>On the UI thread: runs act once a form of type T shows, as a user answers a modal dialog.</summary>
-    Protected Shared Sub OnShow(Of T As Form)(ByVal act As Action(Of T))
-        Dim tm As New Timer With {.Interval = 100}
-        AddHandler tm.Tick, Sub()
-                                Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
-                                If f Is Nothing Then Return
-                                tm.Dispose()
-                                act(f)
-                            End Sub
-        tm.Start()
+    ''' <summary>On the UI thread: File → Open, with file chosen in its dialog.</summary>
+    Protected Shared Sub Open(ByVal file As String)
+        Forms.mdiMain.OpenFileDialog.FileName = file
+        AcceptNext()
+        Forms.mdiMain.mnuFileOpen.PerformClick()
     End Sub
 
     ''' <summary>On the UI thread: chooses the named device in the next device picker.</summary>
@@ -93,7 +89,7 @@ Public Class ProjectTests
                             Forms.frmResult.tstbtFill.PerformClick()
                             Forms.frmPageAddMenu.PageAdd("Цех")
                             ProjSett.Retry = 3
-                            FileOk(Forms.mdiMain.SaveFileDialog, file)
+                            SaveAs(file)
                             was = Snap()
                         End Sub)
                  Dim saved As Byte() = IO.File.ReadAllBytes(file)
@@ -104,7 +100,7 @@ Public Class ProjectTests
                             Assert.Equal(0, Forms.frmResult.lstResultTable.Items.Count)
                             Assert.Empty(Pages())
                             ProjSett.Retry = 10
-                            FileOk(Forms.mdiMain.OpenFileDialog, file)
+                            Open(file)
                             Assert.Equal(3, ProjSett.Retry)
                             ' The settings window opens on the opened project's settings.
                             Forms.mdiMain.tsbSettings.PerformClick()
@@ -169,9 +165,9 @@ Public Class ProjectTests
                                 Assert.Equal(Color.CornflowerBlue.ToArgb(), bmp.GetPixel(bmp.Width - 20, bmp.Height - 30).ToArgb())
                             End Using
                             was = Snap()
-                            FileOk(Forms.mdiMain.SaveFileDialog, file)
+                            SaveAs(file)
                             Forms.mdiMain.tsbNew.PerformClick()
-                            FileOk(Forms.mdiMain.OpenFileDialog, file)
+                            Open(file)
                             Assert.Equal(was, Snap())
                         End Sub)
              End Sub)
@@ -205,7 +201,7 @@ Public Class ProjectTests
                             FilePut(1, ProjSett11)
                             FileClose(1)
                             Dim shown As Integer = UI.Messages.Count
-                            FileOk(Forms.mdiMain.OpenFileDialog, file)
+                            Open(file)
                             Assert.Equal({"Ошибка: OK"}, UI.Messages.Skip(shown))
                             Assert.Equal(was, Snap())
                         End Sub)
@@ -220,7 +216,7 @@ Public Class ProjectTests
                  Use(Without(T2))
                  Try
                      UI.Run(Sub()
-                                FileOk(Forms.mdiMain.OpenFileDialog, file)
+                                Open(file)
                                 Assert.Equal(Color.Red, Node(T2).BackColor)
                                 Assert.False(Dev(T2).online)
                                 Assert.Equal(Color.White, Node(T3).BackColor)
