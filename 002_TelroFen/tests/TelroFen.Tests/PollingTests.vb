@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 Imports TMEX.LIB
 
 ''' <summary>
@@ -120,23 +119,6 @@ Public Class PollingTests
                    Forms.mdiMain.tsbResult.PerformClick()
                    Assert.False(f.Visible)
                End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub AutostartFromTheSettingsStartsPolling()
-        Dim dir As String = TempDir()
-        UI.Run(Sub()
-                   ProjSett.ReadInterval = 1
-                   ProjSett.OutFileName = dir & "\results.txt"
-                   TelroFen.My.MySettings.Default.stRunAtStartUp = True
-                   GetType(MinMode).GetMethod("ExeStartSettings", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
-                   TelroFen.My.MySettings.Default.stRunAtStartUp = False
-               End Sub)
-        Try
-            Assert.True(UI.WaitFor(Function() File.Exists(Path.Combine(dir, "results.txt")), 10))
-        Finally
-            [Stop]()
-        End Try
     End Sub
 
     <Fact>

@@ -227,30 +227,40 @@ Public Class ProjectTests
              End Sub)
     End Sub
 
+    ''' <summary>Autostart polls the project that the start opens: its settings name the results file.</summary>
     <Fact>
-    Public Sub AutoloadOpensTheChosenProjectAtStart()
+    Public Sub AutoloadOpensTheChosenProjectAndAutostartPollsItAtStart()
         Dim file As String = PrjFile(), s As TelroFen.My.MySettings = TelroFen.My.MySettings.Default
-        Dim start As MethodInfo = GetType(MinMode).GetMethod("ExeStartSettings", BindingFlags.NonPublic Or BindingFlags.Static)
+        Dim results As String = Path.Combine(Path.GetDirectoryName(file), "results.txt")
         Keep(Sub()
                  UI.Run(Sub()
                             Forms.frmPageAddMenu.PageAdd("Цех")
+                            ProjSett.ReadInterval = 1
+                            ProjSett.OutFileName = results
                             SaveProject(file)
-                            Forms.mdiMain.tsbNew.PerformClick()
-                            s.stAutoloadProject = True
-                            s.stFileToLoad = file
-                            Try
-                                start.Invoke(Nothing, Nothing)
+                        End Sub)
+                 s.stAutoloadProject = True
+                 s.stFileToLoad = file
+                 s.stRunAtStartUp = True
+                 Try
+                     ProgramFixture.Restart()
+                     Assert.True(UI.WaitFor(Function() IO.File.Exists(results), 10))
+                     Polling.Stop()
+                     UI.Run(Sub()
                                 Assert.Equal(file, Forms.mdiMain.Text)
                                 Assert.Equal("Цех", Pages().Single().Name)
                                 Assert.Equal(4, Forms.frmTopTree.trvTop.Nodes(0).Nodes.Count)
-                                ' Without a file the start only alerts.
-                                s.stFileToLoad = ""
-                                start.Invoke(Nothing, Nothing)
-                                Assert.EndsWith("не выбран файл проекта", LastAlert())
-                            Finally
-                                s.stAutoloadProject = False
-                            End Try
-                        End Sub)
+                            End Sub)
+                     ' Without a file the start only alerts.
+                     s.stFileToLoad = ""
+                     s.stRunAtStartUp = False
+                     ProgramFixture.Restart()
+                     Assert.EndsWith("не выбран файл проекта", LastAlert())
+                 Finally
+                     s.stAutoloadProject = False
+                     s.stRunAtStartUp = False
+                     Polling.Stop()
+                 End Try
              End Sub)
     End Sub
 

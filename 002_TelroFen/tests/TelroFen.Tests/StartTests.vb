@@ -9,6 +9,13 @@ Public Class ProgramFixture
         UI.Run(Sub() UI.Forms.mdiMain.Show())
     End Sub
 
+    ''' <summary>Ends the program through File → Exit and starts it again on a new UI thread.</summary>
+    Public Shared Sub Restart()
+        UI.Run(Sub() UI.Forms.mdiMain.mnuFileExit.PerformClick())
+        UI.Restart()
+        UI.Run(Sub() UI.Forms.mdiMain.Show())
+    End Sub
+
     ''' <summary>
     ''' Ends the program as its user does and disposes what is left open, then lets the finalizers run
     ''' while the display is there: Mono's WinForms throws from finalizers run at exit.
