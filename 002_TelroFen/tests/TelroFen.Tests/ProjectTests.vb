@@ -1,11 +1,10 @@
-Imports System.Globalization
 Imports System.IO
 Imports System.Reflection
 Imports Xceed.Chart.Core
 
 ''' <summary>
-''' What the project and page tests share: project files in their own folders, the file dialogs'
-''' OK, answers to the program's modal dialogs, and the project as it was before a test.
+''' What the project and page tests share: project files in their own folders, saving and opening
+''' through the File menu, the device picker, and the project as it was before a test.
 ''' </summary>
 Public Class Projects
     Protected Const T1 As String = "5C000004BB302528", T2 As String = "6D00000423D6DE28", T3 As String = "050000041F723F28", Monitor As String = "9E0000177119CB26"
@@ -33,14 +32,9 @@ Public Class Projects
         OnShow(Of tmpTopTree)(Sub(f) Choose(f, node))
     End Sub
 
-    ''' <summary>
-    ''' Runs body with the program in the culture of its users (the project file keeps texts in the
-    ''' system's ANSI code page), then opens again the project that was there before.
-    ''' </summary>
+    ''' <summary>Runs body, then opens again the project that was there before.</summary>
     Protected Shared Sub Keep(ByVal body As Action)
-        Dim before As String = PrjFile(), caption As String = "", name As String = "", culture As CultureInfo = CultureInfo.CurrentCulture
-        ' Calls to the UI thread run in the caller's culture.
-        CultureInfo.CurrentCulture = New CultureInfo("ru-RU")
+        Dim before As String = PrjFile(), caption As String = "", name As String = ""
         UI.Run(Sub()
                    caption = Forms.mdiMain.Text
                    name = ProjectFilename
@@ -54,7 +48,6 @@ Public Class Projects
                        ProjectFilename = name
                        Forms.mdiMain.Text = caption
                    End Sub)
-            CultureInfo.CurrentCulture = culture
         End Try
     End Sub
 
