@@ -45,7 +45,7 @@ Module UI
         Return True
     End Function
 
-    ''' <summary>Ends the UI thread and the program's forms on it; the next Run starts the program anew on a new thread.</summary>
+    ''' <summary>Ends the UI thread and the program's forms on it; the next Run starts a new UI thread, whose default form instances are new.</summary>
     Public Sub Restart()
         invoker.Invoke(Sub() Application.ExitThread())
         invoker = Nothing
