@@ -1,30 +1,27 @@
 Imports System.IO
-Imports System.Reflection
 Imports TMEX.LIB
 
 ''' <summary>
-''' What the polling tests share: the devices of the shipped network, its file, a folder for the
-''' output files, and starting and stopping through the toolbar.
+''' What the polling tests share: the devices of the shipped network, a folder for the output
+''' files, and starting and stopping through the toolbar.
 ''' </summary>
 Public Class Polling
     Protected Const TRoot = "5C000004BB302528", TMain = "6D00000423D6DE28", TAux = "050000041F723F28"
     Protected Const Monitor = "9E0000177119CB26", Adc = "59000049D6944420", KeyRoot = "880000345C9D3C05"
-    Protected Shared ReadOnly NetFile As String = If(Environment.GetEnvironmentVariable("TMEX_NETWORK"),
-        Path.Combine(Path.GetDirectoryName(GetType(TMEXLIB).Assembly.Location), "network.txt"))
 
-    Private Shared ReadOnly Temp As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "telrofen-polling-" & Guid.NewGuid().ToString("N"))).FullName
+    Private Shared ReadOnly Temp As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "telrofen-tests-" & Guid.NewGuid().ToString("N"))).FullName
 
     Shared Sub New()
         AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() Directory.Delete(Temp, True)
     End Sub
 
-    ''' <summary>A new folder for output files; the run's folders go when it ends.</summary>
-    Protected Shared Function TempDir() As String
+    ''' <summary>A new folder for the files of a test; the run's folders go when it ends.</summary>
+    Public Shared Function TempDir() As String
         Return Directory.CreateDirectory(Path.Combine(Temp, Guid.NewGuid().ToString("N"))).FullName
     End Function
 
     ''' <summary>Polls every second, the results file in dir (joined with a backslash, as the program joins paths).</summary>
-    Protected Shared Sub Start(ByVal dir As String)
+    Public Shared Sub Start(ByVal dir As String)
         UI.Run(Sub()
                    ProjSett.ReadInterval = 1
                    ProjSett.OutFileName = dir & "\results.txt"
@@ -33,24 +30,15 @@ Public Class Polling
     End Sub
 
     ''' <summary>Stops through the toolbar and gives the worker the time to end its pass.</summary>
-    Protected Shared Sub [Stop]()
+    Public Shared Sub [Stop]()
         If Not DeviceController.Swich Then Exit Sub
         UI.Run(Sub() Forms.mdiMain.tsbStop.PerformClick())
         Threading.Thread.Sleep(2000)
     End Sub
 
-    Protected Shared Function Node(ByVal name As String) As TreeNode
-        Return MinMode.nodeSearch(Forms.frmTopTree.trvTop.Nodes(0), name)
-    End Function
-
     Protected Shared Function Value(ByVal name As String, Optional ByVal index As Integer = 0) As Double
         Return UI.Eval(Function() ResultWorks.lstFill(name, index, ""))
     End Function
-
-    ''' <summary>The stand-in reads the changed file at the next session.</summary>
-    Protected Shared Sub Net(ByVal what As String, ByVal [with] As String)
-        File.WriteAllText(NetFile, File.ReadAllText(NetFile).Replace(what, [with]))
-    End Sub
 
     ''' <summary>Reads the switch on the bus as KeyOperate does: 0 in the read slot is on.</summary>
     Protected Shared Function KeyOn(ByVal rom As String) As Boolean
@@ -59,33 +47,9 @@ Public Class Polling
         Return TMEXLIB.TMTouchBit(0, 1) = 0
     End Function
 
-    Protected Delegate Sub Change(Of T)(ByRef p As T)
-
-    ''' <summary>Changes the Dev* structure of a node and stores it back, as the property dialogs do.</summary>
-    Protected Shared Sub Edit(Of T)(ByVal n As TreeNode, ByVal c As Change(Of T))
-        Dim d As TMDevice = n.Tag
-        Dim p As T = d.DevPropertyes
-        c(p)
-        d.DevPropertyes = p
-        n.Tag = d
-    End Sub
-
     Protected Shared Function Results(ByVal n As TreeNode) As Double()
         Return CObj(CType(n.Tag, TMDevice).DevPropertyes).result
     End Function
-
-    ''' <summary>Adds a computed node under Root through the tree's menu item and names it.</summary>
-    Protected Shared Function AddNode(ByVal item As ToolStripItem, ByVal name As String) As TreeNode
-        Dim tree As TreeView = Forms.frmTopTree.trvTop
-        tree.SelectedNode = tree.Nodes(0)
-        item.PerformClick()
-        tree.Nodes(0).LastNode.Name = name
-        Return tree.Nodes(0).LastNode
-    End Function
-
-    Protected Shared Sub Raise(ByVal c As Control, ByVal handler As String, ByVal e As EventArgs)
-        c.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
-    End Sub
 End Class
 
 <Collection("Program")>
@@ -158,23 +122,6 @@ Public Class PollingTests
     End Sub
 
     <Fact>
-    Public Sub AutostartFromTheSettingsStartsPolling()
-        Dim dir As String = TempDir()
-        UI.Run(Sub()
-                   ProjSett.ReadInterval = 1
-                   ProjSett.OutFileName = dir & "\results.txt"
-                   TelroFen.My.MySettings.Default.stRunAtStartUp = True
-                   GetType(MinMode).GetMethod("ExeStartSettings", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
-                   TelroFen.My.MySettings.Default.stRunAtStartUp = False
-               End Sub)
-        Try
-            Assert.True(UI.WaitFor(Function() File.Exists(Path.Combine(dir, "results.txt")), 10))
-        Finally
-            [Stop]()
-        End Try
-    End Sub
-
-    <Fact>
     Public Sub KeyFollowsItsBoundValueAndStopSwitchesItOff()
         Dim saved As Object = Nothing
         UI.Run(Sub()
@@ -197,9 +144,8 @@ Public Class PollingTests
 
     <Fact>
     Public Sub PsychrometerAndIntegratorComputeFromTheThermometersTheyName()
-        Dim shipped As String = File.ReadAllText(NetFile), ps As TreeNode = Nothing, int As TreeNode = Nothing
-        Net("t=21.5", "t=20")
-        Net("t=4.25", "t=13.8")
+        Dim ps As TreeNode = Nothing, int As TreeNode = Nothing
+        Use(Shipped.Select(Function(l) l.Replace("t=21.5", "t=20").Replace("t=4.25", "t=13.8")))
         UI.Run(Sub()
                    ps = AddNode(Forms.frmTopTree.cmbPsihAdd, "PStest")
                    Edit(Of DevPsiho)(ps, Sub(ByRef p As DevPsiho)
@@ -216,7 +162,7 @@ Public Class PollingTests
             Assert.InRange(Value("PStest", 6), 9, 9.8)
         Finally
             [Stop]()
-            File.WriteAllText(NetFile, shipped)
+            Use(Nothing)
             UI.Run(Sub()
                        ps.Remove()
                        int.Remove()
@@ -226,7 +172,7 @@ Public Class PollingTests
 
     <Fact>
     Public Sub FunctionShowsTheMeanEachPollAndABrokenFormulaGivesMinus99()
-        Dim shipped As String = File.ReadAllText(NetFile), fx(1) As TreeNode
+        Dim fx(1) As TreeNode
         UI.Run(Sub()
                    fx(0) = AddNode(Forms.frmTopTree.cmbFunctionAdd, "FXmean")
                    fx(1) = AddNode(Forms.frmTopTree.cmbFunctionAdd, "FXbroken")
@@ -241,11 +187,11 @@ Public Class PollingTests
         Try
             Assert.True(UI.WaitFor(Function() Value("FXmean") = 7, 10))
             Assert.Equal(-99.0, Value("FXbroken"))
-            Net("t=21.5", "t=25.5")
+            Use(Shipped.Select(Function(l) l.Replace("t=21.5", "t=25.5")))
             Assert.True(UI.WaitFor(Function() Value("FXmean") = 9, 10))
         Finally
             [Stop]()
-            File.WriteAllText(NetFile, shipped)
+            Use(Nothing)
             UI.Run(Sub()
                        fx(0).Remove()
                        fx(1).Remove()
@@ -255,7 +201,7 @@ Public Class PollingTests
 
     <Fact>
     Public Sub DeviceErrorsReachTheAlertsWindowAndTurnTheLightRed()
-        Dim dir As String = TempDir(), shipped As String = File.ReadAllText(NetFile), wav As String = Path.Combine(dir, "alert.wav")
+        Dim dir As String = TempDir(), wav As String = Path.Combine(dir, "alert.wav")
         Using w As New BinaryWriter(File.Create(wav))
             w.Write("RIFF".ToCharArray()) : w.Write(36 + 800) : w.Write("WAVEfmt ".ToCharArray()) : w.Write(16)
             w.Write(1S) : w.Write(1S) : w.Write(8000) : w.Write(8000) : w.Write(1S) : w.Write(8S)
@@ -268,7 +214,7 @@ Public Class PollingTests
                    Forms.mdiMain.sstAlertLight.ForeColor = Color.Gray
                    Forms.mdiMain.tsbAlerts.PerformClick()
                End Sub)
-        Net(TRoot, "#" & TRoot)
+        Use(Without(TRoot))
         Start(dir)
         Try
             Assert.True(UI.WaitFor(Function() Value(TRoot) = -99, 10))
@@ -286,7 +232,7 @@ Public Class PollingTests
             Assert.False(UI.Eval(Function() CType(Node(TRoot).Tag, TMDevice).online))
         Finally
             [Stop]()
-            File.WriteAllText(NetFile, shipped)
+            Use(Nothing)
             UI.Run(Sub()
                        ProjSett11.AlertAnyErr = False
                        ProjSett.AlertLogLen = 100

@@ -1,63 +1,40 @@
-Imports System.Globalization
 Imports System.IO
 Imports System.Reflection
 Imports Xceed.Chart.Core
 
 ''' <summary>
-''' What the project and page tests share: project files in their own folders, the file dialogs'
-''' OK, answers to the program's modal dialogs, and the project as it was before a test.
+''' What the project and page tests share: project files in their own folders, saving and opening
+''' through the File menu, the device picker, and the project as it was before a test.
 ''' </summary>
 Public Class Projects
     Protected Const T1 As String = "5C000004BB302528", T2 As String = "6D00000423D6DE28", T3 As String = "050000041F723F28", Monitor As String = "9E0000177119CB26"
-    Private Shared ReadOnly Temp As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "telrofen-projects-" & Guid.NewGuid().ToString("N"))).FullName
-
-    Shared Sub New()
-        AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() Directory.Delete(Temp, True)
-    End Sub
-
-    ''' <summary>A project file named net.prj in a new folder; the run's folders go when it ends.</summary>
+    ''' <summary>A project file named net.prj in a new folder.</summary>
     Protected Shared Function PrjFile() As String
-        Return Path.Combine(Directory.CreateDirectory(Path.Combine(Temp, Guid.NewGuid().ToString("N"))).FullName, "net.prj")
+        Return Path.Combine(Polling.TempDir(), "net.prj")
     End Function
 
-    ''' <summary>Confirms file in one of the program's file dialogs, as the user's OK does.</summary>
-    Protected Shared Sub FileOk(ByVal dlg As FileDialog, ByVal file As String)
-        dlg.FileName = file
-        GetType(FileDialog).GetMethod("OnFileOk", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dlg, {New ComponentModel.CancelEventArgs()})
+    ''' <summary>On the UI thread: File → Save as, with file chosen in its dialog.</summary>
+    Protected Shared Sub SaveAs(ByVal file As String)
+        Forms.mdiMain.SaveFileDialog.FileName = file
+        AcceptNext()
+        Forms.mdiMain.mnuFileSaveAs.PerformClick()
     End Sub
 
-    ''' <summary>On the UI thread: runs act once a form of type T shows, as a user answers a modal dialog.</summary>
-    Protected Shared Sub OnShow(Of T As Form)(ByVal act As Action(Of T))
-        Dim tm As New Timer With {.Interval = 100}
-        AddHandler tm.Tick, Sub()
-                                Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
-                                If f Is Nothing Then Return
-                                tm.Dispose()
-                                act(f)
-                            End Sub
-        tm.Start()
+    ''' <summary>On the UI thread: File → Open, with file chosen in its dialog.</summary>
+    Protected Shared Sub Open(ByVal file As String)
+        Forms.mdiMain.OpenFileDialog.FileName = file
+        AcceptNext()
+        Forms.mdiMain.mnuFileOpen.PerformClick()
     End Sub
 
     ''' <summary>On the UI thread: chooses the named device in the next device picker.</summary>
     Protected Shared Sub PickDevice(ByVal node As String)
-        OnShow(Of tmpTopTree)(Sub(f)
-                                  f.trvTop.SelectedNode = f.trvTop.Nodes.Find(node, True)(0)
-                                  f.OK_Button.PerformClick()
-                              End Sub)
+        OnShow(Of tmpTopTree)(Sub(f) Choose(f, node))
     End Sub
 
-    Protected Shared Sub DoubleClick(ByVal c As Control)
-        GetType(Control).GetMethod("OnMouseDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0)})
-    End Sub
-
-    ''' <summary>
-    ''' Runs body with the program in the culture of its users (the project file keeps texts in the
-    ''' system's ANSI code page), then opens again the project that was there before.
-    ''' </summary>
+    ''' <summary>Runs body, then opens again the project that was there before.</summary>
     Protected Shared Sub Keep(ByVal body As Action)
-        Dim before As String = PrjFile(), caption As String = "", name As String = "", culture As CultureInfo = CultureInfo.CurrentCulture
-        ' Calls to the UI thread run in the caller's culture.
-        CultureInfo.CurrentCulture = New CultureInfo("ru-RU")
+        Dim before As String = PrjFile(), caption As String = "", name As String = ""
         UI.Run(Sub()
                    caption = Forms.mdiMain.Text
                    name = ProjectFilename
@@ -71,7 +48,6 @@ Public Class Projects
                        ProjectFilename = name
                        Forms.mdiMain.Text = caption
                    End Sub)
-            CultureInfo.CurrentCulture = culture
         End Try
     End Sub
 
@@ -106,7 +82,7 @@ Public Class ProjectTests
                             Forms.frmResult.tstbtFill.PerformClick()
                             Forms.frmPageAddMenu.PageAdd("Цех")
                             ProjSett.Retry = 3
-                            FileOk(Forms.mdiMain.SaveFileDialog, file)
+                            SaveAs(file)
                             was = Snap()
                         End Sub)
                  Dim saved As Byte() = IO.File.ReadAllBytes(file)
@@ -117,8 +93,12 @@ Public Class ProjectTests
                             Assert.Equal(0, Forms.frmResult.lstResultTable.Items.Count)
                             Assert.Empty(Pages())
                             ProjSett.Retry = 10
-                            FileOk(Forms.mdiMain.OpenFileDialog, file)
+                            Open(file)
                             Assert.Equal(3, ProjSett.Retry)
+                            ' The settings window opens on the opened project's settings.
+                            Forms.mdiMain.tsbSettings.PerformClick()
+                            Assert.True(Forms.PropSettings.Visible)
+                            Forms.PropSettings.Close()
                             Assert.Equal(was, Snap())
                             Forms.mdiMain.tsbSave.PerformClick()
                         End Sub)
@@ -160,16 +140,13 @@ Public Class ProjectTests
                                                       f.OK_Button.PerformClick()
                                                   End Sub)
                             page.cmbBars.PerformClick()
-                            ProjSett.ReadInterval = 1
-                            ProjSett.OutFileName = Path.GetDirectoryName(file) & "\results.txt"
-                            Forms.mdiMain.tsbStart.PerformClick()
                         End Sub)
+                 Polling.Start(Path.GetDirectoryName(file))
                  Try
                      Assert.True(UI.WaitFor(Function() page.cChart.Labels(0).Text.Replace(",", ".") = "newLab : -7.5 V" AndAlso
                                                        page.cChart.Charts(1).Series(0).Values.SequenceEqual({21.5}), 10))
                  Finally
-                     UI.Run(Sub() Forms.mdiMain.tsbStop.PerformClick())
-                     Threading.Thread.Sleep(2000)
+                     Polling.Stop()
                  End Try
                  UI.Run(Sub()
                             Dim line As LineSeries = page.cChart.Charts(0).Series(0)
@@ -181,9 +158,9 @@ Public Class ProjectTests
                                 Assert.Equal(Color.CornflowerBlue.ToArgb(), bmp.GetPixel(bmp.Width - 20, bmp.Height - 30).ToArgb())
                             End Using
                             was = Snap()
-                            FileOk(Forms.mdiMain.SaveFileDialog, file)
+                            SaveAs(file)
                             Forms.mdiMain.tsbNew.PerformClick()
-                            FileOk(Forms.mdiMain.OpenFileDialog, file)
+                            Open(file)
                             Assert.Equal(was, Snap())
                         End Sub)
              End Sub)
@@ -217,7 +194,7 @@ Public Class ProjectTests
                             FilePut(1, ProjSett11)
                             FileClose(1)
                             Dim shown As Integer = UI.Messages.Count
-                            FileOk(Forms.mdiMain.OpenFileDialog, file)
+                            Open(file)
                             Assert.Equal({"Ошибка: OK"}, UI.Messages.Skip(shown))
                             Assert.Equal(was, Snap())
                         End Sub)
@@ -226,50 +203,57 @@ Public Class ProjectTests
 
     <Fact>
     Public Sub OpenWithTheCheckMarksDevicesMissingFromTheNetworkRed()
-        Dim file As String = PrjFile(), net As String = If(Environment.GetEnvironmentVariable("TMEX_NETWORK"),
-            Path.Combine(Path.GetDirectoryName(GetType(TMEX.LIB.TMEXLIB).Assembly.Location), "network.txt"))
-        Dim shipped As String = IO.File.ReadAllText(net)
+        Dim file As String = PrjFile()
         Keep(Sub()
                  UI.Run(Sub() SaveProject(file))
-                 IO.File.WriteAllText(net, shipped.Replace(T2, "#" & T2))
+                 Use(Without(T2))
                  Try
                      UI.Run(Sub()
-                                FileOk(Forms.mdiMain.OpenFileDialog, file)
-                                Dim tree As TreeView = Forms.frmTopTree.trvTop
-                                Assert.Equal(Color.Red, tree.Nodes.Find(T2, True)(0).BackColor)
-                                Assert.False(CType(tree.Nodes.Find(T2, True)(0).Tag, TMDevice).online)
-                                Assert.Equal(Color.White, tree.Nodes.Find(T3, True)(0).BackColor)
+                                Open(file)
+                                Assert.Equal(Color.Red, Node(T2).BackColor)
+                                Assert.False(Dev(T2).online)
+                                Assert.Equal(Color.White, Node(T3).BackColor)
                             End Sub)
                  Finally
-                     IO.File.WriteAllText(net, shipped)
+                     Use(Nothing)
                  End Try
              End Sub)
     End Sub
 
+    ''' <summary>Autostart polls the project that the start opens: its settings name the results file.</summary>
     <Fact>
-    Public Sub AutoloadOpensTheChosenProjectAtStart()
+    Public Sub AutoloadOpensTheChosenProjectAndAutostartPollsItAtStart()
         Dim file As String = PrjFile(), s As TelroFen.My.MySettings = TelroFen.My.MySettings.Default
-        Dim start As MethodInfo = GetType(MinMode).GetMethod("ExeStartSettings", BindingFlags.NonPublic Or BindingFlags.Static)
+        Dim results As String = Path.Combine(Path.GetDirectoryName(file), "results.txt")
         Keep(Sub()
                  UI.Run(Sub()
                             Forms.frmPageAddMenu.PageAdd("Цех")
+                            ProjSett.ReadInterval = 1
+                            ProjSett.OutFileName = results
                             SaveProject(file)
-                            Forms.mdiMain.tsbNew.PerformClick()
-                            s.stAutoloadProject = True
-                            s.stFileToLoad = file
-                            Try
-                                start.Invoke(Nothing, Nothing)
+                        End Sub)
+                 s.stAutoloadProject = True
+                 s.stFileToLoad = file
+                 s.stRunAtStartUp = True
+                 Try
+                     ProgramFixture.Restart()
+                     Assert.True(UI.WaitFor(Function() IO.File.Exists(results), 10))
+                     Polling.Stop()
+                     UI.Run(Sub()
                                 Assert.Equal(file, Forms.mdiMain.Text)
                                 Assert.Equal("Цех", Pages().Single().Name)
                                 Assert.Equal(4, Forms.frmTopTree.trvTop.Nodes(0).Nodes.Count)
-                                ' Without a file the start only alerts.
-                                s.stFileToLoad = ""
-                                start.Invoke(Nothing, Nothing)
-                                Assert.EndsWith("не выбран файл проекта", Forms.frmAlerts.lsvAlerts.Items(0).SubItems(1).Text)
-                            Finally
-                                s.stAutoloadProject = False
-                            End Try
-                        End Sub)
+                            End Sub)
+                     ' Without a file the start only alerts.
+                     s.stFileToLoad = ""
+                     s.stRunAtStartUp = False
+                     ProgramFixture.Restart()
+                     Assert.EndsWith("не выбран файл проекта", LastAlert())
+                 Finally
+                     s.stAutoloadProject = False
+                     s.stRunAtStartUp = False
+                     Polling.Stop()
+                 End Try
              End Sub)
     End Sub
 
