@@ -23,6 +23,15 @@ Public Class frmPageAddMenu
             txtPageName.Focus()
             Exit Sub
         End If
+        ' Each page keeps its chart in <project>/<page>.ccl, so a name already listed is refused;
+        ' file names compare without case.
+        For Each page As frmPage In mdiMain.tscboxPages.Items
+            If StrComp(page.Name, txtPageName.Text, CompareMethod.Text) = 0 Then
+                MessageBox.Show("Страница с таким названием уже есть")
+                txtPageName.Focus()
+                Exit Sub
+            End If
+        Next
         PageAdd(txtPageName.Text)
         Me.Close()
     End Sub

@@ -35,10 +35,10 @@ Public Class frmTopTree
 
     ''' <summary>
     ''' e.Label is Nothing when the edit is cancelled, and with Option Compare Text that also equals
-    ''' "", so both cancel and empty text leave the node unchanged.
+    ''' "", so both cancel and empty text cancel the edit and leave the node unchanged.
     ''' </summary>
     Private Sub trvTop_AfterLabelEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.NodeLabelEditEventArgs) Handles trvTop.AfterLabelEdit
-        If (e.Label = "") Then Exit Sub
+        If (e.Label = "") Then e.CancelEdit = True : Exit Sub
         ' The tree applies e.Label only after this handler returns, so the text is set here first
         ' for the table rows refreshed below.
         e.Node.Text = e.Label

@@ -1,7 +1,8 @@
-// Stand-in for the script control (see the README): a plain Control that keeps the designer's
-// OcxState and evaluates the numeric expressions of the function devices in VBScript arithmetic:
-// numbers, + - * / \ Mod ^, unary signs, parentheses and the numeric functions. An expression it
-// can't evaluate, or one whose result is not a finite number, throws.
+// Stand-in for the script control (see the README): a Control, hidden as the script control is at
+// run time, that keeps the designer's OcxState and evaluates the numeric expressions of the
+// function devices in VBScript arithmetic: numbers, + - * / \ Mod ^, unary signs, parentheses and
+// the numeric functions. An expression it can't evaluate, or one whose result is not a finite
+// number, throws.
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -12,6 +13,11 @@ namespace AxMSScriptControl
 {
     public class AxScriptControl : Control, ISupportInitialize
     {
+        public AxScriptControl()
+        {
+            Visible = false;
+        }
+
         public AxHost.State OcxState { get; set; }
 
         public void BeginInit()

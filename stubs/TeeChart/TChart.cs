@@ -1,6 +1,6 @@
 // Stand-in for the chart control of the log graphs window (see the README): a Control that draws
 // its line series with System.Drawing over a date X axis and a value Y axis, both scaled to the
-// data. The designer-only members are plain properties; the user can't zoom.
+// data, or to the rectangle that the user drags. The designer-only members are plain properties.
 using System;
 using System.Collections.ObjectModel;
 using System.Drawing;
@@ -29,14 +29,19 @@ namespace Steema.TeeChart
         public Walls Walls { get; } = new Walls();
         public SeriesCollection Series { get; }
 
-        public event EventHandler Zoomed { add { } remove { } }
-        public event EventHandler UndoneZoom { add { } remove { } }
+        public event EventHandler Zoomed;
+        public event EventHandler UndoneZoom;
+
+        private bool zoomed;
+        private Point? dragFrom;
+        private Point dragTo;
 
         /// <summary>
         /// Scales the axes to the data, then redraws at once.
         /// </summary>
         public new void Update()
         {
+            zoomed = false;
             ScaleAxes();
             Invalidate();
             base.Update();
@@ -65,10 +70,62 @@ namespace Steema.TeeChart
         private static float Map(double value, Axis axis, float from, float to) =>
             (float)(from + (to - from) * (axis.Maximum > axis.Minimum ? (value - axis.Minimum) / (axis.Maximum - axis.Minimum) : 0.5));
 
+        private static double Unmap(float position, Axis axis, float from, float to) =>
+            axis.Minimum + (axis.Maximum - axis.Minimum) * (position - from) / (to - from);
+
+        protected override void OnMouseDown(MouseEventArgs e)
+        {
+            base.OnMouseDown(e);
+            if (e.Button == MouseButtons.Left)
+                dragFrom = dragTo = e.Location;
+        }
+
+        protected override void OnMouseMove(MouseEventArgs e)
+        {
+            base.OnMouseMove(e);
+            if (dragFrom == null)
+                return;
+            dragTo = e.Location;
+            Invalidate();
+        }
+
+        /// <summary>
+        /// A drag to the right and down shows the dragged rectangle; a drag to the left or up
+        /// shows the data again.
+        /// </summary>
+        protected override void OnMouseUp(MouseEventArgs e)
+        {
+            base.OnMouseUp(e);
+            if (dragFrom == null || e.Button != MouseButtons.Left)
+                return;
+            Point a = dragFrom.Value, b = e.Location;
+            Rectangle r = PlotArea;
+            dragFrom = null;
+            Invalidate();
+            if (b.X > a.X && b.Y > a.Y)
+            {
+                double left = Unmap(a.X, Axes.Bottom, r.Left, r.Right), right = Unmap(b.X, Axes.Bottom, r.Left, r.Right);
+                double bottom = Unmap(b.Y, Axes.Left, r.Bottom, r.Top), top = Unmap(a.Y, Axes.Left, r.Bottom, r.Top);
+                Axes.Bottom.Minimum = left;
+                Axes.Bottom.Maximum = right;
+                Axes.Left.Minimum = bottom;
+                Axes.Left.Maximum = top;
+                zoomed = true;
+                Zoomed?.Invoke(this, EventArgs.Empty);
+            }
+            else if (b.X < a.X || b.Y < a.Y)
+            {
+                zoomed = false;
+                ScaleAxes();
+                UndoneZoom?.Invoke(this, EventArgs.Empty);
+            }
+        }
+
         protected override void OnPaint(PaintEventArgs e)
         {
             base.OnPaint(e);
-            ScaleAxes();
+            if (!zoomed)
+                ScaleAxes();
             Graphics g = e.Graphics;
             Rectangle r = PlotArea;
             int xTicks = Math.Max(1, r.Width / 100), yTicks = Math.Max(1, r.Height / 50);
@@ -91,10 +148,16 @@ namespace Steema.TeeChart
                 }
             }
             g.DrawRectangle(Pens.Black, r);
+            g.SetClip(r);
             foreach (Styles.Series s in Series)
                 if (s.XValues.Count > 1)
                     using (var pen = new Pen(s.Color))
                         g.DrawLines(pen, s.XValues.Select((x, i) => ToScreen(x, s.YValues[i])).ToArray());
+            g.ResetClip();
+            if (dragFrom != null)
+                using (var pen = new Pen(Color.Black) { DashStyle = System.Drawing.Drawing2D.DashStyle.Dot })
+                    g.DrawRectangle(pen, Math.Min(dragFrom.Value.X, dragTo.X), Math.Min(dragFrom.Value.Y, dragTo.Y),
+                        Math.Abs(dragTo.X - dragFrom.Value.X), Math.Abs(dragTo.Y - dragFrom.Value.Y));
         }
     }
 

@@ -6,16 +6,17 @@ Public Class LogGraphsTests
 
     ''' <summary>
     ''' Opens the log graphs window from the toolbar and, in it, two log files as the data log writes
-    ''' them: ten lines a minute apart, the second file ten minutes after the first; the boiler reads
-    ''' 20.5 + minute, the street the minute. The second file holds the boiler only when both is set.
+    ''' them: ten lines a minute (or minutes) apart, the second file ten lines after the first; the
+    ''' boiler reads 20.5 + line, the street the line. The second file holds the boiler only when both
+    ''' is set.
     ''' </summary>
-    Private Shared Function OpenGraphs(ByVal both As Boolean) As LogGraphs
+    Private Shared Function OpenGraphs(ByVal both As Boolean, Optional ByVal minutes As Integer = 1) As LogGraphs
         Dim dir = Polling.TempDir(), folder = ProjSett11.LogFolder
         For f = 0 To 1
             Dim boilerToo = f = 0 Or both
             Dim lines As New List(Of String) From {"log" & If(boilerToo, ";" & Boiler, "") & ";" & Street}
             For i = 0 To 9
-                lines.Add(New Date(2024, 1, 1).AddMinutes(f * 10 + i).ToOADate.ToString & If(boilerToo, ";" & (20.5 + i).ToString, "") & ";" & i.ToString)
+                lines.Add(New Date(2024, 1, 1).AddMinutes((f * 10 + i) * minutes).ToOADate.ToString & If(boilerToo, ";" & (20.5 + i).ToString, "") & ";" & i.ToString)
             Next
             File.WriteAllLines(dir & "/j" & f & ".log", lines)
         Next
@@ -71,6 +72,29 @@ Public Class LogGraphsTests
 
             UI.Run(Sub() g.tsbClear.PerformClick())
             Assert.Equal(0, UI.Eval(Function() g.lsvFiles.Items.Count + g.lsvAllDev.Items.Count + g.lsvSelectedDev.Items.Count))
+        Finally
+            UI.Run(Sub() g.Close())
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Dragging over the graph to the right and down zooms to the rectangle, to the left and up
+    ''' undoes the zoom; the time labels follow the range shown.
+    ''' </summary>
+    <Fact>
+    Public Sub DraggingOverTheGraphZoomsItAndTheTimeLabelsFollow()
+        Dim g = OpenGraphs(True, 30)
+        Try
+            Dim p = UI.Eval(Function()
+                                g.lsvSelectedDev.Items.Add(CType(g.lsvAllDev.Items(0).Clone(), ListViewItem))
+                                g.tsbGraphs.PerformClick()
+                                Return g.TChart.PointToScreen(New Point(g.TChart.Width \ 2, 20))
+                            End Function)
+            Assert.Equal("HH:mm", UI.Eval(Function() g.TChart.Axes.Bottom.Labels.DateTimeFormat))
+            Mouse("mousemove", p.X, p.Y, "mousedown 1 sleep 0.2 mousemove", p.X + 2, p.Y + 60, "sleep 0.2 mouseup 1")
+            Assert.True(UI.WaitFor(Function() g.TChart.Axes.Bottom.Labels.DateTimeFormat = "mm:(ss)", 5))
+            Mouse("mousedown 1 sleep 0.2 mousemove", p.X, p.Y, "sleep 0.2 mouseup 1")
+            Assert.True(UI.WaitFor(Function() g.TChart.Axes.Bottom.Labels.DateTimeFormat = "HH:mm", 5))
         Finally
             UI.Run(Sub() g.Close())
         End Try

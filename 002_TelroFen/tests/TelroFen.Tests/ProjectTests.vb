@@ -263,16 +263,24 @@ Public Class ProjectTests
                  UI.Run(Sub()
                             Dim m As mdiMain = Forms.mdiMain
                             Dim a As frmPage = Forms.frmPageAddMenu.PageAdd("А"), b As frmPage = Forms.frmPageAddMenu.PageAdd("Б")
+                            ' A second page of a name already listed, in any case, is refused.
+                            Dim shown As Integer = UI.Messages.Count
+                            m.tsbPageAdd.PerformClick()
+                            Forms.frmPageAddMenu.txtPageName.Text = "а"
+                            Forms.frmPageAddMenu.OK_Button.PerformClick()
+                            Assert.Equal(shown + 1, UI.Messages.Count)
+                            Forms.frmPageAddMenu.Cancel_Button.PerformClick()
+                            Assert.Equal({a, b}, Pages())
                             For Each p As frmPage In {a, b, a}
                                 m.tscboxPages.SelectedItem = p
                                 Assert.Same(p, m.ActiveMdiChild)
                                 Assert.Same(p.cChart, m.ctcMain.ChartControl)
                             Next
-                            Dim shown As Boolean = m.ctcMain.Visible
+                            Dim toolbar As Boolean = m.ctcMain.Visible
                             m.tsbChartEdit.PerformClick()
-                            Assert.NotEqual(shown, m.ctcMain.Visible)
+                            Assert.NotEqual(toolbar, m.ctcMain.Visible)
                             m.tsbChartEdit.PerformClick()
-                            Assert.Equal(shown, m.ctcMain.Visible)
+                            Assert.Equal(toolbar, m.ctcMain.Visible)
                             ' The page selected in the combo closes first, then the last one.
                             a.Close()
                             Assert.Equal({b}, Pages())

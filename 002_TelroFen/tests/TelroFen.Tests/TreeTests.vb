@@ -280,14 +280,22 @@ Public Class TreeTests
     Public Sub LabelEditRenamesTheNodeAndItsRows()
         Rescan()
         Pick(Tmp)
-        UI.Run(Sub()
-                   UI.Forms.frmTopTree.cmbAddTemp.PerformClick()
-                   Node(Tmp).BeginEdit()
-                   UI.Forms.frmTopTree.trvTop.Controls.OfType(Of TextBox)().Single().Text = "Улица"
-                   Node(Tmp).EndEdit(False)
-               End Sub)
+        UI.Run(Sub() UI.Forms.frmTopTree.cmbAddTemp.PerformClick())
+        Rename("Улица")
         Assert.Equal({"Улица", "Улица"}, UI.Eval(Function() {Node(Tmp).Text, Rows(Tmp).Last().Text}))
+        ' An empty text leaves the node as it was.
+        Rename("")
+        Assert.Equal("Улица", UI.Eval(Function() Node(Tmp).Text))
         UI.Run(Sub() Rows(Tmp).Last().Remove())
         Rescan()
+    End Sub
+
+    ''' <summary>Types the text into the thermometer's label editor and ends the edit.</summary>
+    Private Shared Sub Rename(ByVal text As String)
+        UI.Run(Sub()
+                   Node(Tmp).BeginEdit()
+                   UI.Forms.frmTopTree.trvTop.Controls.OfType(Of TextBox)().Single().Text = text
+                   Node(Tmp).EndEdit(False)
+               End Sub)
     End Sub
 End Class
