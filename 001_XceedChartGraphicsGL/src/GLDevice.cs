@@ -1699,8 +1699,9 @@ namespace Xceed.Chart.GraphicsGL
 
     //
     //Internal: render the bitmap surface into pBitmap, one bitmap-sized tile at a time. For each
-    //tile the viewport is shifted so that the tile's part of the surface falls on the rendered
-    //bitmap, which is then read back into the tile's place.
+    //tile the viewport, and the GDI device's drawing into the same bitmap, are shifted so that the
+    //tile's part of the surface falls on the rendered bitmap, which is then read back into the
+    //tile's place.
     internal void RenderLargeBitmap( Bitmap pBitmap )
     {
       GLBitmapRenderSurface pSurface = (GLBitmapRenderSurface)m_RenderSurface;
@@ -1719,6 +1720,8 @@ namespace Xceed.Chart.GraphicsGL
             // GL counts rows from the bottom, so the tile's top row goes to the bitmap's top row.
             pSurface.ViewportOffsetX = -nLeft;
             pSurface.ViewportOffsetY = nTop + nTileHeight - szSurface.Height;
+            m_pCachedGraphicsDeviceGDI.m_Graphics.ResetTransform();
+            m_pCachedGraphicsDeviceGDI.m_Graphics.TranslateTransform( -nLeft, -nTop );
 
             RenderFrame();
             pSurface.ReadPixels( pBitmap, nLeft, nTop );
@@ -1729,6 +1732,7 @@ namespace Xceed.Chart.GraphicsGL
       {
         pSurface.ViewportOffsetX = 0;
         pSurface.ViewportOffsetY = 0;
+        m_pCachedGraphicsDeviceGDI.m_Graphics.ResetTransform();
         SelectContext( false );
       }
     }

@@ -426,6 +426,13 @@ namespace Xceed.Chart.GraphicsGL
 
 			m_pDevice.SetTexture( pFCB.m_pTexture, null, bTextureFilterNearest );
 
+			// SetTexture leaves a texture that is already current as it is, filter too, and the
+			// block's texture serves both unrotated (nearest) and rotated (linear) text.
+			if( bTextureFilterNearest )
+				m_pDevice.SetTextureFilterNearestNF();
+			else
+				m_pDevice.SetTextureFilterLinearNF();
+
 			// Clamping keeps bilinear sampling at a glyph's edge from wrapping in pixels from the
 			// opposite side of the block texture.
 			Module1.glTexParameteri(

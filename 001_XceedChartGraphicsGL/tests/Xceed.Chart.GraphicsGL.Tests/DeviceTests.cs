@@ -1,3 +1,4 @@
+using System;
 using System.Collections;
 using System.Drawing;
 using System.Drawing.Imaging;
@@ -121,14 +122,16 @@ namespace Xceed.Chart.GraphicsGL.Tests
       }
     }
 
-    // Tiles of 201 x 151 give the picture that one bitmap gives.
+    // Tiles of 201 x 151 give the picture that one bitmap gives, with what the GDI device draws
+    // (the texts' backplanes and the text over the image) in its place. GL's linear sampling of the
+    // turned text may round a level apart where the viewport has moved.
     [Fact]
     public void LargeBitmapRenderedInTilesIsWhole()
     {
-      using (Bitmap whole = Render.Scene("device", 401, 301))
+      using (Bitmap whole = Render.Scene("texts", 401, 301))
       using (Bitmap tiled = new Bitmap(401, 301, PixelFormat.Format24bppRgb))
       {
-        GLDevice device = Device();
+        GLDevice device = Scenes.All["texts"]();
         device.RenderLargeBitmapsOnPortions = true;
         device.MaxBitmapWidth = 201;
         device.MaxBitmapHeight = 151;
@@ -136,7 +139,10 @@ namespace Xceed.Chart.GraphicsGL.Tests
         device.Dispose();
         for (int y = 0; y < 301; y++)
           for (int x = 0; x < 401; x++)
-            Assert.Equal(whole.GetPixel(x, y), tiled.GetPixel(x, y));
+          {
+            Color w = whole.GetPixel(x, y), t = tiled.GetPixel(x, y);
+            Assert.True(Math.Abs(w.R - t.R) + Math.Abs(w.G - t.G) + Math.Abs(w.B - t.B) <= 3, x + ", " + y + ": " + w + " != " + t);
+          }
       }
     }
 
