@@ -62,8 +62,10 @@ namespace Xceed.Chart.GraphicsGL
 
 			if (pView == null)
 			{
-				// Whole coordinates fall on pixel centres, where the 2D lines and frames put them.
-				Module1.glOrtho(-0.5, szSurface.Width - 0.5, szSurface.Height - 0.5, -0.5, -10000, 10000);
+				// Whole coordinates fall 0.375 pixel inside a pixel's top left corner (OpenGL's rule for
+				// exact 2D rasterization), so a fill covers the pixels that GDI fills for the same
+				// rectangle, and a line on whole coordinates the pixels that GDI draws it on.
+				Module1.glOrtho(-0.375, szSurface.Width - 0.375, szSurface.Height - 0.375, -0.375, -10000, 10000);
 				Module1.glMatrixMode(0x1700/*GL_MODELVIEW*/);
 				Module1.glLoadIdentity();
 				return;

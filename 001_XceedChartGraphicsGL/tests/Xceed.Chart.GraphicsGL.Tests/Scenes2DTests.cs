@@ -74,10 +74,19 @@ namespace Xceed.Chart.GraphicsGL.Tests
         Near(Color.Orange, b.GetPixel(45, 150));
         Near(Color.White, b.GetPixel(363, 150));
         Near(Color.Orange, b.GetPixel(55, 57));
-        Near(Color.Blue, b.GetPixel(57, 150));
+        Near(Color.Blue, b.GetPixel(56, 150));
         Near(Color.FromArgb(110, 110, 255), b.GetPixel(62, 150));
         Near(Color.White, b.GetPixel(200, 150));
         Assert.True(b.GetPixel(200, 238).R < 200);
+
+        // The band covers the pixels that GDI fills for its rectangle (40, 40, 320, 220): columns
+        // 40 to 359 and rows 40 to 259.
+        Near(Color.Orange, b.GetPixel(40, 40));
+        Near(Color.Orange, b.GetPixel(359, 259));
+        Near(Color.White, b.GetPixel(39, 150));
+        Near(Color.White, b.GetPixel(200, 39));
+        Near(Color.White, b.GetPixel(360, 150));
+        Near(Color.White, b.GetPixel(200, 260));
       }
     }
 
