@@ -100,8 +100,8 @@ namespace GLExample
     static void AddBackgrounds()
     {
       // A plain colour, a horizontal gradient from red to blue, a picture (red and green over
-      // blue and yellow) stretched over the surface, a metal image frame (blue, orange round it)
-      // and a transparent background.
+      // blue and yellow) stretched over the surface and a metal image frame (blue, orange round
+      // it). A transparent background is the example's transparent mode.
       Bitmap picture = new Bitmap(2, 2);
       picture.SetPixel(0, 0, Color.Red);
       picture.SetPixel(1, 0, Color.Lime);
@@ -113,11 +113,6 @@ namespace GLExample
       Add("background-gradient", d => End2D(Begin2D(d, new FillEffectBase(Color.Red, Color.Blue, LinearGradientMode.Horizontal), null), null));
       Add("background-texture", d => End2D(Begin2D(d, new FillEffectBase(picture, Color.White), null), null));
       Add("background-imageframe", d => End2D(Begin2D(d, new FillEffectBase(Color.Green), imageFrame), imageFrame));
-      All["background-transparent"] = () => new SceneDevice
-      {
-        m_bTransparentBackground = true,
-        Scene = d => End2D(Begin2D(d, new FillEffectBase(Color.Green), null), null)
-      };
     }
 
     static void AddBackplanes()

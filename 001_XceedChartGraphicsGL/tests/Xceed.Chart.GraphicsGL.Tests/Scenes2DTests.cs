@@ -114,8 +114,6 @@ namespace Xceed.Chart.GraphicsGL.Tests
         Near(Color.Orange, b.GetPixel(200, 150));
         Assert.Equal("B", Kind(b.GetPixel(200, 2)));
       }
-      using (Bitmap b = Render.Scene("background-transparent"))
-        Near(Color.Black, b.GetPixel(200, 150));
     }
 
     [Fact]
