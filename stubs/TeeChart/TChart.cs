@@ -115,8 +115,7 @@ namespace Steema.TeeChart
             }
             else if (b.X < a.X || b.Y < a.Y)
             {
-                zoomed = false;
-                ScaleAxes();
+                Update();
                 UndoneZoom?.Invoke(this, EventArgs.Empty);
             }
         }
