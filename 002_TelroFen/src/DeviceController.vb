@@ -1,5 +1,5 @@
 Imports System.Threading
-Imports TMEX.LIB.TMEXLIB
+Imports TMEXLIB
 
 ''' <summary>
 ''' Shared run state for the polling cycle. The worker thread keeps going only while Swich stays

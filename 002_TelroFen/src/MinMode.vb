@@ -1,5 +1,4 @@
 Option Compare Text
-Imports TMEX.LIB.TMEXLIB
 Imports Xceed.Chart
 Imports Xceed.Ftp
 

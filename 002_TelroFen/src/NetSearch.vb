@@ -143,14 +143,14 @@ Module NetSearch
         Vil = PN
         Vik = PT
         Dim strVid As String = Nothing
-        Shan = TMEX.LIB.TMEXLIB.TMExtendedStartSession(Vil, Vik, strVid)
-        Vik = TMEX.LIB.TMEXLIB.TMSetup(Shan)
+        Shan = TMEXLIB.TMExtendedStartSession(Vil, Vik, strVid)
+        Vik = TMEXLIB.TMSetup(Shan)
 
         NetworkService.CheckExist(frmTopTree.trvTop.Nodes(0))
 
 
-        Vik = TMEX.LIB.TMEXLIB.TMClose(Shan)
-        Vik = TMEX.LIB.TMEXLIB.TMEndSession(Shan)
+        Vik = TMEXLIB.TMClose(Shan)
+        Vik = TMEXLIB.TMEndSession(Shan)
     End Sub
 
     ''' <summary>

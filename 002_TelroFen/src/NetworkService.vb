@@ -17,15 +17,15 @@ Module NetworkService
         Dim TProt As Short = PT
         ' Shan is the module-wide session handle that every later TMEXLIB call uses, up to
         ' TMEndSession below.
-        Shan = TMEX.LIB.TMEXLIB.TMExtendedStartSession(TStart, TProt, Nothing)
+        Shan = TMEXLIB.TMExtendedStartSession(TStart, TProt, Nothing)
         If ErrChShan() = -1 Then Exit Function
-        tempErr = TMEX.LIB.TMEXLIB.TMSetup(Shan)
+        tempErr = TMEXLIB.TMSetup(Shan)
         If ErrChSetup(tempErr) = -1 Then Exit Function
         'устанавливаем вначальное состояние открытых устройств
         intErr = NodeScan(frmTopTree.trvTop.Nodes(0))
 
-        tempErr = TMEX.LIB.TMEXLIB.TMClose(Shan)
-        tempErr = TMEX.LIB.TMEXLIB.TMEndSession(Shan)
+        tempErr = TMEXLIB.TMClose(Shan)
+        tempErr = TMEXLIB.TMEndSession(Shan)
     End Function
 
     ''' <summary>
@@ -161,8 +161,8 @@ Module NetworkService
             End If
             cmd(0) = &HCC
             cmd(1) = &H66
-            intErr = TMEX.LIB.TMEXLIB.TMBlockIO(Shan, cmd(0), 2)
-            returnCode = TMEX.LIB.TMEXLIB.TMTouchByte(Shan, &HFF)
+            intErr = TMEXLIB.TMBlockIO(Shan, cmd(0), 2)
+            returnCode = TMEXLIB.TMTouchByte(Shan, &HFF)
             errCount += 1
         End While
         Return funcResult
@@ -200,14 +200,14 @@ Module NetworkService
         Dim arrROM(7) As Short
         Dim strROM As String = ""
         Dim i As Integer
-        intErr = TMEX.LIB.TMEXLIB.TMFirst(Shan, SBuf(0))
+        intErr = TMEXLIB.TMFirst(Shan, SBuf(0))
         While intErr <> 0
-            intErr = TMEX.LIB.TMEXLIB.TMRom(Shan, SBuf(0), arrROM(0))
+            intErr = TMEXLIB.TMRom(Shan, SBuf(0), arrROM(0))
             ' Any driver error discards everything found so far and returns an empty table.
             If intErr < 0 Then Return New Hashtable
             ' The ROM is read before TMNext advances, so the last device is still added when
             ' TMNext returns 0 and ends the loop.
-            intErr = TMEX.LIB.TMEXLIB.TMNext(Shan, SBuf(0))
+            intErr = TMEXLIB.TMNext(Shan, SBuf(0))
             If intErr < 0 Then Return New Hashtable
             ' Bytes are written from 7 down to 0, each as two hex digits, so the family byte
             ' arrROM(0) ends the key. For example, arrROM(7) = &H5 and arrROM(0) = &H28 give
@@ -492,28 +492,28 @@ Module NetworkService
                     If CoupCom.branchType = 0 Then
                         'Команда М1
                         OpenModeSet = &HCC
-                        ReturnCode = TMEX.LIB.TMEXLIB.TMRom(Shan, SBuf(0), arrROM(0))
-                        ReturnCode = TMEX.LIB.TMEXLIB.TMAccess(Shan, SBuf(0))
-                        ReturnCode = TMEX.LIB.TMEXLIB.TMTouchByte(Shan, OpenModeSet)
-                        ReturnCode = TMEX.LIB.TMEXLIB.TMTouchByte(Shan, &HFF)
-                        ReturnCode = TMEX.LIB.TMEXLIB.TMTouchByte(Shan, &HFF)
-                        ReturnCode = TMEX.LIB.TMEXLIB.TMTouchByte(Shan, &HFF)
+                        ReturnCode = TMEXLIB.TMRom(Shan, SBuf(0), arrROM(0))
+                        ReturnCode = TMEXLIB.TMAccess(Shan, SBuf(0))
+                        ReturnCode = TMEXLIB.TMTouchByte(Shan, OpenModeSet)
+                        ReturnCode = TMEXLIB.TMTouchByte(Shan, &HFF)
+                        ReturnCode = TMEXLIB.TMTouchByte(Shan, &HFF)
+                        ReturnCode = TMEXLIB.TMTouchByte(Shan, &HFF)
                     Else
                         'Команда М2
                         OpenModeSet = &H33
-                        ReturnCode = TMEX.LIB.TMEXLIB.TMRom(Shan, SBuf(0), arrROM(0))
-                        ReturnCode = TMEX.LIB.TMEXLIB.TMAccess(Shan, SBuf(0))
-                        ReturnCode = TMEX.LIB.TMEXLIB.TMTouchByte(Shan, OpenModeSet)
-                        ReturnCode = TMEX.LIB.TMEXLIB.TMTouchByte(Shan, &HFF)
-                        ReturnCode = TMEX.LIB.TMEXLIB.TMTouchByte(Shan, &HFF)
-                        ReturnCode = TMEX.LIB.TMEXLIB.TMTouchByte(Shan, &HFF)
+                        ReturnCode = TMEXLIB.TMRom(Shan, SBuf(0), arrROM(0))
+                        ReturnCode = TMEXLIB.TMAccess(Shan, SBuf(0))
+                        ReturnCode = TMEXLIB.TMTouchByte(Shan, OpenModeSet)
+                        ReturnCode = TMEXLIB.TMTouchByte(Shan, &HFF)
+                        ReturnCode = TMEXLIB.TMTouchByte(Shan, &HFF)
+                        ReturnCode = TMEXLIB.TMTouchByte(Shan, &HFF)
                     End If
                 Case 2
                     OpenModeSet = &H66
-                    ReturnCode = TMEX.LIB.TMEXLIB.TMRom(Shan, SBuf(0), arrROM(0))
-                    ReturnCode = TMEX.LIB.TMEXLIB.TMAccess(Shan, SBuf(0))
-                    ReturnCode = TMEX.LIB.TMEXLIB.TMTouchByte(Shan, OpenModeSet)
-                    ReturnCode = TMEX.LIB.TMEXLIB.TMTouchByte(Shan, &HFF)
+                    ReturnCode = TMEXLIB.TMRom(Shan, SBuf(0), arrROM(0))
+                    ReturnCode = TMEXLIB.TMAccess(Shan, SBuf(0))
+                    ReturnCode = TMEXLIB.TMTouchByte(Shan, OpenModeSet)
+                    ReturnCode = TMEXLIB.TMTouchByte(Shan, &HFF)
             End Select
 
 
@@ -548,11 +548,11 @@ Module NetworkService
                 tempShort = 1
             Else
                 'Обращаемся к ADG
-                tempShort = TMEX.LIB.TMEXLIB.TMRom(Shan, SBuf(0), dev.arrROM(0))
-                tempShort = TMEX.LIB.TMEXLIB.TMStrongAccess(Shan, SBuf(0))
+                tempShort = TMEXLIB.TMRom(Shan, SBuf(0), dev.arrROM(0))
+                tempShort = TMEXLIB.TMStrongAccess(Shan, SBuf(0))
                 ' One retry is made, so a device is marked missing only after two failed strong
                 ' accesses in a row.
-                If tempShort = 0 Then tempShort = TMEX.LIB.TMEXLIB.TMStrongAccess(Shan, SBuf(0))
+                If tempShort = 0 Then tempShort = TMEXLIB.TMStrongAccess(Shan, SBuf(0))
             End If
             If tempShort = 0 Then
                 ' OnLine applies the state to the whole subtree, so a missing coupler turns its

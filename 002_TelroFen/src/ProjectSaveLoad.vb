@@ -298,11 +298,11 @@ Module ProjectSaveLoad
             Dim res As Short
             ' A TMEX session is opened only around the presence check. The return codes in res are
             ' not examined.
-            Shan = TMEX.LIB.TMEXLIB.TMExtendedStartSession(PN, PT, vbNullString)
-            res = TMEX.LIB.TMEXLIB.TMSetup(Shan)
+            Shan = TMEXLIB.TMExtendedStartSession(PN, PT, vbNullString)
+            res = TMEXLIB.TMSetup(Shan)
             NetworkService.CheckExist(frmTopTree.trvTop.Nodes.Item(0))
-            res = TMEX.LIB.TMEXLIB.TMClose(Shan)
-            res = TMEX.LIB.TMEXLIB.TMEndSession(Shan)
+            res = TMEXLIB.TMClose(Shan)
+            res = TMEXLIB.TMEndSession(Shan)
         End If
         frmTopTree.trvTop.ExpandAll()
         ListFill()
@@ -378,11 +378,11 @@ Module ProjectSaveLoad
         TreeFillF(frmTopTree.trvTop.Nodes.Item(0))
         If CheckFlag Then
             Dim res As Short
-            Shan = TMEX.LIB.TMEXLIB.TMExtendedStartSession(PN, PT, vbNullString)
-            res = TMEX.LIB.TMEXLIB.TMSetup(Shan)
+            Shan = TMEXLIB.TMExtendedStartSession(PN, PT, vbNullString)
+            res = TMEXLIB.TMSetup(Shan)
             NetworkService.CheckExist(frmTopTree.trvTop.Nodes.Item(0))
-            res = TMEX.LIB.TMEXLIB.TMClose(Shan)
-            res = TMEX.LIB.TMEXLIB.TMEndSession(Shan)
+            res = TMEXLIB.TMClose(Shan)
+            res = TMEXLIB.TMEndSession(Shan)
         End If
 
         frmTopTree.trvTop.ExpandAll()

@@ -131,26 +131,26 @@ Module ds18b20mod
         Dim xDevBranch As DevBranch = xxTMDev.DevPropertyes 'обявление DevBranch для коупла. То есть настройки для коупла в котором висит это устройство
         ' TMRom loads this sensor's ROM into SBuf. Every TMAccess below selects the sensor by it,
         ' so this call must come first.
-        rslt = TMEX.LIB.TMEXLIB.TMRom(Shan, SBuf(0), xDev.arrROM(0)) ' выбор устройства по ROM для которого вызвана конвертация
+        rslt = TMEXLIB.TMRom(Shan, SBuf(0), xDev.arrROM(0)) ' выбор устройства по ROM для которого вызвана конвертация
         If xTMP.setResolution = True Then
             Do While i < ProjSett.Retry
-                rslt = TMEX.LIB.TMEXLIB.TMTouchReset(Shan)
-                If TMEX.LIB.TMEXLIB.TMAccess(Shan, SBuf(0)) <> 1 Then
+                rslt = TMEXLIB.TMTouchReset(Shan)
+                If TMEXLIB.TMAccess(Shan, SBuf(0)) <> 1 Then
                     i = i + 1
                     ConvertAlertAdd(xDev.strROM, ConvertErrorCase.ACCESS, i)
                     Continue Do
                 End If
-                If TMEX.LIB.TMEXLIB.TMTouchByte(Shan, &H4E) <> &H4E Then 'write scratch pad
+                If TMEXLIB.TMTouchByte(Shan, &H4E) <> &H4E Then 'write scratch pad
                     i = i + 1
                     ConvertAlertAdd(xDev.strROM, ConvertErrorCase.ErrConfigSend, i)
                     Continue Do
                 End If
-                If TMEX.LIB.TMEXLIB.TMTouchByte(Shan, 0) <> 0 Then 'write scratch pad - Th
+                If TMEXLIB.TMTouchByte(Shan, 0) <> 0 Then 'write scratch pad - Th
                     i = i + 1
                     ConvertAlertAdd(xDev.strROM, ConvertErrorCase.ErrConfigSend, i)
                     Continue Do
                 End If
-                If TMEX.LIB.TMEXLIB.TMTouchByte(Shan, 0) <> 0 Then 'write scratch pad - Tl
+                If TMEXLIB.TMTouchByte(Shan, 0) <> 0 Then 'write scratch pad - Tl
                     i = i + 1
                     ConvertAlertAdd(xDev.strROM, ConvertErrorCase.ErrConfigSend, i)
                     Continue Do
@@ -160,19 +160,19 @@ Module ds18b20mod
                 ' gives 31 (0x1F). Convert.ToByte throws OverflowException outside 9..16, so
                 ' tmpResolution must stay in that range.
                 Dim b As Byte = Convert.ToByte(-1 + 32 * (xDevBranch.tmpResolution - 8)) 'ds18b20 config byte 32*(res-8)-1
-                If TMEX.LIB.TMEXLIB.TMTouchByte(Shan, b) <> b Then 'а здесь отправляется значение b
+                If TMEXLIB.TMTouchByte(Shan, b) <> b Then 'а здесь отправляется значение b
                     i = i + 1
                     ConvertAlertAdd(xDev.strROM, ConvertErrorCase.ErrConfigSend, i)
                     Continue Do
                 End If
                 Do While i < ProjSett.Retry ' верификация отправленного config byte
-                    rslt = TMEX.LIB.TMEXLIB.TMTouchReset(Shan)
-                    If TMEX.LIB.TMEXLIB.TMAccess(Shan, SBuf(0)) <> 1 Then
+                    rslt = TMEXLIB.TMTouchReset(Shan)
+                    If TMEXLIB.TMAccess(Shan, SBuf(0)) <> 1 Then
                         i = i + 1
                         ConvertAlertAdd(xDev.strROM, ConvertErrorCase.ACCESS, i)
                         Continue Do
                     End If
-                    If TMEX.LIB.TMEXLIB.TMTouchByte(Shan, &HBE) <> &HBE Then
+                    If TMEXLIB.TMTouchByte(Shan, &HBE) <> &HBE Then
                         i = i + 1
                         ConvertAlertAdd(xDev.strROM, ConvertErrorCase.ErrToRead, i)
                         Continue Do
@@ -184,7 +184,7 @@ Module ds18b20mod
                 ' Read scratchpad returns temperature LSB, MSB, TH, TL and config in that order;
                 ' only these first five bytes are read.
                 For j As Integer = 0 To 4 'чтение значений
-                    eD(j) = TMEX.LIB.TMEXLIB.TMTouchByte(Shan, &HFF)
+                    eD(j) = TMEXLIB.TMTouchByte(Shan, &HFF)
                 Next
                 ' Scratchpad byte 4 is the config byte. The whole write is repeated until the
                 ' read-back equals b.
@@ -198,15 +198,15 @@ Module ds18b20mod
             Loop
             If i >= ProjSett.Retry Then GoTo ConvertFailed
             Do While i < ProjSett.Retry
-                rslt = TMEX.LIB.TMEXLIB.TMTouchReset(Shan)
-                If TMEX.LIB.TMEXLIB.TMAccess(Shan, SBuf(0)) <> 1 Then
+                rslt = TMEXLIB.TMTouchReset(Shan)
+                If TMEXLIB.TMAccess(Shan, SBuf(0)) <> 1 Then
                     i = i + 1
                     ConvertAlertAdd(xDev.strROM, ConvertErrorCase.ACCESS, i)
                     Continue Do
                 End If
                 ' 0x48 copies TH, TL and the config byte to EEPROM so the resolution survives a
                 ' power cycle. This runs only after the read-back matched.
-                If TMEX.LIB.TMEXLIB.TMTouchByte(Shan, &H48) <> &H48 Then
+                If TMEXLIB.TMTouchByte(Shan, &H48) <> &H48 Then
                     i = i + 1
                     ConvertAlertAdd(xDev.strROM, ConvertErrorCase.ErrSetConfig, i)
                     Continue Do
@@ -220,36 +220,36 @@ Module ds18b20mod
             xTMP.setResolution = False ' разрешение настроено
         End If
         Do While i < ProjSett.Retry
-            rslt = TMEX.LIB.TMEXLIB.TMTouchReset(Shan)
-            If TMEX.LIB.TMEXLIB.TMAccess(Shan, SBuf(0)) <> 1 Then
+            rslt = TMEXLIB.TMTouchReset(Shan)
+            If TMEXLIB.TMAccess(Shan, SBuf(0)) <> 1 Then
                 i = i + 1
                 ConvertAlertAdd(xDev.strROM, ConvertErrorCase.ACCESS, i)
                 Continue Do
             End If
-            If TMEX.LIB.TMEXLIB.TMTouchByte(Shan, &H4E) <> &H4E Then
+            If TMEXLIB.TMTouchByte(Shan, &H4E) <> &H4E Then
                 i = i + 1
                 ConvertAlertAdd(xDev.strROM, ConvertErrorCase.ErrThTl, i)
                 Continue Do
             End If
             ' TH is set to 0xFF as a power-loss marker. It is read back below and again in
             ' ReadTemperature.
-            If TMEX.LIB.TMEXLIB.TMTouchByte(Shan, &HFF) <> &HFF Then
+            If TMEXLIB.TMTouchByte(Shan, &HFF) <> &HFF Then
                 i = i + 1
                 ConvertAlertAdd(xDev.strROM, ConvertErrorCase.ErrThTl, i)
                 Continue Do
             End If
-            If TMEX.LIB.TMEXLIB.TMAccess(Shan, SBuf(0)) <> 1 Then
+            If TMEXLIB.TMAccess(Shan, SBuf(0)) <> 1 Then
                 i = i + 1
                 ConvertAlertAdd(xDev.strROM, ConvertErrorCase.ACCESS, i)
                 Continue Do
             End If
-            If TMEX.LIB.TMEXLIB.TMTouchByte(Shan, &HBE) <> &HBE Then
+            If TMEXLIB.TMTouchByte(Shan, &HBE) <> &HBE Then
                 i = i + 1
                 ConvertAlertAdd(xDev.strROM, ConvertErrorCase.ErrThTl, i)
                 Continue Do
             End If
             For j As Integer = 0 To 2
-                eD(j) = TMEX.LIB.TMEXLIB.TMTouchByte(Shan, &HFF)
+                eD(j) = TMEXLIB.TMTouchByte(Shan, &HFF)
             Next
             If eD(2) <> &HFF Then
                 i = i + 1
@@ -261,20 +261,20 @@ Module ds18b20mod
         Loop
         If i >= ProjSett.Retry Then GoTo ConvertFailed
         Do While i < ProjSett.Retry
-            rslt = TMEX.LIB.TMEXLIB.TMTouchReset(Shan)
-            If TMEX.LIB.TMEXLIB.TMAccess(Shan, SBuf(0)) <> 1 Then
+            rslt = TMEXLIB.TMTouchReset(Shan)
+            If TMEXLIB.TMAccess(Shan, SBuf(0)) <> 1 Then
                 i = i + 1
                 ConvertAlertAdd(xDev.strROM, ConvertErrorCase.ACCESS, i)
                 Continue Do
             End If
-            If TMEX.LIB.TMEXLIB.TMTouchByte(Shan, &H44) <> 68 Then
+            If TMEXLIB.TMTouchByte(Shan, &H44) <> 68 Then
                 i = i + 1
                 ConvertAlertAdd(xDev.strROM, ConvertErrorCase.ErrConvertSend, i)
                 Continue Do
             End If
             ' After Convert T, an externally powered sensor answers 0 while the conversion is
             ' running, so a 0 here confirms that converting started.
-            If TMEX.LIB.TMEXLIB.TMTouchByte(Shan, &HFF) <> 0 Then
+            If TMEXLIB.TMTouchByte(Shan, &HFF) <> 0 Then
                 i = i + 1
                 ConvertAlertAdd(xDev.strROM, ConvertErrorCase.ErrConvertSend, i)
                 Continue Do
@@ -284,7 +284,7 @@ Module ds18b20mod
         Loop
         If i >= ProjSett.Retry Then GoTo ConvertFailed
 
-        rslt = TMEX.LIB.TMEXLIB.TMTouchReset(Shan)
+        rslt = TMEXLIB.TMTouchReset(Shan)
         ' The outcome is kept only in convertSent, which ReadTemperature checks; the return value
         ' is 0 on both paths.
         xTMP.convertSent = True
@@ -292,7 +292,7 @@ Module ds18b20mod
         xNode.Tag = xDev 'записать все что есть в xdev  в try node по которому конвертировали
         Exit Function
 ConvertFailed:
-        rslt = TMEX.LIB.TMEXLIB.TMTouchReset(Shan)
+        rslt = TMEXLIB.TMTouchReset(Shan)
         xTMP.convertSent = False
         xDev.DevPropertyes = xTMP
         xNode.Tag = xDev
@@ -310,15 +310,15 @@ ConvertFailed:
         i = 0
         Dim rslt As Short
         Dim td() As Short
-        rslt = TMEX.LIB.TMEXLIB.TMRom(Shan, SBuf(0), xDev.arrROM(0))
+        rslt = TMEXLIB.TMRom(Shan, SBuf(0), xDev.arrROM(0))
         Do While i < ProjSett.Retry
-            rslt = TMEX.LIB.TMEXLIB.TMTouchReset(Shan)
-            If TMEX.LIB.TMEXLIB.TMAccess(Shan, SBuf(0)) <> 1 Then
+            rslt = TMEXLIB.TMTouchReset(Shan)
+            If TMEXLIB.TMAccess(Shan, SBuf(0)) <> 1 Then
                 i = i + 1
                 ReadAlertAdd(xDev.strROM, ReadErrorCase.ACCESS, i)
                 Continue Do
             End If
-            If TMEX.LIB.TMEXLIB.TMTouchByte(Shan, &HBE) <> &HBE Then
+            If TMEXLIB.TMTouchByte(Shan, &HBE) <> &HBE Then
                 i = i + 1
                 ReadAlertAdd(xDev.strROM, ReadErrorCase.READ_SEND_ERROR, i)
                 Continue Do
@@ -329,15 +329,15 @@ ConvertFailed:
             Dim j As Short = 0
 
             Do
-                td(j) = TMEX.LIB.TMEXLIB.TMTouchByte(Shan, &HFF)
+                td(j) = TMEXLIB.TMTouchByte(Shan, &HFF)
 
                 ' TMTouchByte reports errors as values outside 0..255. Reading stops at that
                 ' point, the remaining bytes stay 0, and the CRC check below decides the outcome.
                 If td(j) > 255 Or td(j) < 0 Then Exit Do
-                crcServ1 = TMEX.LIB.TMEXLIB.TMCRC(1, Convert.ToByte(td(j)), crcServ1, 0)
+                crcServ1 = TMEXLIB.TMCRC(1, Convert.ToByte(td(j)), crcServ1, 0)
                 j = j + 1
             Loop While j <= 7
-            crcServ2 = TMEX.LIB.TMEXLIB.TMTouchByte(Shan, &HFF)
+            crcServ2 = TMEXLIB.TMTouchByte(Shan, &HFF)
             If crcServ2 > 255 Or crcServ2 < 0 Then
                 i = i + 1
                 ReadAlertAdd(xDev.strROM, ReadErrorCase.CRC_ERROR, i)
@@ -345,7 +345,7 @@ ConvertFailed:
             End If
             ' The CRC runs over scratchpad bytes 0..7. Folding in the ninth byte, the device's own
             ' CRC, leaves 0 only when all nine bytes arrived intact.
-            If TMEX.LIB.TMEXLIB.TMCRC(1, Convert.ToByte(crcServ2), crcServ1, 0) = 0 Then
+            If TMEXLIB.TMCRC(1, Convert.ToByte(crcServ2), crcServ1, 0) = 0 Then
                 Exit Do
             Else
                 i = i + 1

@@ -1,5 +1,4 @@
 Option Compare Text
-Imports TMEX.LIB.TMEXLIB
 
 Module ds2438mod
     ''' <summary>
