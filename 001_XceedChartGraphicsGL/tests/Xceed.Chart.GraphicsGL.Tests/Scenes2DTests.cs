@@ -177,5 +177,21 @@ namespace Xceed.Chart.GraphicsGL.Tests
         Assert.InRange(Ink(b, 0, 255, 200, 35).Left, 10, 20);
       }
     }
+
+    // A new 2D scale makes the fonts again, so the first line of text grows with it.
+    [Fact]
+    public void TextsFollowTheDevicesScale()
+    {
+      using (Bitmap b1 = new Bitmap(400, 300, System.Drawing.Imaging.PixelFormat.Format24bppRgb))
+      using (Bitmap b2 = new Bitmap(400, 300, System.Drawing.Imaging.PixelFormat.Format24bppRgb))
+      {
+        GLDevice device = GLExample.Scenes.All["texts"]();
+        device.RenderToBitmap(b1);
+        device.Scale2DObjects = 1.5f;
+        device.RenderToBitmap(b2);
+        device.Dispose();
+        Assert.InRange(Ink(b2, 0, 0, 400, 45).Width, Ink(b1, 0, 0, 400, 45).Width * 4 / 3, 300);
+      }
+    }
   }
 }

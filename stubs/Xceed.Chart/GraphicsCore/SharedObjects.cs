@@ -170,12 +170,12 @@ namespace Xceed.Chart.GraphicsCore
             }
         }
 
-        // Makes the font again at a new scale (graphics is the surface it will be drawn on).
+        // Makes the font again at a new scale (graphics is the surface it will be drawn on). Only
+        // the font is freed: a derived font's Dispose frees what it keeps of its own.
         public virtual void ScaleFont(float fScale, Graphics graphics)
         {
-            Font font = new Font(m_sFamilyName, m_fEmSize * fScale, m_Style, m_Unit, m_nGdiCharSet, m_bGdiVerticalFont);
-            Dispose();
-            m_Font = font;
+            m_Font?.Dispose();
+            m_Font = new Font(m_sFamilyName, m_fEmSize * fScale, m_Style, m_Unit, m_nGdiCharSet, m_bGdiVerticalFont);
         }
 
         // The line height in pixels.
