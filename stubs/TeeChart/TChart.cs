@@ -1,6 +1,7 @@
 // Stand-in for the chart control of the log graphs window (see the README): a Control that draws
 // its line series with System.Drawing over a date X axis and a value Y axis, both scaled to the
-// data, or to the rectangle that the user drags. The designer-only members are plain properties.
+// data by Update, or to the rectangle that the user drags. The designer-only members are plain
+// properties.
 using System;
 using System.Collections.ObjectModel;
 using System.Drawing;
@@ -32,7 +33,6 @@ namespace Steema.TeeChart
         public event EventHandler Zoomed;
         public event EventHandler UndoneZoom;
 
-        private bool zoomed;
         private Point? dragFrom;
         private Point dragTo;
 
@@ -41,7 +41,6 @@ namespace Steema.TeeChart
         /// </summary>
         public new void Update()
         {
-            zoomed = false;
             ScaleAxes();
             Invalidate();
             base.Update();
@@ -110,7 +109,6 @@ namespace Steema.TeeChart
                 Axes.Bottom.Maximum = right;
                 Axes.Left.Minimum = bottom;
                 Axes.Left.Maximum = top;
-                zoomed = true;
                 Zoomed?.Invoke(this, EventArgs.Empty);
             }
             else if (b.X < a.X || b.Y < a.Y)
@@ -123,8 +121,6 @@ namespace Steema.TeeChart
         protected override void OnPaint(PaintEventArgs e)
         {
             base.OnPaint(e);
-            if (!zoomed)
-                ScaleAxes();
             Graphics g = e.Graphics;
             Rectangle r = PlotArea;
             int xTicks = Math.Max(1, r.Width / 100), yTicks = Math.Max(1, r.Height / 50);
