@@ -73,7 +73,7 @@ typedef struct {
 typedef int (*WndProc)(void *hwnd, unsigned msg, unsigned wparam, int lparam);
 typedef struct { uint32_t style; WndProc proc; int32_t clsExtra, wndExtra; void *inst, *icon, *cursor, *brush; const char *menu, *name; } WndClass;
 
-typedef struct Bmp { struct Bmp *next; int w, h, bottomUp; uint8_t *bits; GpObj *gp; PalEntry table[256]; } Bmp;
+typedef struct Bmp { struct Bmp *next; int w, h, bottomUp; uint8_t *bits; GpObj *gp; } Bmp;
 typedef struct Pal { struct Pal *next; int n; PalEntry e[256]; } Pal;
 typedef struct { Bmp *bmp; Pal *pal; GpObj *font; Point vpOrg, winOrg; } DCState;
 typedef struct Wnd Wnd;
@@ -227,7 +227,7 @@ static void exchange(DC *d)
 	uint32_t *gl, *dib;
 	if (!b || b->w < w || b->h < h) return;
 	gl = readGL(w, h);
-	if (!d->shadow) { d->shadow = gl; gl = readGL(w, h); }
+	if (!d->shadow) { d->shadow = gl; gl = malloc((size_t)w * h * 4); memcpy(gl, d->shadow, (size_t)w * h * 4); }
 	for (y = 0; y < h; y++) {
 		dib = row(b, h - 1 - y);
 		for (x = 0; x < w; x++) {
@@ -253,11 +253,16 @@ static void present(DC *d)
 	free(gl);
 }
 
+/* glFlush and glFinish of opengl32: with the generic implementation they put the picture into
+ * the bitmap, where GDI may draw next. */
+void GraphicsHost_glFlush(void) { glFlush(); if (currentDC && !currentDC->wnd) exchange(currentDC); }
+void GraphicsHost_glFinish(void) { glFinish(); if (currentDC && !currentDC->wnd) exchange(currentDC); }
+
 static void release(void)
 {
 	DC *d = currentDC;
 	if (!d) return;
-	if (!d->wnd) { glFinish(); exchange(d); }
+	if (!d->wnd) GraphicsHost_glFinish();
 	eglMakeCurrent(display, EGL_NO_SURFACE, EGL_NO_SURFACE, EGL_NO_CONTEXT);
 	currentDC = NULL;
 }
@@ -317,14 +322,9 @@ int SwapBuffers(void *hdc)
 {
 	DC *d = findDC(hdc);
 	if (!d || d != currentDC) return 0;
-	if (d->wnd) present(d); else { glFinish(); exchange(d); }
+	if (d->wnd) present(d); else GraphicsHost_glFinish();
 	return 1;
 }
-
-/* glFlush and glFinish of opengl32: with the generic implementation they put the picture into
- * the bitmap, where GDI may draw next. */
-void GraphicsHost_glFlush(void) { glFlush(); if (currentDC && !currentDC->wnd) exchange(currentDC); }
-void GraphicsHost_glFinish(void) { glFinish(); if (currentDC && !currentDC->wnd) exchange(currentDC); }
 
 /* Pixel formats are Mesa's EGL configs, numbered by their config ID. */
 int ChoosePixelFormat(void *hdc, const PixelFormatDescriptor *pfd)
@@ -594,14 +594,8 @@ unsigned RealizePalette(void *hdc)
 unsigned SetDIBColorTable(void *hdc, unsigned start, unsigned n, const uint8_t *rgbQuads)
 {
 	DC *d = findDC(hdc);
-	unsigned i;
 	if (!d || !d->s.bmp || start >= 256) return 0;
-	if (n > 256 - start) n = 256 - start;
-	for (i = 0; i < n; i++) {
-		PalEntry *e = &d->s.bmp->table[start + i];
-		e->b = rgbQuads[4 * i]; e->g = rgbQuads[4 * i + 1]; e->r = rgbQuads[4 * i + 2];
-	}
-	return n;
+	return n > 256 - start ? 256 - start : n;
 }
 
 /* ---- Text: the font selected into the DC, measured by libgdiplus ---------------------- */
@@ -708,6 +702,7 @@ unsigned GetKerningPairsA(void *hdc, unsigned n, KerningPair *pairs)
 	FT_Library library;
 	FT_Face face;
 	FT_Vector kern;
+	FT_UInt index[0xE0];
 	if (!font) return 0;
 	GdipGetFontStyle(font, &style);
 	GdipGetFamily(font, &family);
@@ -725,9 +720,10 @@ unsigned GetKerningPairsA(void *hdc, unsigned n, KerningPair *pairs)
 	if (FcPatternGetString(match, FC_FILE, 0, &file) == FcResultMatch && !FT_Init_FreeType(&library)) {
 		if (!FT_New_Face(library, (const char *)file, 0, &face)) {
 			FT_Set_Pixel_Sizes(face, 0, (int)(emPixels(font) + 0.5f));
+			for (a = 0x20; a <= 0xFF; a++) index[a - 0x20] = FT_Get_Char_Index(face, a);
 			for (a = 0x20; a <= 0xFF && FT_HAS_KERNING(face); a++)
 				for (b = 0x20; b <= 0xFF; b++) {
-					FT_Get_Kerning(face, FT_Get_Char_Index(face, a), FT_Get_Char_Index(face, b), FT_KERNING_DEFAULT, &kern);
+					FT_Get_Kerning(face, index[a - 0x20], index[b - 0x20], FT_KERNING_DEFAULT, &kern);
 					if (kern.x >> 6 == 0) continue;
 					if (pairs && count < n) { pairs[count].first = a; pairs[count].second = b; pairs[count].amount = kern.x >> 6; }
 					count++;
