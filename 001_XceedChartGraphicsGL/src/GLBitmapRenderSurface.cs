@@ -36,11 +36,10 @@ namespace Xceed.Chart.GraphicsGL
 		/// </summary>
 		protected void UpdateTransparentBitmap()
 		{
-			m_pDevice.Render();
-
 			Activate();
 			try
 			{
+				m_pDevice.RenderFrame();
 				ReadPixels(m_pTransparentBitmap, 0, 0);
 			}
 			finally
