@@ -17,8 +17,6 @@ namespace TMEX.LIB
     public static List<Dev> Devs = new List<Dev>();
     public static bool Found;
     static readonly Stopwatch clock = Stopwatch.StartNew();
-    static string path => Environment.GetEnvironmentVariable( "TMEX_NETWORK" ) ??
-      Path.Combine( Path.GetDirectoryName( typeof( Net ).Assembly.Location ), "network.txt" );
     static string read;
     static DateTime stamp;
 
@@ -30,6 +28,8 @@ namespace TMEX.LIB
     /// <summary>Reads the file again if it or its time has changed. Returns false when it can't be read.</summary>
     public static bool Check()
     {
+      string path = Environment.GetEnvironmentVariable( "TMEX_NETWORK" ) ??
+        Path.Combine( Path.GetDirectoryName( typeof( Net ).Assembly.Location ), "network.txt" );
       DateTime t = File.GetLastWriteTimeUtc( path );
       if( t == stamp && path == read ) return Found;
       stamp = t;
@@ -244,15 +244,21 @@ namespace TMEX.LIB
       }
       if( n <= 2 ) crc = Crc16( crc, b );
       if( n == 1 ) addr = b;
-      if( n == 2 && cmd == 0x3C ) Convert( addr );   // input select mask, read-out control
-      if( n == 2 && cmd == 0x3C ) Send( crc );
+      if( n == 2 && cmd == 0x3C )                    // input select mask, read-out control
+      {
+        Convert( addr );
+        Send( crc );
+      }
       if( n == 2 && cmd == 0xAA )                    // Read Memory: to the end, CRC16 after each page
         for( int a = addr & 31; a < 32; a++ )
         {
           send.Add( mem[a] );
           crc = Crc16( crc, mem[a] );
-          if( a % 8 == 7 ) Send( crc );
-          if( a % 8 == 7 ) crc = 0;
+          if( a % 8 == 7 )
+          {
+            Send( crc );
+            crc = 0;
+          }
         }
       if( n < 3 || cmd != 0x55 ) return n >= 3 && n - 3 < send.Count ? send[n - 3] : 0xFF;
       // Write Memory: data, CRC16 (of command, address and data, then of address and data), read-back

@@ -40,8 +40,6 @@ namespace Xceed.Chart.GraphicsCore
         public RectangleF m_CameraViewportMargin;
         protected DeviceRenderMode m_nRenderMode = DeviceRenderMode.WINDOW_RENDERING;
         public ImageMapBase m_ImageMap;
-        protected bool m_bEnableJittering;
-        protected bool m_bRenderLargeBitmapsOnPortions;
 
         public DeviceRenderMode RenderMode
         {
@@ -70,18 +68,10 @@ namespace Xceed.Chart.GraphicsCore
         }
 
         // Antialiasing by rendering the scene several times, slightly moved.
-        public bool EnableJittering
-        {
-            get { return m_bEnableJittering; }
-            set { m_bEnableJittering = value; }
-        }
+        public bool EnableJittering { get; set; }
 
         // Bitmaps larger than the device's limit are rendered in parts.
-        public bool RenderLargeBitmapsOnPortions
-        {
-            get { return m_bRenderLargeBitmapsOnPortions; }
-            set { m_bRenderLargeBitmapsOnPortions = value; }
-        }
+        public bool RenderLargeBitmapsOnPortions { get; set; }
 
         // Sets up the surface that the device draws on: a bitmap, or the outer control.
         public virtual void Init(bool bRenderToBitmap, Control outerControl, Size dimensions, int nColorDepth, bool bTransparentBackground)
