@@ -3,6 +3,12 @@
 ''' tree's nodes by Name and the newest alert. Each works on the UI thread.
 ''' </summary>
 Module Net
+    ''' <summary>
+    ''' Devices of the shipped network: the coupler, the temperature sensors on the root and on the
+    ''' coupler's main and aux branches, the battery monitor, the ADC and the key on the root.
+    ''' </summary>
+    Public Const Coupler As String = "040000DAFE691E1F", TRoot As String = "5C000004BB302528", TMain As String = "6D00000423D6DE28", TAux As String = "050000041F723F28"
+    Public Const Monitor As String = "9E0000177119CB26", Adc As String = "59000049D6944420", KeyRoot As String = "880000345C9D3C05"
     Public ReadOnly Shipped As String() = IO.File.ReadAllLines(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(TMEX.LIB.TMEXLIB).Assembly.Location), "network.txt"))
 
     Private copy As String
@@ -82,12 +88,11 @@ End Module
 ''' <summary>The jobs of the Сеть menu and toolbar on the stand-in network.</summary>
 <Collection("Program")>
 Public Class NetworkTests
-    Const Tmp As String = "5C000004BB302528", Coupler As String = "040000DAFE691E1F"
 
     <Fact>
     Public Sub FullRescanBuildsTheTreeAfterConfirmation()
         Rescan()
-        UI.Run(Sub() Node(Tmp).Text = "Старое имя")
+        UI.Run(Sub() Node(TRoot).Text = "Старое имя")
         Dim asked As Integer = UI.Messages.Count
         Rescan()
         Assert.Equal("Удалить?: OK Cancel", UI.Messages(asked))
@@ -99,7 +104,7 @@ Public Class NetworkTests
             Assert.Equal(types(f(0).Substring(14)), Dev(f(0)).devType)
         Next
         Assert.Equal(3, Dev("MIN" & Coupler).devType)
-        Assert.StartsWith("Термометр ", UI.Eval(Function() Node(Tmp).Text))
+        Assert.StartsWith("Термометр ", UI.Eval(Function() Node(TRoot).Text))
     End Sub
 
     <Fact>
@@ -112,14 +117,14 @@ Public Class NetworkTests
                    Node("6D00000423D6DE28").Text = "Улица"
                End Sub)
         Try
-            Use(Without(Tmp).Concat({"2A00000000000128 " & Coupler & "/aux t=1"}))
+            Use(Without(TRoot).Concat({"2A00000000000128 " & Coupler & "/aux t=1"}))
             UI.Run(Sub() UI.Forms.mdiMain.tsbSearch.PerformClick())
             Assert.Equal("Улица", UI.Eval(Function() Node("6D00000423D6DE28").Text))
             Assert.False(Dev("6D00000423D6DE28").enabled)
             Assert.Equal(Color.Green, UI.Eval(Function() Node("2A00000000000128").BackColor))
             Assert.Equal("AUX" & Coupler, UI.Eval(Function() Node("2A00000000000128").Parent.Name))
-            Assert.Equal(Color.Red, UI.Eval(Function() Node(Tmp).BackColor))
-            Assert.False(Dev(Tmp).online)
+            Assert.Equal(Color.Red, UI.Eval(Function() Node(TRoot).BackColor))
+            Assert.False(Dev(TRoot).online)
         Finally
             Use(Nothing)
             Rescan()
@@ -130,29 +135,29 @@ Public Class NetworkTests
     Public Sub CheckOnlineMarksMissingDevicesRedAndFoundOnesBack()
         Rescan()
         Try
-            Use(Without(Tmp))
+            Use(Without(TRoot))
             UI.Run(Sub() UI.Forms.mdiMain.mnuCheckOnline.PerformClick())
-            Assert.False(Dev(Tmp).online)
-            Assert.Equal(Color.Red, UI.Eval(Function() Node(Tmp).BackColor))
+            Assert.False(Dev(TRoot).online)
+            Assert.Equal(Color.Red, UI.Eval(Function() Node(TRoot).BackColor))
             Assert.True(Dev("9E0000177119CB26").online)
         Finally
             Use(Nothing)
         End Try
         UI.Run(Sub() UI.Forms.mdiMain.mnuCheckOnline.PerformClick())
-        Assert.True(Dev(Tmp).online)
-        Assert.Equal(Color.White, UI.Eval(Function() Node(Tmp).BackColor))
+        Assert.True(Dev(TRoot).online)
+        Assert.Equal(Color.White, UI.Eval(Function() Node(TRoot).BackColor))
     End Sub
 
     <Fact>
     Public Sub RemoveOfflineDropsTheRedDevicesAfterConfirmation()
         Rescan()
         Try
-            Use(Without(Tmp))
+            Use(Without(TRoot))
             UI.Run(Sub() UI.Forms.mdiMain.mnuCheckOnline.PerformClick())
             Dim asked As Integer = UI.Messages.Count
             UI.Run(Sub() UI.Forms.mdiMain.mnuDeleteOffLine.PerformClick())
             Assert.Equal("Удалить?: OK Cancel", UI.Messages(asked))
-            Assert.Null(Node(Tmp))
+            Assert.Null(Node(TRoot))
             Assert.Equal(3, UI.Eval(Function() Node("Root").Nodes.Count))
         Finally
             Use(Nothing)
@@ -209,7 +214,7 @@ Public Class NetworkTests
         Try
             LoseTheCoupler()
             UI.Run(Sub() UI.Forms.mdiMain.mnuCheckOnline.PerformClick())
-            Assert.Equal({False, False, True, True}, {Dev("AUX" & Coupler).online, Dev("9E0000177119CB26").online, Dev(Tmp).online, PsychrometerOnline()})
+            Assert.Equal({False, False, True, True}, {Dev("AUX" & Coupler).online, Dev("9E0000177119CB26").online, Dev(TRoot).online, PsychrometerOnline()})
             UI.Run(Sub() UI.Forms.mdiMain.mnuDeleteOffLine.PerformClick())
             Assert.Equal({Nothing, Nothing}, {Node(Coupler), Node("9E0000177119CB26")})
             Assert.True(PsychrometerOnline())
@@ -237,7 +242,7 @@ Public Class NetworkTests
     Public Sub CancelledConfirmationsKeepTheTreeAndAnEmptyTreeIsScannedUnasked()
         Rescan()
         Try
-            Use(Without(Tmp))
+            Use(Without(TRoot))
             UI.Run(Sub() UI.Forms.mdiMain.mnuCheckOnline.PerformClick())
             UI.Answer = DialogResult.Cancel
             UI.Run(Sub()
@@ -247,7 +252,7 @@ Public Class NetworkTests
                        UI.Forms.frmTopTree.trvTop.SelectedNode = Node("Root")
                        UI.Forms.frmTopTree.cmbRemove.PerformClick()
                    End Sub)
-            Assert.False(Dev(Tmp).online)
+            Assert.False(Dev(TRoot).online)
             UI.Answer = DialogResult.OK
             UI.Run(Sub() UI.Forms.frmTopTree.cmbRemove.PerformClick())
             Assert.Equal(0, UI.Eval(Function() UI.Forms.frmTopTree.trvTop.Nodes.Count))
@@ -255,7 +260,7 @@ Public Class NetworkTests
             Dim asked As Integer = UI.Messages.Count
             UI.Run(Sub() UI.Forms.mdiMain.tsbRefresh.PerformClick())
             Assert.Equal(asked, UI.Messages.Count)
-            Assert.True(Dev(Tmp).online)
+            Assert.True(Dev(TRoot).online)
         Finally
             Use(Nothing)
             Rescan()

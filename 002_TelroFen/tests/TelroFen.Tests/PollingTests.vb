@@ -2,13 +2,10 @@ Imports System.IO
 Imports TMEX.LIB
 
 ''' <summary>
-''' What the polling tests share: the devices of the shipped network, a folder for the output
-''' files, and starting and stopping through the toolbar.
+''' What the polling tests share: a folder for the output files, and starting and stopping
+''' through the toolbar.
 ''' </summary>
 Public Class Polling
-    Protected Const TRoot = "5C000004BB302528", TMain = "6D00000423D6DE28", TAux = "050000041F723F28"
-    Protected Const Monitor = "9E0000177119CB26", Adc = "59000049D6944420", KeyRoot = "880000345C9D3C05"
-
     Private Shared ReadOnly Temp As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "telrofen-tests-" & Guid.NewGuid().ToString("N"))).FullName
 
     Shared Sub New()

@@ -37,12 +37,12 @@ Public Class ProjectRuleTests
     Public Sub PollingShiftsALateXAxisThinsDenseLinesAndDropsPointsBeforeTheAxis()
         Keep(Sub()
                  UI.Run(Sub()
-                            Dim node As TreeNode = Net.Node(T1), dev As TMDevice = node.Tag
+                            Dim node As TreeNode = Net.Node(TRoot), dev As TMDevice = node.Tag
                             dev.online = True
                             node.Tag = dev
                             CType(dev.DevPropertyes, DevTMP).result(0) = 21.5
                             Dim chart As Chart = ChartWorks.ChartWorks.ChartCreate("Цех"), line As LineSeries = ChartWorks.ChartWorks.LineCreate("T")
-                            line.Name = "T," & T1 & ",0"
+                            line.Name = "T," & TRoot & ",0"
                             chart.Series.Add(line)
                             Forms.frmPageAddMenu.PageAdd("Цех").cChart.Charts.Add(chart)
                             ' The axis two days late, full of points a second apart.

@@ -7,7 +7,6 @@ Imports Xceed.Chart.Core
 ''' through the File menu, the device picker, and the project as it was before a test.
 ''' </summary>
 Public Class Projects
-    Protected Const T1 As String = "5C000004BB302528", T2 As String = "6D00000423D6DE28", T3 As String = "050000041F723F28", Monitor As String = "9E0000177119CB26"
     ''' <summary>A project file named net.prj in a new folder.</summary>
     Protected Shared Function PrjFile() As String
         Return Path.Combine(Polling.TempDir(), "net.prj")
@@ -127,7 +126,7 @@ Public Class ProjectTests
                             page.cmbLines.PerformClick()
                             OnShow(Of frmLabelEdit)(Sub(f)
                                                         f.btnAdd.PerformClick()
-                                                        PickDevice(T3)
+                                                        PickDevice(TAux)
                                                         DoubleClick(f.lstLabels)
                                                         f.OK_Button.PerformClick()
                                                     End Sub)
@@ -135,7 +134,7 @@ Public Class ProjectTests
                             OnShow(Of frmBarEdit)(Sub(f)
                                                       f.btnAdd.PerformClick()
                                                       f.lstBar.Items(0).Selected = True
-                                                      PickDevice(T1)
+                                                      PickDevice(TRoot)
                                                       DoubleClick(f.lstBar)
                                                       f.OK_Button.PerformClick()
                                                   End Sub)
@@ -206,13 +205,13 @@ Public Class ProjectTests
         Dim file As String = PrjFile()
         Keep(Sub()
                  UI.Run(Sub() SaveProject(file))
-                 Use(Without(T2))
+                 Use(Without(TMain))
                  Try
                      UI.Run(Sub()
                                 Open(file)
-                                Assert.Equal(Color.Red, Node(T2).BackColor)
-                                Assert.False(Dev(T2).online)
-                                Assert.Equal(Color.White, Node(T3).BackColor)
+                                Assert.Equal(Color.Red, Node(TMain).BackColor)
+                                Assert.False(Dev(TMain).online)
+                                Assert.Equal(Color.White, Node(TAux).BackColor)
                             End Sub)
                  Finally
                      Use(Nothing)

@@ -4,9 +4,6 @@
 ''' </summary>
 <Collection("Program")>
 Public Class TreeTests
-    Const Coupler As String = "040000DAFE691E1F", Tmp As String = "5C000004BB302528", Tmp2 As String = "6D00000423D6DE28"
-    Const Mon As String = "9E0000177119CB26", Key As String = "880000345C9D3C05", Adc As String = "59000049D6944420"
-
     ''' <summary>Validates the dialog's fields, as leaving a field does, and reports whether a message refused the input.</summary>
     Private Function Refused(ByVal f As Form) As Boolean
         Dim n As Integer = UI.Messages.Count
@@ -58,7 +55,7 @@ Public Class TreeTests
     <Fact>
     Public Sub ThermometerPropertiesRefuseTextAndSaveTheCorrection()
         Rescan()
-        Props(Tmp)
+        Props(TRoot)
         Dim f As PropTMP = UI.Eval(Function() UI.Forms.PropTMP)
         UI.Run(Sub() f.txtCorrection.Text = "abc")
         Assert.True(Refused(f))
@@ -67,14 +64,14 @@ Public Class TreeTests
         UI.Run(Sub() f.txtCorrection.Text = "-2")
         Assert.False(Refused(f))
         UI.Run(Sub() f.OK_Button.PerformClick())
-        Assert.Equal(-2.0, CType(Dev(Tmp).DevPropertyes, MinMode.DevTMP).convert(0))
+        Assert.Equal(-2.0, CType(Dev(TRoot).DevPropertyes, MinMode.DevTMP).convert(0))
         Rescan()
     End Sub
 
     <Fact>
     Public Sub MonitorPropertiesKeepTheFlagDependenciesAndSaveTheFormula()
         Rescan()
-        Props(Mon)
+        Props(Monitor)
         Dim f As Prop2438 = UI.Eval(Function() UI.Forms.Prop2438)
         UI.Run(Sub() f.txtKoefficient.Text = "x")
         Assert.True(Refused(f))
@@ -86,7 +83,7 @@ Public Class TreeTests
                End Sub)
         Assert.False(Refused(f))
         UI.Run(Sub() f.OK_Button.PerformClick())
-        Dim m As MinMode.Dev2438 = Dev(Mon).DevPropertyes
+        Dim m As MinMode.Dev2438 = Dev(Monitor).DevPropertyes
         Assert.Equal(3.0, m.koefficient)
         Assert.Equal({True, True, False, False, False}, {m.mTmp, m.mVDD, m.mVAD, m.mHIH, m.mUser})
         Rescan()
@@ -95,10 +92,10 @@ Public Class TreeTests
     <Fact>
     Public Sub KeyPropertiesRefuseTextAndSaveTheControlDevice()
         Rescan()
-        Props(Key)
+        Props(KeyRoot)
         Dim f As Prop2405 = UI.Eval(Function() UI.Forms.Prop2405)
         UI.Run(Sub() f.cmdSoursDevChoose.PerformClick())
-        UI.Run(Sub() Choose(UI.Forms.tmpTopTree, Mon))
+        UI.Run(Sub() Choose(UI.Forms.tmpTopTree, Monitor))
         UI.Run(Sub()
                    f.cbxControlValue.SelectedIndex = 1
                    f.rbtContrSourseExternal.Checked = True
@@ -109,8 +106,8 @@ Public Class TreeTests
         UI.Run(Sub() f.txtOnValue.Text = "25")
         Assert.False(Refused(f))
         UI.Run(Sub() f.OK_Button.PerformClick())
-        Dim k As MinMode.Dev2405 = Dev(Key).DevPropertyes
-        Assert.Equal(Mon, k.controlDevice)
+        Dim k As MinMode.Dev2405 = Dev(KeyRoot).DevPropertyes
+        Assert.Equal(Monitor, k.controlDevice)
         Assert.Equal({1, 1, 1}, {k.controlSourse, k.controlValue, k.controlModeConst})
         Assert.Equal(25.0, k.onValue)
         Rescan()
@@ -129,15 +126,15 @@ Public Class TreeTests
         Dim n As Integer = UI.Messages.Count
         UI.Run(Sub() Choose(UI.Forms.tmpTopTree, Coupler))
         Assert.True(UI.Messages.Count > n And UI.Eval(Function() UI.Forms.tmpTopTree.Visible))
-        UI.Run(Sub() Choose(UI.Forms.tmpTopTree, Tmp))
+        UI.Run(Sub() Choose(UI.Forms.tmpTopTree, TRoot))
         UI.Run(Sub() f.btnTmChoose.PerformClick())
-        UI.Run(Sub() Choose(UI.Forms.tmpTopTree, Tmp2))
+        UI.Run(Sub() Choose(UI.Forms.tmpTopTree, TMain))
         UI.Run(Sub() f.OK_Button.PerformClick())
-        Dim p As MinMode.DevPsiho = Dev("PS" & Tmp & Tmp2).DevPropertyes
-        Assert.Equal({Tmp, Tmp2}, {p.TSName, p.TMName})
+        Dim p As MinMode.DevPsiho = Dev("PS" & TRoot & TMain).DevPropertyes
+        Assert.Equal({TRoot, TMain}, {p.TSName, p.TMName})
         ' Both rows of the psychrometer follow its new name.
-        Assert.Equal(2, Rows("PS" & Tmp & Tmp2).Length)
-        UI.Run(Sub() Array.ForEach(Rows("PS" & Tmp & Tmp2), Sub(r) r.Remove()))
+        Assert.Equal(2, Rows("PS" & TRoot & TMain).Length)
+        UI.Run(Sub() Array.ForEach(Rows("PS" & TRoot & TMain), Sub(r) r.Remove()))
         Rescan()
     End Sub
 
@@ -154,13 +151,13 @@ Public Class TreeTests
         Dim f As PropPsih = UI.Eval(Function() UI.Forms.PropPsih)
         UI.Run(Sub() f.btn2438Choose.PerformClick())
         UI.Run(Sub()
-                   Choose(UI.Forms.tmpTopTree, Mon)
+                   Choose(UI.Forms.tmpTopTree, Monitor)
                    f.rbnHIH.Checked = True
                    f.OK_Button.PerformClick()
                End Sub)
-        Assert.Equal(1, CType(Dev("PS" & Mon).DevPropertyes, MinMode.DevPsiho).TempHIH)
-        Assert.Equal(2, Rows("PS" & Mon).Length)
-        UI.Run(Sub() Array.ForEach(Rows("PS" & Mon), Sub(r) r.Remove()))
+        Assert.Equal(1, CType(Dev("PS" & Monitor).DevPropertyes, MinMode.DevPsiho).TempHIH)
+        Assert.Equal(2, Rows("PS" & Monitor).Length)
+        UI.Run(Sub() Array.ForEach(Rows("PS" & Monitor), Sub(r) r.Remove()))
         Rescan()
     End Sub
 
@@ -195,7 +192,7 @@ Public Class TreeTests
         Props(name)
         Dim f As PropIntegral = UI.Eval(Function() UI.Forms.PropIntegral)
         UI.Run(Sub() f.cmdSoursDevChooseInt.PerformClick())
-        UI.Run(Sub() Choose(UI.Forms.tmpTopTree, Mon))
+        UI.Run(Sub() Choose(UI.Forms.tmpTopTree, Monitor))
         UI.Run(Sub() f.txtCountTime.Text = "x")
         Assert.True(Refused(f))
         UI.Run(Sub()
@@ -203,10 +200,10 @@ Public Class TreeTests
                    f.txtCountTime.Text = "30"
                    f.OK_Button.PerformClick()
                End Sub)
-        Dim i As MinMode.DevIntegral = Dev("INT" & Mon).DevPropertyes
+        Dim i As MinMode.DevIntegral = Dev("INT" & Monitor).DevPropertyes
         Assert.Equal({2, 30}, {i.sourseValue, i.countTime})
         Assert.Equal({-99.0}, i.history)
-        UI.Run(Sub() Rows("INT" & Mon).Last().Remove())
+        UI.Run(Sub() Rows("INT" & Monitor).Last().Remove())
         Rescan()
     End Sub
 
@@ -227,15 +224,15 @@ Public Class TreeTests
         Assert.True(UI.WaitFor(Function() picker() IsNot Nothing, 10))
         UI.Run(Sub() Choose(picker(), Coupler))
         Assert.True(UI.WaitFor(Function() UI.Messages.Count > n AndAlso picker() IsNot Nothing, 10))
-        UI.Run(Sub() Choose(picker(), Tmp))
-        Assert.True(UI.WaitFor(Function() Tmp.Equals(f.lstArgs.Items(0).Tag), 10))
+        UI.Run(Sub() Choose(picker(), TRoot))
+        Assert.True(UI.WaitFor(Function() TRoot.Equals(f.lstArgs.Items(0).Tag), 10))
         UI.Run(Sub()
                    f.txtFormula.Text = "X[0]*2"
                    f.OK_Button.PerformClick()
                End Sub)
         Dim fx As MinMode.DevFunction = Dev(name).DevPropertyes
         Assert.Equal("X[0]*2", fx.Fx)
-        Assert.Equal({Tmp}, fx.sourceDevices)
+        Assert.Equal({TRoot}, fx.sourceDevices)
         Assert.True(UI.WaitFor(Function() UI.Forms.mdiMain.Enabled, 5))
         Rescan()
     End Sub
@@ -249,7 +246,7 @@ Public Class TreeTests
             Assert.Equal("Root", UI.Eval(Function() Node(name).Parent.Name))
         Next
         Assert.Equal({7, 10, 11}, UI.Eval(Function() t.trvTop.Nodes(0).Nodes.Cast(Of TreeNode).Skip(4).Select(Function(x) CType(x.Tag, MinMode.TMDevice).devType).ToArray()))
-        Pick(Tmp)
+        Pick(TRoot)
         Assert.False(UI.Eval(Function() t.cmbPsihAdd.Enabled Or t.cmbIntegralAdd.Enabled Or t.cmbFunctionAdd.Enabled))
         Rescan()
     End Sub
@@ -260,18 +257,18 @@ Public Class TreeTests
         Pick(Coupler)
         UI.Run(Sub() UI.Forms.frmTopTree.cmbRemove.PerformClick())
         Assert.Null(Node(Coupler))
-        Assert.Null(Node(Mon))
+        Assert.Null(Node(Monitor))
         Rescan()
     End Sub
 
     <Fact>
     Public Sub AddToTableAddsTheChosenValueOfTheNode()
         Rescan()
-        Pick(Mon)
+        Pick(Monitor)
         Dim t As frmTopTree = UI.Eval(Function() UI.Forms.frmTopTree)
         Assert.Equal({True, False}, UI.Eval(Function() {t.cmbAddVDD.Available, t.cmbAddChA.Available}))
         UI.Run(Sub() t.cmbAddVDD.PerformClick())
-        Dim row As ListViewItem = Rows(Mon).Last()
+        Dim row As ListViewItem = Rows(Monitor).Last()
         Assert.Equal({"2", "VDD"}, UI.Eval(Function() {row.Tag.ToString, row.SubItems("ValType").Text}))
         UI.Run(Sub() row.Remove())
     End Sub
@@ -279,23 +276,23 @@ Public Class TreeTests
     <Fact>
     Public Sub LabelEditRenamesTheNodeAndItsRows()
         Rescan()
-        Pick(Tmp)
+        Pick(TRoot)
         UI.Run(Sub() UI.Forms.frmTopTree.cmbAddTemp.PerformClick())
         Rename("Улица")
-        Assert.Equal({"Улица", "Улица"}, UI.Eval(Function() {Node(Tmp).Text, Rows(Tmp).Last().Text}))
+        Assert.Equal({"Улица", "Улица"}, UI.Eval(Function() {Node(TRoot).Text, Rows(TRoot).Last().Text}))
         ' An empty text leaves the node as it was.
         Rename("")
-        Assert.Equal("Улица", UI.Eval(Function() Node(Tmp).Text))
-        UI.Run(Sub() Rows(Tmp).Last().Remove())
+        Assert.Equal("Улица", UI.Eval(Function() Node(TRoot).Text))
+        UI.Run(Sub() Rows(TRoot).Last().Remove())
         Rescan()
     End Sub
 
     ''' <summary>Types the text into the thermometer's label editor and ends the edit.</summary>
     Private Shared Sub Rename(ByVal text As String)
         UI.Run(Sub()
-                   Node(Tmp).BeginEdit()
+                   Node(TRoot).BeginEdit()
                    UI.Forms.frmTopTree.trvTop.Controls.OfType(Of TextBox)().Single().Text = text
-                   Node(Tmp).EndEdit(False)
+                   Node(TRoot).EndEdit(False)
                End Sub)
     End Sub
 End Class
