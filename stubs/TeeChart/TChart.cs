@@ -37,13 +37,13 @@ namespace Steema.TeeChart
         private Point dragTo;
 
         /// <summary>
-        /// Scales the axes to the data, then redraws at once.
+        /// Scales the axes to the data; the chart is redrawn at the next paint, with the label
+        /// format that the window sets after this call.
         /// </summary>
         public new void Update()
         {
             ScaleAxes();
             Invalidate();
-            base.Update();
         }
 
         private void ScaleAxes()
