@@ -34,18 +34,14 @@ namespace Xceed.Chart.GraphicsGL
                                            Frame          pFrame
       )
     {
-      // In drawing mode only the buffers are cleared, and the frame viewport setup below is
-      // skipped.
+      // Clearing alone leaves the frame viewport unset, so the viewport margin is always set at
+      // the end, in drawing mode too, where only the buffers are cleared.
+      Size surfaceDimensions = m_pDevice.m_RenderSurface.SurfaceDimensions;
       if (m_pDevice.RenderMode == DeviceRenderMode.Drawing)
       {
         Gl.glClear(Gl.GL_COLOR_BUFFER_BIT | Gl.GL_DEPTH_BUFFER_BIT);
-        return;
       }
-
-      // Clearing alone leaves the frame viewport unset, so the viewport margin is always set at
-      // the end.
-      Size surfaceDimensions = m_pDevice.m_RenderSurface.SurfaceDimensions;
-      if (m_pDevice.m_bTransparentBackground)
+      else if (m_pDevice.m_bTransparentBackground)
       {
         // Clears with zero alpha so the final output stays transparent.
         Gl.glClearColor(0.0f, 0.0f, 0.0f, 0.0f);

@@ -5,6 +5,7 @@ using System.Drawing.Imaging;
 using System.Windows.Forms;
 using GLExample;
 using Xceed.Chart.Geometry;
+using Xceed.Chart.GraphicsCore;
 using Xunit;
 
 namespace Xceed.Chart.GraphicsGL.Tests
@@ -33,6 +34,34 @@ namespace Xceed.Chart.GraphicsGL.Tests
       Assert.Same(Scenes.Right, device.m_ImageMap.GetObjectFromPoint(new Point(255, 65), out nID));
       Assert.Equal(21, nID);
       Assert.Same(Scenes.Background, device.m_ImageMap.GetObjectFromPoint(new Point(190, 150), out nID));
+      device.Dispose();
+    }
+
+    // A bar that fills the 3D view kept inside a frame 50 pixels wide: the image map, made before
+    // any render, keeps the view inside the frame too (the bar spans 118 to 282 across).
+    [Fact]
+    public void ImageMapKeepsTheViewInsideTheFrame()
+    {
+      FillEffectBase red = new FillEffectBase(Color.Red);
+      GLDevice device = new SceneDevice { Scene = d =>
+      {
+        d.Camera.Activate(null, false, false);
+        d.SetEventSinkBackground(Scenes.Background);
+        d.BackgroundRenderer.RenderBackground(new FillEffectBase(Color.White), new Frame { m_Border = new LinePropertiesBase(Color.Black, 50) });
+        d.Camera.m_vecSceneDimensions = new Vector(80, 40, 40);
+        d.Camera.Activate(new ViewBase { m_fRotation = 0, m_fElevation = 0, m_fPerspective = 0 }, true, false);
+        d.ActivatePolygonRendering();
+        d.SetEventSink(Scenes.Left, 0);
+        d.ActivateFillEffect(red);
+        d.Bar.Center = new Vector(0, 0, 0);
+        d.Bar.Dimensions = new Vector(80, 40, 40);
+        d.Bar.Render();
+        d.DeactivatePolygonRendering();
+      } };
+      device.CreateImageMap();
+      device.UpdateImageMap(new Size(400, 300));
+      Assert.Same(Scenes.Left, device.m_ImageMap.GetObjectFromPoint(new Point(270, 150), out int nID));
+      Assert.Same(Scenes.Background, device.m_ImageMap.GetObjectFromPoint(new Point(300, 150), out nID));
       device.Dispose();
     }
 
