@@ -53,8 +53,8 @@ namespace Xceed.Chart.GraphicsGL
 			// top, right-top with right, and so on.
 			m_LeftTopCorner = new GLImageFrameCorner (ImageFrameCornerType.left_top, sizeOfTopEdge, sizeOfLeftTopCorner);
 			m_RightTopCorner = new GLImageFrameCorner (ImageFrameCornerType.right_top, sizeOfRightEdge, sizeOfRightTopCorner);
-			m_LeftBottomCorner = new GLImageFrameCorner (ImageFrameCornerType.left_bottom, sizeOfBottomEdge, sizeOfLeftBottomCorner);
-			m_RightBottomCorner = new GLImageFrameCorner (ImageFrameCornerType.right_bottom, sizeOfLeftEdge, sizeOfRightBottomCorner);
+			m_LeftBottomCorner = new GLImageFrameCorner (ImageFrameCornerType.left_bottom, sizeOfLeftEdge, sizeOfLeftBottomCorner);
+			m_RightBottomCorner = new GLImageFrameCorner (ImageFrameCornerType.right_bottom, sizeOfBottomEdge, sizeOfRightBottomCorner);
 
 			// Each edge runs from one corner to the next clockwise, so the bottom and left edges
 			// run right to left and bottom to top.
