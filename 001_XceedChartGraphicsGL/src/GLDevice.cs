@@ -1393,8 +1393,11 @@ namespace Xceed.Chart.GraphicsGL
         // On a bitmap surface the size comes from the cached GDI device, not from a GL texture.
         return m_pCachedGraphicsDeviceGDI.GetImageBestSize(pFillEffect);
       }
-      // Asking for the size creates the texture if it does not exist yet.
+      // Asking for the size creates the texture if it does not exist yet. A texture that cannot be
+      // created leaves the size that the fill's image gives.
       GLTexture texture = GetTextureFromFillEffect(pFillEffect);
+      if (texture == null)
+        return base.GetImageBestSize(pFillEffect);
       Size szReturn = new Size(texture.OriginalWidth, texture.OriginalHeight);
       return szReturn;
     }
