@@ -2041,9 +2041,12 @@ namespace Xceed.Chart.GraphicsGL
       // Delete the owned primitives
       if (Sphere != null)
       {
-        // Of the primitives, only Sphere, LineArray and LineStrip are disposed here.
+        // Of the primitives, only the four spheres, LineArray and LineStrip are disposed here.
         Sphere.Dispose();
         Sphere = null;
+        Sphere1.Dispose();
+        Sphere2.Dispose();
+        Sphere3.Dispose();
       }
       if (LineArray != null)
       {
