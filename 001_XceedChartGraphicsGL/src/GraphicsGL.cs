@@ -181,12 +181,12 @@ namespace Xceed.Chart.GraphicsGL
 		}
 
 		/// <summary>
-		/// A control in the info selects a window surface, and no control selects a bitmap surface.
-		/// Both get the same size and depth.
+		/// The info's render-to-bitmap flag selects a bitmap surface (which may keep a control),
+		/// otherwise a window surface. Both get the same control, size and depth.
 		/// </summary>
 		internal static GLRenderSurface FromSurfaceInfo(GLDevice pDevice, ref GLRenderSurfaceInfo pRenderSurfaceInfo)
 		{
-			if ( pRenderSurfaceInfo.m_pOuterControl != null )
+			if ( !pRenderSurfaceInfo.m_bRenderToBitmap )
 			{
 				GLWindowRenderSurface pRenderSurface;
 

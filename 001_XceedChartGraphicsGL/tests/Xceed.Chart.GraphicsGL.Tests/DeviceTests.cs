@@ -151,6 +151,23 @@ namespace Xceed.Chart.GraphicsGL.Tests
       }
     }
 
+    // A bitmap surface that paints a control is made again from its info as a bitmap surface.
+    [Fact]
+    public void SurfaceInfoOfABitmapSurfaceMakesABitmapSurface()
+    {
+      using (Control control = new Control { Size = new Size(200, 100) })
+      {
+        GLDevice device = Device();
+        device.Init(true, control, control.ClientSize, 24, false);
+        GLRenderSurfaceInfo info = new GLRenderSurfaceInfo();
+        ((GLRenderSurface)device.m_RenderSurface).GetSurfaceInfo(ref info);
+        GLRenderSurface surface = GLRenderSurface.FromSurfaceInfo(device, ref info);
+        Assert.IsType<GLBitmapRenderSurface>(surface);
+        surface.Dispose();
+        device.Dispose();
+      }
+    }
+
     // Tiles of 201 x 151 give the picture that one bitmap gives, with what the GDI device draws
     // (the texts' backplanes and the text over the image) in its place. GL's linear sampling of the
     // turned text may round a level apart where the viewport has moved.
