@@ -256,7 +256,7 @@ namespace Xceed.Chart.GraphicsGL
 			// GL rows count from the bottom and GDI rows from the top, so Y is flipped first. The
 			// tile offset is then subtracted to get bitmap-local coordinates. With a max width of
 			// 500, x = 1230 gives offset 1000 and local x 230.
-			nY = SurfaceDimensions.Height - nY;
+			nY = SurfaceDimensions.Height - 1 - nY;
 			nX = nX - GetViewportOffsetX(nX);
 			nY = nY - GetViewportOffsetY(nY);
 
