@@ -391,12 +391,14 @@ namespace Xceed.Chart.GraphicsGL
 			objGraphics = e.Graphics;
 			hDC = (HDC__*)objGraphics.GetHdc().ToPointer();
 			
-			// Returns the memory DC to the state saved in Init and reselects the output bitmap.
-			// Origins are reset so the blit reads from the bitmap's top-left corner.
+			// Returns the memory DC to the state saved in Init or by the last paint and reselects the
+			// output bitmap. Origins are reset so the blit reads from the bitmap's top-left corner.
+			// A restore takes the saved state off the DC's stack, so it is saved again.
 			Module1.RestoreDC(m_hMemDC, m_nSaveDCCookie);
 			Module1.SelectObject(m_hMemDC, m_hbmOutput);
 			Module1.SetWindowOrgEx(m_hMemDC, 0, 0, null);
 			Module1.SetViewportOrgEx(m_hMemDC, 0, 0, null);
+			m_nSaveDCCookie = Module1.SaveDC(m_hMemDC);
 
 			// Rendering happens only after Refresh or a resize has marked the bitmap dirty.
 			// Otherwise the cached bitmap is reused as is.
@@ -411,8 +413,9 @@ namespace Xceed.Chart.GraphicsGL
 			}
 
 			// Restoring a second time discards any DC state that rendering left behind before the
-			// bitmap is copied.
+			// bitmap is copied; the state is saved again for the next paint.
 			Module1.RestoreDC(m_hMemDC, m_nSaveDCCookie);
+			m_nSaveDCCookie = Module1.SaveDC(m_hMemDC);
 
 			if(!m_pDevice.m_bTransparentBackground)
 			{
