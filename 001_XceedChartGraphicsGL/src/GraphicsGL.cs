@@ -867,7 +867,7 @@ namespace Xceed.Chart.GraphicsGL
 
 			// The first projected corner seeds the min/max. The remaining seven only widen the
 			// bounds.
-			GLCamera.ProjectFloat(pView, ref m_arrSceneCube[0], ref vecTempPoint);
+			GLCamera.ProjectInt(pView, ref m_arrSceneCube[0], ref vecTempPoint);
 			left  = vecTempPoint.x;
 			top	  = vecTempPoint.y;
 			right = vecTempPoint.x;
