@@ -438,12 +438,12 @@ namespace Xceed.Chart.GraphicsGL
 			Module1.glTexParameteri(
 				3553,//GL_TEXTURE_2D
 				10242,//GL_TEXTURE_WRAP_S
-				10496);//GL_CLAMP_TO_EDGE
+				33071);//GL_CLAMP_TO_EDGE
 
 			Module1.glTexParameteri(
                 3553,//GL_TEXTURE_2D
                 10243,//GL_TEXTURE_WRAP_T
-                10496);//GL_CLAMP_TO_EDGE
+                33071);//GL_CLAMP_TO_EDGE
 
 			return pFCB;
 		}
