@@ -56,7 +56,8 @@ Module IntegralMod
             Dim interval As Double = (iDev.times(0) - iDev.times(iDev.times.GetUpperBound(0))).TotalSeconds
             Dim ObjectChange As Double = iDev.history(0) - _
             iDev.history(iDev.history.GetUpperBound(0))
-            Dim speed As Double = ObjectChange / interval
+            ' A lone sample is compared with itself (interval 0), so it shows no trend.
+            Dim speed As Double = If(interval = 0, 0, ObjectChange / interval)
             Dim out As Double = Currentvalue + speed * iDev.countTime
             iDev.result(0) = out
             xDev.DevPropertyes = iDev

@@ -95,7 +95,7 @@ Public Class PollingRuleTests
 
     <Fact>
     Public Sub IntegratorForecastsAheadAlongTheTrend()
-        Dim int As TreeNode = Nothing, t As Double() = Nothing
+        Dim int As TreeNode = Nothing, t As Double() = Nothing, trend As Double
         UI.Run(Sub()
                    int = AddNode(Forms.frmTopTree.cmbIntegralAdd, "INTtrend") : t = Results(Node(TRoot))
                    Edit(Of DevIntegral)(int, Sub(ByRef p As DevIntegral)
@@ -108,10 +108,19 @@ Public Class PollingRuleTests
         UI.Run(Sub()
                    t(0) = 21
                    IntegralMod.CountIntegral()
+                   trend = Results(int)(0)
+                   Edit(Of DevIntegral)(int, Sub(ByRef p As DevIntegral) p.integrationTime = 1)
+               End Sub)
+        ' Sampled less often than the integration time, the newest sample alone shows no trend.
+        Thread.Sleep(1100)
+        UI.Run(Sub()
+                   t(0) = 22
+                   IntegralMod.CountIntegral()
                    int.Remove()
                End Sub)
         ' Rising a degree a second, 10 s ahead.
-        Assert.InRange(Results(int)(0), 29, 31.1)
+        Assert.InRange(trend, 29, 31.1)
+        Assert.Equal(22.0, Results(int)(0))
     End Sub
 
     <Fact>
