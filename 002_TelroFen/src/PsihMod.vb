@@ -158,6 +158,7 @@ psihexit:
     ''' This searches downward from t for the temperature where DmaxCount drops to Dv. The step
     ''' starts at 1 and shrinks tenfold each round until two successive brackets differ by at most
     ''' 0.001. It returns t unchanged at fi of 100 or more, or when Dmax(t) is already below Dv.
+    ''' Below its lowest point, near -10, DmaxCount rises again: a Dv under that gives the lowest point.
     ''' </summary>
     Private Function RosaCalculate(ByVal Dv As Double, ByVal t As Double, ByVal fi As Double) As Double
         If fi >= 100 Then Return t
@@ -184,9 +185,9 @@ psihexit:
                     b = t
                     t = t - Er
                     Tc = DmaxCount(t)
-                    ' Once the probe falls below zero, that first sub-zero probe is returned as it
-                    ' is.
-                    If t < 0 Then Return t
+                    ' Once the probe is past the curve's lowest point, no lower probe can reach Dv,
+                    ' so the last probe, at the lowest point, is returned.
+                    If Tc >= DmaxCount(b) Then Return b
                 End While
                 Er = Er / 10
                 n = n + 1
@@ -200,7 +201,7 @@ psihexit:
 
     ''' <summary>
     ''' This is the same refinement scheme, but the target Pam is recomputed from Ie at each probe.
-    ''' Unlike the dew-point search, there is no early exit below zero.
+    ''' As in the dew-point search, once the gap to the target stops closing the closest probe is returned.
     ''' </summary>
     Private Function TmCalculate(ByVal t As Double, ByVal fi As Double, ByVal Ie As Double) As Double
         If fi >= 100 Then Return t
@@ -226,6 +227,8 @@ psihexit:
                     t = t - Er
                     Tc = DmaxCount(t)
                     Pam = (Ie - t) * 1000 / ((2442 + 2 * t))
+                    ' Below the curve's lowest point the gap can widen again and no lower probe closes it.
+                    If Tc - Pam >= DmaxCount(b) - (Ie - b) * 1000 / ((2442 + 2 * b)) Then Return b
                 End While
                 Er = Er / 10
                 n = n + 1

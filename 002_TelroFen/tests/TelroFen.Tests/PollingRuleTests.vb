@@ -84,12 +84,22 @@ Public Class PollingRuleTests
                    Edit(Of DevPsiho)(ps, Sub(ByRef p As DevPsiho)
                                              p.TempHIH = 1 : p.HIHName = Monitor
                                          End Sub)
+                   m(0) = 20 : m(4) = 20
+                   PsihMod.CountPsih()
+                   Dim dryDew As Double = Results(ps)(6)
+                   m(0) = -15 : m(4) = 50
+                   PsihMod.CountPsih()
+                   Dim frostWet As Double = Results(ps)(1)
                    m(0) = 20 : m(4) = 50
                    PsihMod.CountPsih()
                    ps.Remove()
                    ' From the psychrometric chart: 20 °C at 50 % has its wet bulb near 13.8 °C, dew point near 9.3 °C.
                    Assert.InRange(Results(ps)(1), 13.5, 14.1)
                    Assert.InRange(Results(ps)(6), 9, 9.8)
+                   ' At 20 % it lies below zero: the Magnus formula gives -3.7 °C.
+                   Assert.InRange(dryDew, -4.2, -3.2)
+                   ' At -15 °C, past the saturation curve's lowest point near -10 °C, the wet bulb stays near the dry temperature.
+                   Assert.InRange(frostWet, -25, -15)
                End Sub)
     End Sub
 
