@@ -15,6 +15,10 @@ Module DeviceController
     Friend branchHash As New Hashtable
     Friend branchArray As New ArrayList
     ''' <summary>
+    ''' The worker thread of the last start; a start waits for it to end.
+    ''' </summary>
+    Private thr As Thread
+    ''' <summary>
     ''' управление контролами и приостановка таймеров, процессов
     ''' </summary>
     ''' <param name="state">состояние вкл/выкл</param>
@@ -69,12 +73,14 @@ Module DeviceController
         '*****************************************************************************************************
         mdiMain.sstEngineStatus.Text = "Работает"  ' текст в статус строке
 
-        ' Guards against starting a second worker thread when the system is already running.
+        ' Guards against starting a second worker thread when the system is already running, or
+        ' while a stopped worker still ends its cycle: the start waits for that worker first.
         If Not Swich Then         ' если не включена 
+            If thr IsNot Nothing Then thr.Join()
             ResultWorks.ReinitAllItems()
             Swich = True          ' включить ключ
             ControlsOnOff(False)  ' выключить элементы управления
-            Dim thr As New Thread(New System.Threading.ThreadStart(AddressOf RunTheSequence))
+            thr = New Thread(New System.Threading.ThreadStart(AddressOf RunTheSequence))
             thr.Name = "Aux"
             thr.Priority = ThreadPriority.Highest
             mdiMain.tmrListingEngine.Enabled = True ' включение таймера
@@ -87,7 +93,7 @@ Module DeviceController
     ''' </summary>
     Public Sub SwichOff()
         ' Only clears the flag and does not wait. The worker finishes its current step, then
-        ' switches the keys off on its own.
+        ' switches the keys off on its own; the next start waits for it.
         mdiMain.tsbStop.Enabled = False
         Swich = False                        ' выключить ключ 
         ControlsOnOff(True)                  ' включить элементы

@@ -131,6 +131,14 @@ Public Class PollingTests
         Start(TempDir())
         Try
             Assert.True(UI.WaitFor(Function() KeyOn(KeyRoot), 10))
+            ' Stopped and started again at once, while its worker is still in the cycle: that worker
+            ' ends and switches the key off before the next starts, and the next switches it on again.
+            UI.Run(Sub()
+                       Forms.mdiMain.tsbStop.PerformClick()
+                       Forms.mdiMain.tsbStart.PerformClick()
+                   End Sub)
+            Assert.False(KeyOn(KeyRoot))
+            Assert.True(UI.WaitFor(Function() KeyOn(KeyRoot), 10))
         Finally
             [Stop]()
             UI.Run(Sub() Node(KeyRoot).Tag = saved)
