@@ -40,6 +40,7 @@ Public Class frmLabelEdit
         cboxValType.Enabled = state
         btnColor.Enabled = state
         nudAfterPoint.Enabled = state
+        btnFont.Enabled = state
         txtTextAfter.Enabled = state
         txtTextBefore.Enabled = state
     End Sub
@@ -192,6 +193,7 @@ Public Class frmLabelEdit
                 CType(Me.Tag, frmPage).cChart.Refresh()
             End If
         End With
+        frmFont.Dispose()
     End Sub
 
     Private Sub nudAfterPoint_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles nudAfterPoint.ValueChanged

@@ -166,6 +166,21 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
+    Public Sub LabelFontWaitsForASelectedLabel()
+        Dim enabled As Boolean = True
+        Keep(Sub()
+                 UI.Run(Sub()
+                            OnShow(Of frmLabelEdit)(Sub(f)
+                                                        enabled = f.btnFont.Enabled
+                                                        f.OK_Button.PerformClick()
+                                                    End Sub)
+                            Forms.frmPageAddMenu.PageAdd("Цех").cmbLabels.PerformClick()
+                        End Sub)
+             End Sub)
+        Assert.False(enabled)
+    End Sub
+
+    <Fact>
     Public Sub OpenFallsBackToTheV11Layout()
         Dim file As String = PrjFile(), was As String = ""
         Keep(Sub()
