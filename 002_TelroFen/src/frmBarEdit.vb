@@ -68,11 +68,11 @@ Public Class frmBarEdit
         ' Label is Nothing when the edit is cancelled, so the series name is left unchanged.
         If e.Label Is Nothing Then Exit Sub
         Dim bar As BarSeries = CType(lstBar.SelectedItems(0).Tag, Chart).Series(0)
-        Dim Name As String = e.Label
+        Dim Name As String = Replace(e.Label, ",", ChrW(&H201A))
         Dim tag As String = Split(CType(lstBar.SelectedItems(0).Tag, Chart).Series(0).Name, ",")(1)
         Dim valType As String = Split(CType(lstBar.SelectedItems(0).Tag, Chart).Series(0).Name, ",")(2)
         ' Only the first field is replaced. A comma in the typed name would shift the tag and
-        ' value type fields.
+        ' value type fields, so it is stored as ChrW(&H201A), which looks the same.
         bar.Name = Name + "," + tag + "," + valType
     End Sub
 
@@ -90,7 +90,7 @@ Public Class frmBarEdit
             ' The "newBar" placeholder is replaced by the node text. A name the user typed is
             ' kept.
             If Name = "newBar" Then
-                Name = Node.Text
+                Name = Replace(Node.Text, ",", ChrW(&H201A))
             End If
             ' Rebinding resets the value type index to 0, since the old index may not exist for
             ' the new node.

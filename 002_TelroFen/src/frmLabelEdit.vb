@@ -5,7 +5,8 @@ Imports TelroFen.MinMode
 ''' <summary>
 ''' Edits the labels of the chart on the frmPage held in Tag. Each label keeps its settings in its
 ''' tooltip as six comma-separated fields: 0 name, 1 data item name, 2 value type index, 3 caption,
-''' 4 unit, 5 decimal places.
+''' 4 unit, 5 decimal places. A comma in the name, caption or unit is stored as ChrW(&H201A), which
+''' looks the same, so that it does not split the field.
 ''' </summary>
 Public Class frmLabelEdit
 
@@ -60,7 +61,7 @@ Public Class frmLabelEdit
         If e.Label Is Nothing Then Exit Sub
         With CType(lstLabels.SelectedItems(0).Tag, ChartLabel)
             Dim arrToolTip() As String = Split(.Interactivity.Tooltip, ",")
-            arrToolTip(0) = e.Label
+            arrToolTip(0) = Replace(e.Label, ",", ChrW(&H201A))
             Dim toolTip As String = arrToolTip(0) & "," & arrToolTip(1) & "," & arrToolTip(2) & "," & arrToolTip(3) & "," & _
             arrToolTip(4) & "," & arrToolTip(5)
             CType(lstLabels.SelectedItems(0).Tag, ChartLabel).Interactivity.Tooltip = toolTip
@@ -79,7 +80,7 @@ Public Class frmLabelEdit
                 Dim arrToolTip() As String = Split(.Interactivity.Tooltip, ",")
                 ' Only the default name is replaced by the node text, so a name the user typed is
                 ' kept.
-                If arrToolTip(0) = "newLab" Then arrToolTip(0) = dNnd.Text
+                If arrToolTip(0) = "newLab" Then arrToolTip(0) = Replace(dNnd.Text, ",", ChrW(&H201A))
                 arrToolTip(1) = dNnd.Name
                 ' The type index goes back to 0 because the old index belonged to the previous
                 ' data item's list.
@@ -209,7 +210,7 @@ Public Class frmLabelEdit
     ''' </summary>
     Private Sub txtTextAfter_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTextAfter.Validated
         Dim arrToolTip() As String = Split(CType(lstLabels.SelectedItems(0).Tag, ChartLabel).Interactivity.Tooltip, ",")
-        arrToolTip(4) = txtTextAfter.Text
+        arrToolTip(4) = Replace(txtTextAfter.Text, ",", ChrW(&H201A))
         Dim toolTip As String = arrToolTip(0) & "," & arrToolTip(1) & "," & arrToolTip(2) & "," & arrToolTip(3) & "," & _
                                    arrToolTip(4) & "," & arrToolTip(5)
         CType(lstLabels.SelectedItems(0).Tag, ChartLabel).Interactivity.Tooltip = toolTip
@@ -220,7 +221,7 @@ Public Class frmLabelEdit
         ' Any exception, including none selected, leaves the tooltip unchanged.
         Try
             Dim arrToolTip() As String = Split(CType(lstLabels.SelectedItems(0).Tag, ChartLabel).Interactivity.Tooltip, ",")
-            arrToolTip(3) = txtTextBefore.Text
+            arrToolTip(3) = Replace(txtTextBefore.Text, ",", ChrW(&H201A))
             Dim toolTip As String = arrToolTip(0) & "," & arrToolTip(1) & "," & arrToolTip(2) & "," & arrToolTip(3) & "," & _
                                        arrToolTip(4) & "," & arrToolTip(5)
             CType(lstLabels.SelectedItems(0).Tag, ChartLabel).Interactivity.Tooltip = toolTip

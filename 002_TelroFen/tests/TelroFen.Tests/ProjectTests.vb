@@ -180,6 +180,60 @@ Public Class ProjectTests
         Assert.False(enabled)
     End Sub
 
+    ''' <summary>Commas typed into a label's name, caption and unit leave its other fields in place.</summary>
+    <Fact>
+    Public Sub LabelTextWithCommasKeepsTheLabelsDataItem()
+        Dim shown As String = ""
+        Keep(Sub()
+                 UI.Run(Sub()
+                            Dim page As frmPage = Forms.frmPageAddMenu.PageAdd("Цех")
+                            OnShow(Of frmLabelEdit)(Sub(f)
+                                                        f.btnAdd.PerformClick()
+                                                        PickDevice(TAux)
+                                                        DoubleClick(f.lstLabels)
+                                                        Raise(f.lstLabels, "OnAfterLabelEdit", New LabelEditEventArgs(0, "Улица, север"))
+                                                        f.txtTextBefore.Text = "t, x"
+                                                        Raise(f.txtTextBefore, "OnValidated", EventArgs.Empty)
+                                                        f.txtTextAfter.Text = "°C, y"
+                                                        Raise(f.txtTextAfter, "OnValidated", EventArgs.Empty)
+                                                        f.OK_Button.PerformClick()
+                                                    End Sub)
+                            page.cmbLabels.PerformClick()
+                            OnShow(Of frmLabelEdit)(Sub(f)
+                                                        Dim item As ListViewItem = f.lstLabels.Items(0)
+                                                        item.Selected = True
+                                                        shown = item.SubItems(2).Text & " " & f.nudAfterPoint.Value & " " & f.cboxValType.SelectedIndex
+                                                        f.OK_Button.PerformClick()
+                                                    End Sub)
+                            page.cmbLabels.PerformClick()
+                        End Sub)
+             End Sub)
+        Assert.Equal(TAux & " 1 0", shown)
+    End Sub
+
+    <Fact>
+    Public Sub BarNameWithACommaKeepsTheBarsDataItem()
+        Dim shown As String = ""
+        Keep(Sub()
+                 UI.Run(Sub()
+                            Dim page As frmPage = Forms.frmPageAddMenu.PageAdd("Цех")
+                            OnShow(Of frmBarEdit)(Sub(f)
+                                                      f.btnAdd.PerformClick()
+                                                      f.lstBar.Items(0).Selected = True
+                                                      Raise(f.lstBar, "OnAfterLabelEdit", New LabelEditEventArgs(0, "Улица, север"))
+                                                      f.OK_Button.PerformClick()
+                                                  End Sub)
+                            page.cmbBars.PerformClick()
+                            OnShow(Of frmBarEdit)(Sub(f)
+                                                      shown = f.lstBar.Items(0).SubItems(1).Text
+                                                      f.OK_Button.PerformClick()
+                                                  End Sub)
+                            page.cmbBars.PerformClick()
+                        End Sub)
+             End Sub)
+        Assert.Equal("Empty", shown)
+    End Sub
+
     <Fact>
     Public Sub OpenFallsBackToTheV11Layout()
         Dim file As String = PrjFile(), was As String = ""
