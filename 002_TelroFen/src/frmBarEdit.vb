@@ -178,6 +178,7 @@ Public Class frmBarEdit
         txt.Text = txt.Text.Replace(".", ",")
         If Not IsNumeric(txt.Text) Then
             MessageBox.Show("Введите значение в числовом формате, разделитель - запятая")
+            e.Cancel = True
             txt.Focus()
             Exit Sub
         End If
@@ -187,6 +188,7 @@ Public Class frmBarEdit
         ' Max equal to Min is accepted; only a Max below the current Min is rejected.
         If tVal < tMino Then
             MessageBox.Show("Минимум не должен быть больше максимума")
+            e.Cancel = True
             txt.Focus()
             Exit Sub
         End If
@@ -199,6 +201,7 @@ Public Class frmBarEdit
         txt.Text = txt.Text.Replace(".", ",")
         If Not IsNumeric(txt.Text) Then
             MessageBox.Show("Введите значение в числовом формате, разделитель - запятая")
+            e.Cancel = True
             txt.Focus()
             Exit Sub
         End If
@@ -208,6 +211,7 @@ Public Class frmBarEdit
         ' Min equal to Max is accepted; only a Min above the current Max is rejected.
         If tVal > tMaxo Then
             MessageBox.Show("Минимум не должен быть больше максимума")
+            e.Cancel = True
             txt.Focus()
             Exit Sub
         End If
