@@ -1,5 +1,7 @@
 Public Class Prop2405
     Dim valid As Boolean
+    ' The boxes whose text failed txtValid and has not passed it since.
+    Dim invalidBoxes As New ArrayList
     Dim SourceSel As Boolean
 
     Private Sub cmdSoursDevChoose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSoursDevChoose.Click
@@ -24,9 +26,11 @@ Public Class Prop2405
             MessageBox.Show("Введите значение в числовом формате, разделитель - запятая")
             txtSample.Focus()
             valid = False
+            If Not invalidBoxes.Contains(txtSample) Then invalidBoxes.Add(txtSample)
             Exit Sub
         End If
-        valid = True
+        invalidBoxes.Remove(txtSample)
+        valid = (invalidBoxes.Count = 0)
     End Sub
 
     Private Sub txtOnDeltaOff_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtOnDeltaOff.Validating
@@ -46,7 +50,7 @@ Public Class Prop2405
     End Sub
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        ' valid holds the result of the most recent Validating run. Load starts it as True.
+        ' valid is False while any box holds text that failed its check. Load starts it as True.
         If valid = False Then Exit Sub
         Dim FrmNode As MinMode.TMDevice = CType(frmTopTree.trvTop.SelectedNode.Tag, MinMode.TMDevice)
         Dim dev2405 As MinMode.Dev2405 = CType(FrmNode.DevPropertyes, MinMode.Dev2405)

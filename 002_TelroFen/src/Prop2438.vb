@@ -1,9 +1,10 @@
 Public Class Prop2438
     ''' <summary>
-    ''' Shared by every text field: each Validating handler overwrites it, so it reflects the field
-    ''' validated most recently, and OK saves nothing while it is False.
+    ''' Shared by every text field: False while any field in invalidBoxes holds text that failed its
+    ''' check, and OK saves nothing while it is False.
     ''' </summary>
     Dim valid As Boolean
+    Dim invalidBoxes As New ArrayList
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         If valid = False Then Exit Sub
         Dim tmp As MinMode.TMDevice = frmTopTree.trvTop.SelectedNode.Tag
@@ -45,8 +46,10 @@ Public Class Prop2438
             MessageBox.Show("Введите значение в числовом формате, разделитель - запятая")
             txtSample.Focus()
             valid = False
+            If Not invalidBoxes.Contains(txtSample) Then invalidBoxes.Add(txtSample)
         Else
-            valid = True
+            invalidBoxes.Remove(txtSample)
+            valid = (invalidBoxes.Count = 0)
         End If
     End Sub
     Private Sub txtHIH_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtHIH.Validating

@@ -1,6 +1,8 @@
 Option Compare Text
 Public Class Prop2450
     Private valid As Boolean
+    ' The boxes whose text failed txtValid and has not passed it since.
+    Private invalidBoxes As New ArrayList
     Private Sub Prop2450_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' While DeviceController.Swich is True, OK is disabled and only Cancel can close the
         ' dialog.
@@ -52,8 +54,8 @@ Public Class Prop2450
     End Sub
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        ' valid is one flag for all eight boxes, set by whichever box was validated last; when it
-        ' is False, OK does nothing.
+        ' valid is one flag for all eight boxes, False while any of them holds text that failed its
+        ' check; when it is False, OK does nothing.
         If valid = False Then Exit Sub
 
         ' The device is read again from the node that is selected when OK is pressed.
@@ -88,8 +90,10 @@ Public Class Prop2450
             MessageBox.Show("Введите значение в числовом формате, разделитель - запятая")
             txtSample.Focus()
             valid = False
+            If Not invalidBoxes.Contains(txtSample) Then invalidBoxes.Add(txtSample)
         Else
-            valid = True
+            invalidBoxes.Remove(txtSample)
+            valid = (invalidBoxes.Count = 0)
         End If
     End Sub
 

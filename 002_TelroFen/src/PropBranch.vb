@@ -15,7 +15,7 @@ Public Class PropBranch
             txtTConvert.Focus()
             valid = False
             Exit Sub
-        ElseIf CInt(txtTConvert.Text) > 6000 Or CInt(txtTConvert.Text) < 0 Then
+        ElseIf CDbl(txtTConvert.Text) > 6000 Or CDbl(txtTConvert.Text) < 0 Then
             MessageBox.Show("Введите время на конвертацию в миллисекундах (целое число от 0 до 6000)")
             txtTConvert.Focus()
             valid = False

@@ -1,6 +1,9 @@
 Option Compare Text
 
 Public Class PropIntegral
+    ' The boxes whose text failed txtValid and has not passed it since; OK saves nothing while
+    ' any is left.
+    Private invalidBoxes As New ArrayList
 
     Private Sub PropIntegral_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
 
@@ -82,6 +85,7 @@ Public Class PropIntegral
     End Sub
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
+        If invalidBoxes.Count > 0 Then Exit Sub
         ApplyChanges()
         Me.Close()
     End Sub
@@ -98,11 +102,13 @@ Public Class PropIntegral
 
     Private Sub txtValid(ByVal txtSample As TextBox)
         ' Провекрка ввода чисел, в котором разрешено вводить только числа
-        If Not IsNumeric(txtSample.Text) Then
+        If Not IsNumeric(txtSample.Text) OrElse Math.Abs(CDbl(txtSample.Text)) > Integer.MaxValue Then
             Dim strMsg As String = "Введите целое число"
             MessageBox.Show(strMsg)
             txtSample.Focus()
+            If Not invalidBoxes.Contains(txtSample) Then invalidBoxes.Add(txtSample)
         Else
+            invalidBoxes.Remove(txtSample)
             ' CInt rounds decimals to even, e.g. "2.5" becomes "2".
             txtSample.Text = CInt(txtSample.Text).ToString
         End If

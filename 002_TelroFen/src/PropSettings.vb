@@ -7,10 +7,11 @@ Option Strict On
 Public Class PropSettings
 
     ''' <summary>
-    ''' Holds the result of the last txtValid call only. A later valid field sets it back to True
-    ''' even if an earlier one failed. OK and ApplySettings do nothing while it is False.
+    ''' False while any field in invalidBoxes holds text that failed txtValid. OK and ApplySettings
+    ''' do nothing while it is False.
     ''' </summary>
     Private valid As Boolean
+    Private invalidBoxes As New ArrayList
     ''' <summary>
     ''' Last text box passed to txtValid; tpgValid moves focus back to it.
     ''' </summary>
@@ -205,13 +206,15 @@ Public Class PropSettings
     Private Sub txtValid(ByVal txtSample As TextBox)
         'групповая проверка int полей
         tmpTBox = txtSample
-        If Not (IsNumeric(txtSample.Text)) Then
+        If Not (IsNumeric(txtSample.Text)) OrElse Math.Abs(CDbl(txtSample.Text)) > Integer.MaxValue Then
             valid = False
+            If Not invalidBoxes.Contains(txtSample) Then invalidBoxes.Add(txtSample)
             MessageBox.Show("Введите целое число")
             txtSample.Focus()
         Else
             txtSample.Text = CType(txtSample.Text, Integer).ToString
-            valid = True
+            invalidBoxes.Remove(txtSample)
+            valid = (invalidBoxes.Count = 0)
         End If
     End Sub
 
@@ -312,8 +315,8 @@ Public Class PropSettings
     End Sub
 
     ''' <summary>
-    ''' Keeps the user on the tab being left while the last checked number is invalid. Focus goes to
-    ''' tmpTBox even when valid is True.
+    ''' Keeps the user on the tab being left while a checked number is invalid. Focus goes to tmpTBox
+    ''' even when valid is True.
     ''' </summary>
     Private Function tpgValid(ByVal sender As Object) As Integer
         If Not valid Then

@@ -67,9 +67,9 @@ Public Class SettingsTests
         End Try
     End Sub
 
-    ''' <summary>Only the last number checked counts: a whole interval typed before a bad retry count is not written.</summary>
+    ''' <summary>A whole interval typed before a bad retry count is not written, nor once the fields after the bad one are checked as whole numbers.</summary>
     <Fact>
-    Public Sub OkWritesNothingWhileTheLastNumberTypedIsNotWhole()
+    Public Sub OkWritesNothingWhileANumberTypedIsNotWhole()
         Dim sett = ProjSett, boxes = UI.Messages.Count
         Dim p = UI.Eval(Function()
                             ProjSett.ReadInterval = 10
@@ -83,6 +83,13 @@ Public Class SettingsTests
             Assert.True(UI.Eval(Function() p.Visible))
             Assert.Equal(10, ProjSett.ReadInterval)
             Assert.True(UI.Messages.Count > boxes)
+            UI.Run(Sub()
+                       p.txtNetRetry.Text = "x"
+                       p.ValidateChildren()
+                       p.OK_Button.PerformClick()
+                   End Sub)
+            Assert.True(UI.Eval(Function() p.Visible))
+            Assert.Equal(10, ProjSett.ReadInterval)
         Finally
             UI.Run(Sub() p.Close())
             ProjSett = sett

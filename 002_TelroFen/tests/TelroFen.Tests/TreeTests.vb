@@ -75,6 +75,8 @@ Public Class TreeTests
         Dim f As Prop2438 = UI.Eval(Function() UI.Forms.Prop2438)
         UI.Run(Sub() f.txtKoefficient.Text = "x")
         Assert.True(Refused(f))
+        UI.Run(Sub() f.OK_Button.PerformClick())
+        Assert.True(UI.Eval(Function() f.Visible))
         UI.Run(Sub()
                    f.txtKoefficient.Text = "3"
                    f.cbxT.Checked = False
@@ -100,16 +102,21 @@ Public Class TreeTests
                    f.cbxControlValue.SelectedIndex = 1
                    f.rbtContrSourseExternal.Checked = True
                    f.rbnControlImpuls.Checked = True
-                   f.txtOnValue.Text = "abc"
+                   f.txtOnDeltaOff.Text = "abc"
                End Sub)
         Assert.True(Refused(f))
-        UI.Run(Sub() f.txtOnValue.Text = "25")
+        UI.Run(Sub() f.OK_Button.PerformClick())
+        Assert.True(UI.Eval(Function() f.Visible))
+        UI.Run(Sub()
+                   f.txtOnDeltaOff.Text = "1"
+                   f.txtOnValue.Text = "25"
+               End Sub)
         Assert.False(Refused(f))
         UI.Run(Sub() f.OK_Button.PerformClick())
         Dim k As MinMode.Dev2405 = Dev(KeyRoot).DevPropertyes
         Assert.Equal(Monitor, k.controlDevice)
         Assert.Equal({1, 1, 1}, {k.controlSourse, k.controlValue, k.controlModeConst})
-        Assert.Equal(25.0, k.onValue)
+        Assert.Equal({25.0, 1.0}, {k.onValue, k.onDeltaOff})
         Rescan()
     End Sub
 
@@ -168,6 +175,8 @@ Public Class TreeTests
         Dim f As Prop2450 = UI.Eval(Function() UI.Forms.Prop2450)
         UI.Run(Sub() f.txtChBKoeff.Text = "x")
         Assert.True(Refused(f))
+        UI.Run(Sub() f.OK_Button.PerformClick())
+        Assert.True(UI.Eval(Function() f.Visible))
         UI.Run(Sub()
                    f.txtChBKoeff.Text = "4"
                    f.nudScaleC.Value = 2.55D
@@ -181,7 +190,7 @@ Public Class TreeTests
     End Sub
 
     <Fact>
-    Public Sub IntegratorPropertiesWarnOfTextAndSaveTheSourceUnderANewNameWithItsRow()
+    Public Sub IntegratorPropertiesRefuseTextAndSaveTheSourceUnderANewNameWithItsRow()
         Rescan()
         Dim name As String = AddNode(UI.Eval(Function() UI.Forms.frmTopTree.cmbIntegralAdd), "INT").Name
         Pick(name)
@@ -195,11 +204,14 @@ Public Class TreeTests
         UI.Run(Sub() Choose(UI.Forms.tmpTopTree, Monitor))
         UI.Run(Sub() f.txtCountTime.Text = "x")
         Assert.True(Refused(f))
+        UI.Run(Sub() f.OK_Button.PerformClick())
+        Assert.True(UI.Eval(Function() f.Visible))
         UI.Run(Sub()
                    f.cbxControlValue.SelectedIndex = 2
                    f.txtCountTime.Text = "30"
-                   f.OK_Button.PerformClick()
                End Sub)
+        Assert.False(Refused(f))
+        UI.Run(Sub() f.OK_Button.PerformClick())
         Dim i As MinMode.DevIntegral = Dev("INT" & Monitor).DevPropertyes
         Assert.Equal({2, 30}, {i.sourseValue, i.countTime})
         Assert.Equal({-99.0}, i.history)
