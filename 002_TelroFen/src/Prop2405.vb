@@ -7,6 +7,7 @@ Public Class Prop2405
     Private Sub cmdSoursDevChoose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSoursDevChoose.Click
         tmpTopTree.Tag = cmdSoursDevChoose
         tmpTopTree.Show()
+        tmpTopTree.trvTop.Nodes.Clear()
         ' A clone is added, so the picker tree is separate from the main tree's nodes.
         tmpTopTree.trvTop.Nodes.Add(CType(frmTopTree.trvTop.Nodes(0).Clone, TreeNode))
         tmpTopTree.trvTop.ExpandAll()

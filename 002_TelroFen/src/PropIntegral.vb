@@ -94,6 +94,7 @@ Public Class PropIntegral
     Private Sub cmdSoursDevChooseInt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSoursDevChooseInt.Click
         tmpTopTree.Tag = cmdSoursDevChooseInt
         tmpTopTree.Show()
+        tmpTopTree.trvTop.Nodes.Clear()
         'Поместим одну копию дерева в TopTree
         tmpTopTree.trvTop.Nodes.Add(DirectCast(frmTopTree.trvTop.Nodes(0).Clone, TreeNode))
         tmpTopTree.trvTop.ExpandAll()

@@ -372,8 +372,7 @@ Public Class PropSettings
     End Sub
 
     Private Sub btnLogFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLogFolder.Click
-        FolderSelect.ShowDialog()
-        lblLogFolder.Text = FolderSelect.SelectedPath
+        If FolderSelect.ShowDialog() = Windows.Forms.DialogResult.OK Then lblLogFolder.Text = FolderSelect.SelectedPath
     End Sub
 
     Private Sub FolderSelect_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles FolderSelect.Disposed
