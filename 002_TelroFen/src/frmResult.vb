@@ -42,7 +42,8 @@ Public Class frmResult
         ' A hover that follows a change in selection count only records the new count, so
         ' selecting rows does not start a move.
         If selItmCount <> lstResultTable.SelectedItems.Count Then selItmCount = lstResultTable.SelectedItems.Count : Exit Sub
-        If pressed Then
+        ' With no row hovered before the press there is no pressed item, and nothing moves.
+        If pressed AndAlso pressedItem IsNot Nothing Then
             If currentItem IsNot pressedItem Then
                 itemsMove()
             End If
@@ -84,11 +85,11 @@ Public Class frmResult
         nextindex = 0
         indexDown = currentItem.Index
         selSt = lstResultTable.SelectedItems(0).Index
-        selend = lstResultTable.SelectedItems.Count + selSt
+        selend = lstResultTable.SelectedItems(lstResultTable.SelectedItems.Count - 1).Index + 1
 
         ' Moves the selected block one row per pass until the pressed item reaches the hovered
-        ' row's index. selSt is the first selected index and selend is one past the last if the
-        ' block is contiguous: rows 2 to 5 selected gives selSt = 2 and selend = 6.
+        ' row's index. selSt is the first selected index and selend is one past the last, with or
+        ' without gaps: rows 2, 3 and 5 selected give selSt = 2 and selend = 6.
         While (Not pressedItem.Index = indexDown)
 
             Select Case pressedItem.Index
@@ -137,7 +138,7 @@ Public Class frmResult
 
             ' Indices change after every shift, so the bounds are recomputed before the loop test.
             selSt = lstResultTable.SelectedItems(0).Index
-            selend = lstResultTable.SelectedItems.Count + selSt
+            selend = lstResultTable.SelectedItems(lstResultTable.SelectedItems.Count - 1).Index + 1
 
         End While
     End Function

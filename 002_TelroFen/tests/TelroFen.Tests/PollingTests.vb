@@ -103,14 +103,31 @@ Public Class PollingTests
                    lst.Items(0).Selected = True
                    f.tstbtDelete.PerformClick()
                    Assert.Equal(12, lst.Items.Count)
-                   ' Dragging the first row over the third moves it there.
                    Dim row As ListViewItem = lst.Items(0)
                    row.Selected = True
+                   ' A press before any row was hovered, held over other rows, moves nothing.
+                   Raise(lst, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+                   Raise(lst, "OnItemMouseHover", New ListViewItemMouseHoverEventArgs(lst.Items(1)))
+                   Raise(lst, "OnItemMouseHover", New ListViewItemMouseHoverEventArgs(lst.Items(2)))
+                   Raise(lst, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+                   Assert.Equal(0, row.Index)
+                   ' Dragging the first row over the third moves it there.
                    Raise(lst, "OnItemMouseHover", New ListViewItemMouseHoverEventArgs(row))
                    Raise(lst, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
                    Raise(lst, "OnItemMouseHover", New ListViewItemMouseHoverEventArgs(lst.Items(2)))
                    Raise(lst, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
                    Assert.Equal(2, row.Index)
+                   ' Rows 0, 2 and the last, dragged down, stay: the last row has nowhere to go.
+                   Dim last As ListViewItem = lst.Items(11)
+                   lst.Items(0).Selected = True
+                   last.Selected = True
+                   Raise(lst, "OnItemMouseHover", New ListViewItemMouseHoverEventArgs(lst.Items(0)))
+                   Raise(lst, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+                   Raise(lst, "OnItemMouseHover", New ListViewItemMouseHoverEventArgs(lst.Items(1)))
+                   Raise(lst, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+                   Assert.Equal({2, 11}, {row.Index, last.Index})
+                   lst.Items(0).Selected = False
+                   last.Selected = False
                    Raise(lst, "OnDoubleClick", EventArgs.Empty)
                    Assert.Equal(row.Name, Forms.frmTopTree.trvTop.SelectedNode.Name)
                    Forms.mdiMain.tsbResult.PerformClick()
