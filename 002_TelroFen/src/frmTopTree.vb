@@ -147,6 +147,7 @@ Public Class frmTopTree
     Private Sub CoupSelect(ByVal selNodeType As MinMode.TMDevice)
         If selNodeType.online = True Then
             PropCoup.lblOnline.Text = "OnLine"
+            PropCoup.lblOnline.ForeColor = Color.Black
         Else
             PropCoup.lblOnline.Text = "OffLine"
             PropCoup.lblOnline.ForeColor = Color.Red
@@ -159,6 +160,7 @@ Public Class frmTopTree
     Private Sub BranchSelect(ByVal selNodeType As MinMode.TMDevice)
         If selNodeType.online = True Then
             PropBranch.lblOnline.Text = "OnLine"
+            PropBranch.lblOnline.ForeColor = Color.Black
         Else
             PropBranch.lblOnline.Text = "OffLine"
             PropBranch.lblOnline.ForeColor = Color.Red
@@ -187,6 +189,7 @@ Public Class frmTopTree
     Private Sub TMPSelect(ByVal selNodeType As MinMode.TMDevice)
         If selNodeType.online = True Then
             PropTMP.lblOnline.Text = "OnLine"
+            PropTMP.lblOnline.ForeColor = Color.Black
         Else
             PropTMP.lblOnline.Text = "OffLine"
             PropTMP.lblOnline.ForeColor = Color.Red
@@ -204,6 +207,7 @@ Public Class frmTopTree
     Private Sub DS2438Select(ByVal selNodeType As MinMode.TMDevice)
         If selNodeType.online = True Then
             Prop2438.lblOnline.Text = "OnLine"
+            Prop2438.lblOnline.ForeColor = Color.Black
         Else
             Prop2438.lblOnline.Text = "OffLine"
             Prop2438.lblOnline.ForeColor = Color.Red
@@ -246,6 +250,7 @@ Public Class frmTopTree
     Private Sub DS2405Select(ByVal selNodeType As MinMode.TMDevice)
         If selNodeType.online = True Then
             Prop2405.lblOnline.Text = "OnLine"
+            Prop2405.lblOnline.ForeColor = Color.Black
         Else
             Prop2405.lblOnline.Text = "OffLine"
             Prop2405.lblOnline.ForeColor = Color.Red
@@ -370,6 +375,7 @@ Public Class frmTopTree
     Private Sub OtherSelect(ByVal selNodeType As MinMode.TMDevice)
         If selNodeType.online = True Then
             PropOthers.lblOnline.Text = "OnLine"
+            PropOthers.lblOnline.ForeColor = Color.Black
         Else
             PropOthers.lblOnline.Text = "OffLine"
             PropOthers.lblOnline.ForeColor = Color.Red
@@ -387,6 +393,13 @@ Public Class frmTopTree
     Private Sub trvTop_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles trvTop.Click
         Dim curForm As Object = System.Windows.Forms.Form.ActiveForm
         If curForm Is My.Forms.m_mdiMain Then trvTop.SelectedNode = trvTop.GetNodeAt(trvTop.PointToClient(Cursor.Position))
+    End Sub
+
+    ''' <summary>
+    ''' With no node selected, for example after a click on empty space, the menu does not open.
+    ''' </summary>
+    Private Sub cmnuTreeNodeProp_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cmnuTreeNodeProp.Opening
+        e.Cancel = trvTop.SelectedNode Is Nothing
     End Sub
 
 #End Region

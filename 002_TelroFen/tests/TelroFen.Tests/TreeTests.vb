@@ -274,6 +274,19 @@ Public Class TreeTests
     End Sub
 
     <Fact>
+    Public Sub TheMenuDoesNotOpenWithNoNodeSelected()
+        Rescan()
+        Pick(TRoot)
+        Dim t As frmTopTree = UI.Eval(Function() UI.Forms.frmTopTree)
+        ' A click on empty space clears the selection, and then the menu has no node to act on.
+        UI.Run(Sub()
+                   t.trvTop.SelectedNode = Nothing
+                   t.cmnuTreeNodeProp.Show(t.trvTop, New Point(100, 300))
+               End Sub)
+        Assert.False(UI.Eval(Function() t.cmnuTreeNodeProp.Visible))
+    End Sub
+
+    <Fact>
     Public Sub AddToTableAddsTheChosenValueOfTheNode()
         Rescan()
         Pick(Monitor)
