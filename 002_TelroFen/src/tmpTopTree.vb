@@ -21,6 +21,14 @@ Public Class tmpTopTree
         trvTop.Height = Height - 86
     End Sub
 
+    ''' <summary>
+    ''' The OK button's result would close a modal picker with no node selected, so the caller
+    ''' would go on with none. The close is refused, and OK_Button_Click says that none is chosen.
+    ''' </summary>
+    Private Sub tmpTopTree_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        e.Cancel = Modal AndAlso DialogResult = Windows.Forms.DialogResult.OK AndAlso trvTop.SelectedNode Is Nothing
+    End Sub
+
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
         ' Disposed rather than hidden, so this instance cannot be shown again.
         Me.Dispose()

@@ -234,6 +234,13 @@ Public Class TreeTests
                    f.BeginInvoke(New Action(Sub() DoubleClick(f.lstArgs)))
                End Sub)
         Assert.True(UI.WaitFor(Function() picker() IsNot Nothing, 10))
+        ' OK with no node chosen only says so, and the picker stays open.
+        UI.Run(Sub()
+                   picker().trvTop.SelectedNode = Nothing
+                   picker().OK_Button.PerformClick()
+               End Sub)
+        Assert.True(UI.WaitFor(Function() UI.Messages.Count > n AndAlso picker() IsNot Nothing, 10))
+        n = UI.Messages.Count
         UI.Run(Sub() Choose(picker(), Coupler))
         Assert.True(UI.WaitFor(Function() UI.Messages.Count > n AndAlso picker() IsNot Nothing, 10))
         UI.Run(Sub() Choose(picker(), TRoot))
