@@ -219,6 +219,14 @@ Public Class frmBarEdit
         curPage.cChart.Refresh()
     End Sub
 
+    ''' <summary>
+    ''' A box whose validation is cancelled keeps the cursor, but the window still closes; the
+    ''' rejected value is not applied.
+    ''' </summary>
+    Private Sub frmBarEdit_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        e.Cancel = False
+    End Sub
+
     Private Sub cboxValType_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboxValType.Validating
         Dim bs As BarSeries = CType(lstBar.SelectedItems(0).Tag, Chart).Series(0)
         Dim NodeTag As String = Split(bs.Name, ",")(1)
