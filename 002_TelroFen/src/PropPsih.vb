@@ -13,6 +13,7 @@ Public Class PropPsih
     Private Sub btnTsChoose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTsChoose.Click
         tmpTopTree.Tag = btnTsChoose
         tmpTopTree.Show()
+        tmpTopTree.trvTop.Nodes.Clear()
         ' The picker gets a copy of the root, so the main tree is untouched.
         tmpTopTree.trvTop.Nodes.Add(CType(frmTopTree.trvTop.Nodes(0).Clone(), TreeNode))
         tmpTopTree.trvTop.ExpandAll()
@@ -21,6 +22,7 @@ Public Class PropPsih
     Private Sub btnTmChoose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTmChoose.Click
         tmpTopTree.Tag = btnTmChoose
         tmpTopTree.Show()
+        tmpTopTree.trvTop.Nodes.Clear()
         tmpTopTree.trvTop.Nodes.Add(CType(frmTopTree.trvTop.Nodes(0).Clone(), TreeNode))
         tmpTopTree.trvTop.ExpandAll()
     End Sub
@@ -28,6 +30,7 @@ Public Class PropPsih
     Private Sub btn2438Choose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn2438Choose.Click
         tmpTopTree.Tag = btn2438Choose
         tmpTopTree.Show()
+        tmpTopTree.trvTop.Nodes.Clear()
         tmpTopTree.trvTop.Nodes.Add(CType(frmTopTree.trvTop.Nodes(0).Clone(), TreeNode))
         tmpTopTree.trvTop.ExpandAll()
     End Sub

@@ -131,10 +131,11 @@ Public Class tmpTopTree
                         Dim lineSer As Xceed.Chart.Core.LineSeries = CType(lvItem.Tag, Xceed.Chart.Core.LineSeries)
                         ' Series names are stored as "name,device,0", and only the first field is
                         ' kept. For example, "T1,old,0" becomes "T1,<new node name>,0", and
-                        ' "NewLine" takes the node's text.
+                        ' "NewLine" takes the node's text, with a comma stored as ChrW(&H201A), as
+                        ' the bar editor does.
                         Dim serName As String = Split(lineSer.Name, ",", 3, CompareMethod.Text)(0)
                         If serName = "NewLine" Then
-                            serName = SelNode.Text
+                            serName = Replace(SelNode.Text, ",", ChrW(&H201A))
                         End If
                         Dim devName = SelNode.Name
                         lineSer.Name = serName + "," + devName + "," + "0"
