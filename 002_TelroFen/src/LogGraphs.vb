@@ -56,11 +56,12 @@ Public Class LogGraphs
             ReDim LocArr(j).arr(arrLines.Count - 2)
         Next
         For i = 1 To arrLines.Count - 1
-            ' Empty fields are kept so that each value stays at the position of its header column.
+            ' Empty fields are kept so that each value stays at the position of its header column;
+            ' fields past the last header column, e.g. after a trailing separator, are dropped.
             strArr = CStr(arrLines(i)).Split(Template, StringSplitOptions.None)
             result = Array.ConvertAll(strArr, aConv) 'результат преобразования в число
             DateArr(i - 1) = Date.FromOADate(result(0))
-            For j = 0 To result.GetUpperBound(0)
+            For j = 0 To Math.Min(result.GetUpperBound(0), LocArr.GetUpperBound(0))
                 LocArr(j).arr(i - 1) = result(j)
             Next
         Next
@@ -83,9 +84,9 @@ Public Class LogGraphs
     End Function
 
     ''' <summary>
-    ''' Returns the header fields, or Nothing when a file of the same name is already listed or the
-    ''' first line does not start with "log". Under Option Compare Text both tests ignore case. The
-    ''' raw lines are kept in Tag until FileOk converts them.
+    ''' Returns the header fields, or Nothing when a file of the same name is already listed, the
+    ''' first line does not start with "log" or no record follows it. Under Option Compare Text both
+    ''' tests ignore case. The raw lines are kept in Tag until FileOk converts them.
     ''' </summary>
     Private Function LogFileOpen(ByVal fileName As String) As String() 'Открытие файла журнала
         Dim FileI As System.IO.FileInfo = New IO.FileInfo(fileName)
@@ -105,7 +106,7 @@ Public Class LogGraphs
         Next
 
         Arr.Add(LineLoc.ReadLine)
-        If Strings.Left(Arr(0).ToString, 3) <> "log" Then
+        If Strings.Left(CStr(Arr(0)), 3) <> "log" Then
             LineLoc.Close()
             Return Nothing
         End If
@@ -119,11 +120,15 @@ Public Class LogGraphs
                 Arr.Add(S)
             End If
         Loop
+        If Arr.Count < 2 Then
+            LineLoc.Close()
+            Return Nothing
+        End If
 
         Dim Name As String = FileI.Name
         Dim Template() As String = {";"}
         Dim DateStr As String
-        ' At least one record is needed here, as Arr(1) is the first one.
+        ' The check above leaves at least one record, and Arr(1) is the first one.
         DateStr = Arr(1).ToString.Split(Template, StringSplitOptions.RemoveEmptyEntries)(0)
         start = Date.FromOADate(CDbl(DateStr))
         DateStr = Arr(Arr.Count - 1).ToString.Split(Template, StringSplitOptions.RemoveEmptyEntries)(0)

@@ -8,9 +8,9 @@ Public Class LogGraphsTests
     ''' Opens the log graphs window from the toolbar and, in it, two log files as the data log writes
     ''' them: ten lines a minute (or minutes) apart, the second file ten lines after the first; the
     ''' boiler reads 20.5 + line, the street the line. The second file holds the boiler only when both
-    ''' is set.
+    ''' is set; second, if given, makes the second file's lines from them.
     ''' </summary>
-    Private Shared Function OpenGraphs(ByVal both As Boolean, Optional ByVal minutes As Integer = 1) As LogGraphs
+    Private Shared Function OpenGraphs(ByVal both As Boolean, Optional ByVal minutes As Integer = 1, Optional ByVal second As Func(Of List(Of String), IEnumerable(Of String)) = Nothing) As LogGraphs
         Dim dir = Polling.TempDir(), folder = ProjSett11.LogFolder
         For f = 0 To 1
             Dim boilerToo = f = 0 Or both
@@ -18,7 +18,7 @@ Public Class LogGraphsTests
             For i = 0 To 9
                 lines.Add(New Date(2024, 1, 1).AddMinutes((f * 10 + i) * minutes).ToOADate.ToString & If(boilerToo, ";" & (20.5 + i).ToString, "") & ";" & i.ToString)
             Next
-            File.WriteAllLines(dir & "/j" & f & ".log", lines)
+            File.WriteAllLines(dir & "/j" & f & ".log", If(f = 1 And second IsNot Nothing, second(lines), lines))
         Next
         ProjSett11.LogFolder = dir
         Try
@@ -124,5 +124,23 @@ Public Class LogGraphsTests
         Dim lines = Build(OpenGraphs(False), "")
         Assert.Equal(1, lines.Count)
         Assert.Equal(New Date(2024, 1, 1).ToOADate, lines(0).XValues(0))
+    End Sub
+
+    <Fact>
+    Public Sub AFileWithTheHeaderAloneIsNotListed()
+        Dim g = OpenGraphs(True, , Function(l) l.Take(1))
+        Try
+            Assert.Equal({"j0.log"}, UI.Eval(Function() g.lsvFiles.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray()))
+            Assert.False(UI.Eval(Function() Forms.SecMessage.Visible))
+        Finally
+            UI.Run(Sub() g.Close())
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LinesEndingInASeparatorKeepTheirValues()
+        Dim lines = Build(OpenGraphs(True, , Function(l) l.Select(Function(s) s & ";")), "")
+        Assert.Equal(2, lines.Count)
+        Assert.Equal(20.5, lines(1)(0).Y)
     End Sub
 End Class
