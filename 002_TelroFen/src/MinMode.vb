@@ -511,6 +511,7 @@ Module MinMode
                 ProjectFilename = My.Settings.stFileToLoad
                 OpenFileF(My.Settings.stFileToLoad, False)
                 If ProjectFilename <> "" Then mdiMain.Text = My.Settings.stFileToLoad
+                If ProjectFilename = "" Then loadState = -1
 
                 If loadState = -1 Then Exit Sub
             Else
@@ -554,7 +555,7 @@ Module MinMode
 
     ''' <summary>
     ''' Tries LoadProjectF first. If that returns -1 or throws, it falls back to LoadProject. Errors
-    ''' from the fallback are swallowed.
+    ''' from the fallback are swallowed; if it fails too, ProjectFilename is cleared.
     ''' </summary>
     Public Sub OpenFileF(ByVal filename As String, Optional ByVal CeckFlag As Boolean = True)
         ProjectFilename = filename
@@ -567,8 +568,9 @@ Module MinMode
         End Try
 
         Try
-            If bLoadObj = True Then ProjectSaveLoad.LoadProject(filename, CeckFlag)
+            If bLoadObj = True AndAlso ProjectSaveLoad.LoadProject(filename, CeckFlag) = -1 Then ProjectFilename = ""
         Catch ex As Exception
+            ProjectFilename = ""
         End Try
 
         ' The caption changes only if ProjectFilename is still non-empty after loading.
