@@ -186,16 +186,19 @@ Module ProjectSaveLoad
         ' File number 1 is fixed, so any handle still open on it is closed before reuse.
         FileClose(1)
         FileOpen(1, fileName, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
-        ' Write order is nodes, result list, ProjSett, ProjSett11, pages. LoadProjectF reads them
-        ' back in the same order. Passing True for ArrayIsDynamic stores each array's bounds so
-        ' FileGet can size the array again.
-        FilePut(1, NodeArrayF, , True)
-        FilePut(1, ListArray, , True)
-        FilePut(1, ProjSett)
-        FilePut(1, ProjSett11)
+        Try
+            ' Write order is nodes, result list, ProjSett, ProjSett11, pages. LoadProjectF reads them
+            ' back in the same order. Passing True for ArrayIsDynamic stores each array's bounds so
+            ' FileGet can size the array again.
+            FilePut(1, NodeArrayF, , True)
+            FilePut(1, ListArray, , True)
+            FilePut(1, ProjSett)
+            FilePut(1, ProjSett11)
 
-        FilePut(1, tmPages, , True)
-        FileClose(1)
+            FilePut(1, tmPages, , True)
+        Finally
+            FileClose(1)
+        End Try
 
         Try
             Dim aFileInfo As New System.IO.FileInfo(fileName)
