@@ -106,9 +106,8 @@ Module AlertsMod
     ''' </summary>
     ''' <param name="hash">Найденное оборудование в сети</param>
     ''' <returns>-1 при неудаче поиска оборудование</returns>
-    Public Function ErrChSearch(ByVal hash As Hashtable) As Integer
-        ' There is one retry. The new table is only counted, and because hash is ByVal the caller
-        ' keeps its original table.
+    Public Function ErrChSearch(ByRef hash As Hashtable) As Integer
+        ' There is one retry. hash is ByRef, so the caller gets the table that the retry found.
         If hash.Count > 0 Then Return 1
         AlertAdd("Первая ошибка поиска устройств", True, True)
         hash = NetworkService.Search()

@@ -183,6 +183,25 @@ Public Class NetworkTests
     End Sub
 
     <Fact>
+    Public Sub ScanKeepsTheDevicesThatTheRetriedSearchFinds()
+        ' The network answers only once the first search has failed.
+        Dim appear As EventHandler = Sub() Use(Nothing)
+        Try
+            Use({"# пусто"})
+            UI.Run(Sub()
+                       UI.Forms.mdiMain.sstAlertLight.ForeColor = Color.Gray
+                       AddHandler UI.Forms.mdiMain.sstAlertLight.ForeColorChanged, appear
+                   End Sub)
+            Rescan()
+            Assert.Equal("Root", UI.Eval(Function() Node(TRoot)?.Parent.Name))
+        Finally
+            UI.Run(Sub() RemoveHandler UI.Forms.mdiMain.sstAlertLight.ForeColorChanged, appear)
+            Use(Nothing)
+            Rescan()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ScanAndCheckReachDevicesBehindTwoCouplers()
         Try
             Use(Shipped.Concat({"0A0000000000021F " & Coupler & "/main", "0B00000000000328 0A0000000000021F/aux t=5"}))
