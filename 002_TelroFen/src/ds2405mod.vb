@@ -187,7 +187,7 @@ Module ds2405mod
             Do
                 ' j runs from 0 to Retry, so with Retry = 3 there are up to 4 attempts and 4
                 ' TOGGLE_FAIL alerts.
-                If j > ProjSett.Retry Then Exit Sub
+                If j > ProjSett.Retry Then Exit Do
                 If res = prTMDev.state Then
                     ErrCon = TMAccess(Shan, SBuf(0))
                     res = TMTouchBit(Shan, &H1) 'Считывание состояния выхода
@@ -215,7 +215,7 @@ Module ds2405mod
                         'Можно выключать
                         j = 0
                         Do
-                            If j > ProjSett.Retry Then Exit Sub
+                            If j > ProjSett.Retry Then Exit Do
                             ErrCon = TMAccess(Shan, SBuf(0))
                             res = TMTouchBit(Shan, &H1) 'Считывание состояния выхода
                             ErrCon = TMTouchReset(Shan)
@@ -236,7 +236,7 @@ Module ds2405mod
                         'Можно включать
                         j = 0
                         Do
-                            If j > ProjSett.Retry Then Exit Sub
+                            If j > ProjSett.Retry Then Exit Do
                             ErrCon = TMAccess(Shan, SBuf(0))
                             res = TMTouchBit(Shan, &H1) 'Считывание состояния выхода
                             ErrCon = TMTouchReset(Shan)

@@ -5,10 +5,11 @@
 Module Net
     ''' <summary>
     ''' Devices of the shipped network: the coupler, the temperature sensors on the root and on the
-    ''' coupler's main and aux branches, the battery monitor, the ADC and the key on the root.
+    ''' coupler's main and aux branches, the battery monitor, the ADC and the keys on the root and on
+    ''' the aux branch.
     ''' </summary>
     Public Const Coupler As String = "040000DAFE691E1F", TRoot As String = "5C000004BB302528", TMain As String = "6D00000423D6DE28", TAux As String = "050000041F723F28"
-    Public Const Monitor As String = "9E0000177119CB26", Adc As String = "59000049D6944420", KeyRoot As String = "880000345C9D3C05"
+    Public Const Monitor As String = "9E0000177119CB26", Adc As String = "59000049D6944420", KeyRoot As String = "880000345C9D3C05", KeyAux As String = "B400002031BE6005"
     Public ReadOnly Shipped As String() = IO.File.ReadAllLines(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(TMEX.LIB.TMEXLIB).Assembly.Location), "network.txt"))
 
     Private copy As String

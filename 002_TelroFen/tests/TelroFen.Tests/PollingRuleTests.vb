@@ -78,6 +78,23 @@ Public Class PollingRuleTests
     End Sub
 
     <Fact>
+    Public Sub KeyThatDoesNotToggleStillSwitchesItsBranchOff()
+        Use(Without(KeyAux))
+        Try
+            UI.Run(Sub()
+                       Dim key As TreeNode = Node(KeyAux), saved As Object = key.Tag
+                       Edit(Of Dev2405)(key, Sub(ByRef p As Dev2405) p.state = 1)
+                       ds2405mod.KeyOperate(key)
+                       key.Tag = saved
+                   End Sub)
+            Dim s As Byte() = BitConverter.GetBytes(Convert.ToUInt64(TAux, 16))
+            Assert.Equal(0S, TMEX.LIB.TMEXLIB.TMStrongAccess(0, s(0)))
+        Finally
+            Use(Nothing)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PsychrometerOnAHumiditySensorGivesWetBulbAndDewPoint()
         UI.Run(Sub()
                    Dim ps As TreeNode = AddNode(Forms.frmTopTree.cmbPsihAdd, "PShih"), m As Double() = Results(Node(Monitor))
