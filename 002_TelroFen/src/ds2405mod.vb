@@ -166,7 +166,9 @@ Module ds2405mod
         prTMDev = CType(rTMDevice.DevPropertyes, Dev2405)
 
         Shan = TMExtendedStartSession(PN, PT, vbNullString)
+        If ErrChShan() = -1 Then Exit Sub
         ErrCon = TMSetup(Shan)
+        If ErrChSetup(ErrCon) = -1 Then GoTo CloseSession
 
         ' Option Compare Text makes the "Root" comparison case-insensitive. A key directly under
         ' Root needs no branch access.
@@ -257,6 +259,7 @@ Module ds2405mod
 
         ' The branch access uses the grandparent, one level above the branch opened earlier.
         If xNode.Parent.Name <> "Root" Then Call NetworkService.Access(xNode.Parent.Parent)
+CloseSession:
         ErrCon = TMClose(Shan)
         ErrCon = TMEndSession(Shan)
     End Sub

@@ -95,6 +95,20 @@ Public Class PollingRuleTests
     End Sub
 
     <Fact>
+    Public Sub KeyOnAMissingNetworkRaisesTheSetupAlert()
+        Try
+            Environment.SetEnvironmentVariable("TMEX_NETWORK", Path.Combine(Path.GetTempPath(), "нет-сети.txt"))
+            UI.Run(Sub()
+                       Forms.frmAlerts.lsvAlerts.Items.Clear()
+                       ds2405mod.KeyOperate(Node(KeyRoot))
+                   End Sub)
+            Assert.Equal({"TMSetup=3 Программа не смогла найти сеть."}, UI.Eval(Function() Forms.frmAlerts.lsvAlerts.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text)))
+        Finally
+            Use(Nothing)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PsychrometerOnAHumiditySensorGivesWetBulbAndDewPoint()
         UI.Run(Sub()
                    Dim ps As TreeNode = AddNode(Forms.frmTopTree.cmbPsihAdd, "PShih"), m As Double() = Results(Node(Monitor))
