@@ -232,8 +232,15 @@ Module ds18b20mod
                 Continue Do
             End If
             ' TH is set to 0xFF as a power-loss marker. It is read back below and again in
-            ' ReadTemperature.
+            ' ReadTemperature. The sensor takes TH, TL and config before a reset, so TL and the
+            ' config byte follow as the resolution setup above writes them.
             If TMEXLIB.TMTouchByte(Shan, &HFF) <> &HFF Then
+                i = i + 1
+                ConvertAlertAdd(xDev.strROM, ConvertErrorCase.ErrThTl, i)
+                Continue Do
+            End If
+            Dim b As Byte = Convert.ToByte(-1 + 32 * (xDevBranch.tmpResolution - 8))
+            If TMEXLIB.TMTouchByte(Shan, 0) <> 0 OrElse TMEXLIB.TMTouchByte(Shan, b) <> b Then
                 i = i + 1
                 ConvertAlertAdd(xDev.strROM, ConvertErrorCase.ErrThTl, i)
                 Continue Do
