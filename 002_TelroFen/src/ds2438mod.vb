@@ -331,11 +331,11 @@ cReCall:
                 ElseIf tmTouchByte(Shan, &HB8) <> &HB8 Then
                     cnt += 1
                     ReadAllAdd(xNode.Name, ErrorTypes.RECALL, cnt)
-                    Exit For
+                    GoTo cReCall
                 ElseIf (tmTouchByte(Shan, &H0)) <> &H0 Then
                     cnt += 1
                     ReadAllAdd(xNode.Name, ErrorTypes.RECALL, cnt)
-                    Exit For
+                    GoTo cReCall
                 End If
             Next
             ' Retries the read and CRC check until a clean frame arrives or the shared budget runs
@@ -471,8 +471,10 @@ cFail:
     Private Sub ReadAllAdd(ByVal ROM As String, ByVal ErrCase As ErrorTypes, ByVal cnt As Integer)
         ROM = "Монитор " & ROM
         Select Case ErrCase
-            Case ErrorTypes.VAD_REGISTER_SET
+            Case ErrorTypes.VDD_REGISTER_SET
                 AlertAdd("Ошибка при настройке регистра устройства на чтение VDD " & ROM & " " & cnt.ToString() & "раз", False, False)
+            Case ErrorTypes.VAD_REGISTER_SET
+                AlertAdd("Ошибка при настройке регистра устройства на чтение VAD " & ROM & " " & cnt.ToString() & "раз", False, False)
             Case ErrorTypes.VDD_CONVERT
                 AlertAdd("Ошибка при отправке команды Convert Volt при чтении VDD " & ROM & " " & cnt.ToString & "раз", False, False)
             Case ErrorTypes.VDD_RECALL
