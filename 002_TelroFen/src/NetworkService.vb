@@ -20,7 +20,7 @@ Module NetworkService
         Shan = TMEXLIB.TMExtendedStartSession(TStart, TProt, Nothing)
         If ErrChShan() = -1 Then Exit Function
         tempErr = TMEXLIB.TMSetup(Shan)
-        If ErrChSetup(tempErr) = -1 Then Exit Function
+        If ErrChSetup(tempErr) = -1 Then tempErr = TMEXLIB.TMEndSession(Shan) : Exit Function
         'устанавливаем вначальное состояние открытых устройств
         intErr = NodeScan(frmTopTree.trvTop.Nodes(0))
 
@@ -70,7 +70,7 @@ Module NetworkService
                     'отфильтровать по существующим
                     'занести все в список
                     devCp = CoupWorks(xNode)
-                    If ErrChCoupWorks(devCp, xNode) = -1 Then Exit Function
+                    If ErrChCoupWorks(devCp, xNode) = -1 Then Return -1
                     tempInt = OpenAll()
                     If tempInt = -1 Then Return -1
 
