@@ -510,8 +510,7 @@ Module MinMode
 
                 ProjectFilename = My.Settings.stFileToLoad
                 OpenFileF(My.Settings.stFileToLoad, False)
-                If ProjectFilename <> "" Then mdiMain.Text = My.Settings.stFileToLoad
-                If ProjectFilename = "" Then loadState = -1
+                If ProjectFilename <> "" Then mdiMain.Text = My.Settings.stFileToLoad Else loadState = -1
 
                 If loadState = -1 Then Exit Sub
             Else

@@ -224,11 +224,12 @@ psihexit:
                 Pam = (Ie - t) * 1000 / ((2442 + 2 * t))
                 While Tc > Pam
                     b = t
+                    Dim gap As Double = Tc - Pam
                     t = t - Er
                     Tc = DmaxCount(t)
                     Pam = (Ie - t) * 1000 / ((2442 + 2 * t))
                     ' Below the curve's lowest point the gap can widen again and no lower probe closes it.
-                    If Tc - Pam >= DmaxCount(b) - (Ie - b) * 1000 / ((2442 + 2 * b)) Then Return b
+                    If Tc - Pam >= gap Then Return b
                 End While
                 Er = Er / 10
                 n = n + 1
