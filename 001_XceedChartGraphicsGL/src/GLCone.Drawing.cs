@@ -82,9 +82,9 @@ namespace Xceed.Chart.GraphicsGL
 					float fCos = (float)Math.Cos(fAngle);
 					float fSin = (float)Math.Sin(fAngle);
 
-					cy(&vNormal, fHeight * fRadiusZ * fCos, fNormalY, -fHeight * fRadiusX * fSin);
-					dh(&vNormal);
-					dl(&vNormal);
+					SetVector(&vNormal, fHeight * fRadiusZ * fCos, fNormalY, -fHeight * fRadiusX * fSin);
+					NormalizeVector(&vNormal);
+					EmitNormal(&vNormal);
 
 					if (nCorner == 0)
 						glVertex3f(vCenter.x, fApexY, vCenter.z);

@@ -114,10 +114,10 @@ namespace Xceed.Chart.GraphicsGL
         float fX = Math.Min ( Math.Max ( arrX[k], r->x2 ), r->x4 );
         float fZ = Math.Min ( Math.Max ( arrZ[k], r->z4 ), r->z2 );
 
-        cy ( v + k, arrX[k], r->y5, arrZ[k] );
-        cy ( v + k + 8, fX, r->y6, fZ );
-        cy ( v + k + 16, arrX[k], r->y2, arrZ[k] );
-        cy ( v + k + 24, fX, r->y1, fZ );
+        SetVector ( v + k, arrX[k], r->y5, arrZ[k] );
+        SetVector ( v + k + 8, fX, r->y6, fZ );
+        SetVector ( v + k + 16, arrX[k], r->y2, arrZ[k] );
+        SetVector ( v + k + 24, fX, r->y1, fZ );
       }
     }
 
@@ -134,24 +134,24 @@ namespace Xceed.Chart.GraphicsGL
 
         GL.glBegin ( GL_LINE_LOOP );
         for ( int k = 0; k < 8; k++ )
-          dk ( v + nLoop + k );
+          EmitVertex ( v + nLoop + k );
         GL.glEnd();
       }
 
       GL.glBegin ( GL_LINES );
       for ( int k = 0; k < 8; k++ )
       {
-        dk ( v + k );
-        dk ( v + k + 16 );
+        EmitVertex ( v + k );
+        EmitVertex ( v + k + 16 );
         if ( r->fRightEdge > 0 )
         {
-          dk ( v + k );
-          dk ( v + k + 8 );
+          EmitVertex ( v + k );
+          EmitVertex ( v + k + 8 );
         }
         if ( r->fBottomEdge > 0 )
         {
-          dk ( v + k + 16 );
-          dk ( v + k + 24 );
+          EmitVertex ( v + k + 16 );
+          EmitVertex ( v + k + 24 );
         }
       }
       GL.glEnd();

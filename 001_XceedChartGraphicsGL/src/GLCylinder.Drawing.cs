@@ -101,7 +101,7 @@ namespace Xceed.Chart.GraphicsGL
 		{
 			GLInternalVector v1, v2, v3;
 
-			cy(&v1, vCenter.x - vDimensions.x * 0.5f, vCenter.y - vDimensions.y * 0.5f, vDimensions.z * 0.5f + vCenter.z);
+			SetVector(&v1, vCenter.x - vDimensions.x * 0.5f, vCenter.y - vDimensions.y * 0.5f, vDimensions.z * 0.5f + vCenter.z);
 			v2 = v1;
 			v3 = v1;
 

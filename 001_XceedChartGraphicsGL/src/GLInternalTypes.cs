@@ -4,7 +4,7 @@ namespace Xceed.Chart.GraphicsGL
 {
 	/// <summary>
 	/// x, y, z packed in 12 bytes, so arrays of it go straight to glVertexPointer and
-	/// glNormalPointer. The Module1 helpers cr..ds are its members.
+	/// glNormalPointer. The vector helpers of Module1 (SetVector, EmitVertex, ...) are its members.
 	/// </summary>
 	[StructLayout(LayoutKind.Sequential)]
 	public struct GLInternalVector
@@ -28,7 +28,7 @@ namespace Xceed.Chart.GraphicsGL
 	}
 
 	/// <summary>
-	/// The plane Ax + By + Cz + D = 0, written by Module1.di in the order glTexGenfv reads.
+	/// The plane Ax + By + Cz + D = 0, written by Module1.GetPlaneValues in the order glTexGenfv reads.
 	/// </summary>
 	[StructLayout(LayoutKind.Sequential)]
 	public struct GLPlane
@@ -47,7 +47,7 @@ namespace Xceed.Chart.GraphicsGL
 
 	/// <summary>
 	/// The slab of an intersected primitive: its bottom and top heights, the half-widths at the
-	/// top (Mul*1) and bottom (Mul*2) cuts, and the texture mapping flags tested by Module1.dp/dq.
+	/// top (Mul*1) and bottom (Mul*2) cuts, and the texture mapping flags tested by Module1.HasUV/HasUtVt.
 	/// </summary>
 	[StructLayout(LayoutKind.Sequential)]
 	public struct GLIntersectedPrimitiveInfo
@@ -99,7 +99,7 @@ namespace Xceed.Chart.GraphicsGL
 	}
 
 	/// <summary>
-	/// Converts colours as the texture import modes ask: Module1.cu gives the grey level.
+	/// Converts colours as the texture import modes ask: Module1.ToGrayScale gives the grey level.
 	/// </summary>
 	[StructLayout(LayoutKind.Sequential)]
 	public struct GLColorConverter
@@ -108,7 +108,7 @@ namespace Xceed.Chart.GraphicsGL
 		{
 			if (nMode == GLTextureImportMode.timRGB)
 				return;
-			Module1.cu(*pRed, *pGreen, *pBlue, pRed, pGreen, pBlue);
+			Module1.ToGrayScale(*pRed, *pGreen, *pBlue, pRed, pGreen, pBlue);
 			if (nMode == GLTextureImportMode.timGrayScaleInvert)
 			{
 				*pRed = (byte)(255 - *pRed);

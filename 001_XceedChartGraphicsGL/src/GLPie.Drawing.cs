@@ -43,7 +43,7 @@ namespace Xceed.Chart.GraphicsGL
 
 			for (int nSide = 0; nSide < 2; nSide++)
 			{
-				cr(&v1, ref Center);
+				SetVector(&v1, ref Center);
 				GetVectorFromAngle(&v3, (nSide == 0) ? m_fBeginAngle : m_fEndAngle);
 				SetOuterSidesTextureFace(&v1, &v2, &v3);
 				DrawInnerSide((nSide == 0) ? m_fBeginAngle : m_fEndAngle, nSide == 0);

@@ -54,7 +54,7 @@ namespace Xceed.Chart.GraphicsGL
 		/// </summary>
 		protected unsafe float GetCorner(int k, GLInternalVector* vc, float fY, GLSmoothBarRenderInfo* r)
 		{
-			cy(vc, (k < 2) ? r->x3 : r->x2, fY, (k == 0 || k == 3) ? r->z2 : r->z3);
+			SetVector(vc, (k < 2) ? r->x3 : r->x2, fY, (k == 0 || k == 3) ? r->z2 : r->z3);
 			return (k + 3) * (float)Math.PI * 0.5f;
 		}
 
@@ -72,7 +72,7 @@ namespace Xceed.Chart.GraphicsGL
 			BackFace(r);
 			Module1.glEnd();
 
-			cy(&vd, r->fRadius, 0, r->fRadius);
+			SetVector(&vd, r->fRadius, 0, r->fRadius);
 			for(int k = 0; k < 4; k++)
 			{
 				float fAngle = GetCorner(k, &vc, 0, r);
@@ -86,16 +86,16 @@ namespace Xceed.Chart.GraphicsGL
 
 			if(r->fTopHeight > 0)
 			{
-				cy(&vd, 0, r->fTopHeight, r->fRadius);
-				cy(&vc, 0, r->y3, r->z2);
+				SetVector(&vd, 0, r->fTopHeight, r->fRadius);
+				SetVector(&vc, 0, r->y3, r->z2);
 				DrawXTube(fQuarter, fQuarter * 2, &vc, &vd, r);
 				vc.z = r->z3;
 				DrawXTube(0, fQuarter, &vc, &vd, r);
 			}
 			if(r->fBottomHeight > 0)
 			{
-				cy(&vd, 0, r->fBottomHeight, r->fRadius);
-				cy(&vc, 0, r->y2, r->z2);
+				SetVector(&vd, 0, r->fBottomHeight, r->fRadius);
+				SetVector(&vc, 0, r->y2, r->z2);
 				DrawXTube(fQuarter * 2, fQuarter * 3, &vc, &vd, r);
 				vc.z = r->z3;
 				DrawXTube(fQuarter * 3, fQuarter * 4, &vc, &vd, r);
@@ -117,16 +117,16 @@ namespace Xceed.Chart.GraphicsGL
 
 			if(r->fTopHeight > 0)
 			{
-				cy(&vd, r->fRadius, r->fTopHeight, 0);
-				cy(&vc, r->x3, r->y3, 0);
+				SetVector(&vd, r->fRadius, r->fTopHeight, 0);
+				SetVector(&vc, r->x3, r->y3, 0);
 				DrawZTube(0, fQuarter, &vc, &vd, r);
 				vc.x = r->x2;
 				DrawZTube(fQuarter, fQuarter * 2, &vc, &vd, r);
 			}
 			if(r->fBottomHeight > 0)
 			{
-				cy(&vd, r->fRadius, r->fBottomHeight, 0);
-				cy(&vc, r->x2, r->y2, 0);
+				SetVector(&vd, r->fRadius, r->fBottomHeight, 0);
+				SetVector(&vc, r->x2, r->y2, 0);
 				DrawZTube(fQuarter * 2, fQuarter * 3, &vc, &vd, r);
 				vc.x = r->x3;
 				DrawZTube(fQuarter * 3, fQuarter * 4, &vc, &vd, r);

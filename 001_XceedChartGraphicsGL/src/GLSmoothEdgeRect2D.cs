@@ -34,7 +34,7 @@ namespace Xceed.Chart.GraphicsGL
       pRectangle.RenderNoTextureUpdate( RectangleF.FromLTRB( rc.Left, rc.Top + fRadius, rc.Left + fRadius, rc.Bottom - fRadius ), Center.z );
       pRectangle.RenderNoTextureUpdate( RectangleF.FromLTRB( rc.Right - fRadius, rc.Top + fRadius, rc.Right, rc.Bottom - fRadius ), Center.z );
 
-      Module1.cy( &vc, rc.Right - fRadius, rc.Top + fRadius, Center.z );
+      Module1.SetVector( &vc, rc.Right - fRadius, rc.Top + fRadius, Center.z );
       DrawCircleSegment( &vc, 0, (float)Math.PI * 0.5f, fIncrement, fRadius );
       vc.x = rc.Left + fRadius;
       DrawCircleSegment( &vc, (float)Math.PI * 0.5f, (float)Math.PI, fIncrement, fRadius );
@@ -51,7 +51,7 @@ namespace Xceed.Chart.GraphicsGL
       float fIncrement = GetIncrementAngleFromLOD();
       GLInternalVector vc;
 
-      Module1.cy( &vc, Center.x + Dimensions.x * 0.5f - fRadius, Center.y - Dimensions.y * 0.5f + fRadius, Center.z );
+      Module1.SetVector( &vc, Center.x + Dimensions.x * 0.5f - fRadius, Center.y - Dimensions.y * 0.5f + fRadius, Center.z );
       Module1.glBegin( Module1.GL_LINE_LOOP );
       DrawBorderSegment( &vc, 0, (float)Math.PI * 0.5f, fIncrement, fRadius );
       vc.x = Center.x - Dimensions.x * 0.5f + fRadius;

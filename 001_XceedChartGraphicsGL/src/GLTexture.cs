@@ -89,20 +89,20 @@ namespace Xceed.Chart.GraphicsGL
 			float fLength;
 
 			// s grows from 0 at v1 to the image's right edge at v3.
-			Module1.cy(&vecAxis, v3->x - v1->x, v3->y - v1->y, v3->z - v1->z);
-			fLength = Module1.dg(&vecAxis);
-			Module1.ds(&vecAxis, m_nImageWidth / (float)m_nTextureWidth / (fLength * fLength));
-			Module1.cw(Module1.cv(&plane), &vecAxis, v1);
-			Module1.di(&plane, arrPlane);
+			Module1.SetVector(&vecAxis, v3->x - v1->x, v3->y - v1->y, v3->z - v1->z);
+			fLength = Module1.VectorLength(&vecAxis);
+			Module1.ScaleVector(&vecAxis, m_nImageWidth / (float)m_nTextureWidth / (fLength * fLength));
+			Module1.SetPlane(Module1.InitPlane(&plane), &vecAxis, v1);
+			Module1.GetPlaneValues(&plane, arrPlane);
 			Module1.glTexGeni(0x2000/*GL_S*/, 0x2500/*GL_TEXTURE_GEN_MODE*/, 0x2401/*GL_OBJECT_LINEAR*/);
 			Module1.glTexGenfv(0x2000/*GL_S*/, 0x2501/*GL_OBJECT_PLANE*/, arrPlane);
 
 			// t grows from 0 (the top row) at v2 to the image's bottom row at v1.
-			Module1.cy(&vecAxis, v1->x - v2->x, v1->y - v2->y, v1->z - v2->z);
-			fLength = Module1.dg(&vecAxis);
-			Module1.ds(&vecAxis, m_nImageHeight / (float)m_nTextureHeight / (fLength * fLength));
-			Module1.cw(&plane, &vecAxis, v2);
-			Module1.di(&plane, arrPlane);
+			Module1.SetVector(&vecAxis, v1->x - v2->x, v1->y - v2->y, v1->z - v2->z);
+			fLength = Module1.VectorLength(&vecAxis);
+			Module1.ScaleVector(&vecAxis, m_nImageHeight / (float)m_nTextureHeight / (fLength * fLength));
+			Module1.SetPlane(&plane, &vecAxis, v2);
+			Module1.GetPlaneValues(&plane, arrPlane);
 			Module1.glTexGeni(0x2001/*GL_T*/, 0x2500/*GL_TEXTURE_GEN_MODE*/, 0x2401/*GL_OBJECT_LINEAR*/);
 			Module1.glTexGenfv(0x2001/*GL_T*/, 0x2501/*GL_OBJECT_PLANE*/, arrPlane);
 		}
@@ -110,9 +110,9 @@ namespace Xceed.Chart.GraphicsGL
 		public unsafe void SetTextureGenerationPlanes(ref Vector v1, ref Vector v2, ref Vector v3)
 		{
 			GLInternalVector vec1, vec2, vec3;
-			Module1.cr(&vec1, ref v1);
-			Module1.cr(&vec2, ref v2);
-			Module1.cr(&vec3, ref v3);
+			Module1.SetVector(&vec1, ref v1);
+			Module1.SetVector(&vec2, ref v2);
+			Module1.SetVector(&vec3, ref v3);
 			SetTextureGenerationPlanes(&vec1, &vec2, &vec3);
 		}
 

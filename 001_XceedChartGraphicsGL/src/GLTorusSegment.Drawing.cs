@@ -34,8 +34,8 @@ namespace Xceed.Chart.GraphicsGL
       float fElevationSin = (float)Math.Sin( fElevation );
       float fRadius = m_fRadius2 * fElevationCos + m_fRadius1;
 
-      cy( n, fElevationCos * fCos, fElevationCos * fSin, -fElevationSin );
-      cy( v, fRadius * fCos + Center.x, fRadius * fSin + Center.y, Center.z - m_fRadius2 * fElevationSin );
+      SetVector( n, fElevationCos * fCos, fElevationCos * fSin, -fElevationSin );
+      SetVector( v, fRadius * fCos + Center.x, fRadius * fSin + Center.y, Center.z - m_fRadius2 * fElevationSin );
     }
 
     /// <summary>
@@ -59,11 +59,11 @@ namespace Xceed.Chart.GraphicsGL
       for( int i = 0; i <= nSteps; i++ )
       {
         GetTorusVector( &v, &n, fEndAngle, fStep * i + m_fElevationAngleBegin );
-        dl( &n );
-        dk( &v );
+        EmitNormal( &n );
+        EmitVertex( &v );
         GetTorusVector( &v, &n, fBeginAngle, fStep * i + m_fElevationAngleBegin );
-        dl( &n );
-        dk( &v );
+        EmitNormal( &n );
+        EmitVertex( &v );
       }
       glEnd();
     }
@@ -100,7 +100,7 @@ namespace Xceed.Chart.GraphicsGL
       for( int i = 0; i <= nSteps; i++ )
       {
         GetTorusVector( &v, &n, fAngle, bBegin ? m_fElevationAngleEnd - fStep * i : fStep * i + m_fElevationAngleBegin );
-        dk( &v );
+        EmitVertex( &v );
       }
       glEnd();
     }
@@ -123,10 +123,10 @@ namespace Xceed.Chart.GraphicsGL
       float fInner = m_fRadius1 - m_fRadius2;
       float fOuter = m_fRadius1 + m_fRadius2;
 
-      cy( &v1, fInner * fCos + Center.x, fInner * fSin + Center.y, Center.z - m_fRadius2 );
+      SetVector( &v1, fInner * fCos + Center.x, fInner * fSin + Center.y, Center.z - m_fRadius2 );
       v2 = v1;
       v2.z += m_fRadius2 * 2;
-      cy( &v3, fOuter * fCos + Center.x, fOuter * fSin + Center.y, Center.z - m_fRadius2 );
+      SetVector( &v3, fOuter * fCos + Center.x, fOuter * fSin + Center.y, Center.z - m_fRadius2 );
 
       m_pDevice.CurrentTexture.SetTextureGenerationPlanes( &v1, &v2, &v3 );
     }
@@ -151,7 +151,7 @@ namespace Xceed.Chart.GraphicsGL
           for( int i = 0; i <= nSteps; i++ )
           {
             GetTorusVector( &v, &n, ( nTap == 0 ) ? m_fBeginAngle : m_fEndAngle, fStep * i + m_fElevationAngleBegin );
-            dk( &v );
+            EmitVertex( &v );
           }
           glEnd();
         }
@@ -165,7 +165,7 @@ namespace Xceed.Chart.GraphicsGL
           for( int i = 0; i <= nAngleSteps; i++ )
           {
             GetTorusVector( &v, &n, fAngleStep * i + m_fBeginAngle, ( nRim == 0 ) ? m_fElevationAngleBegin : m_fElevationAngleEnd );
-            dk( &v );
+            EmitVertex( &v );
           }
           glEnd();
         }

@@ -21,7 +21,7 @@ namespace Xceed.Chart.GraphicsGL
 		/// ending exactly at AngleEndV. Normals are the unit positions, and the faces wind
 		/// counterclockwise seen from outside. Centre and size come from the current transform.
 		/// </summary>
-		public static unsafe void dw(GLSphereSegment* segment, float fIncrementAngle, float fBeginU, float fEndU)
+		public static unsafe void DrawSphereStrip(GLSphereSegment* segment, float fIncrementAngle, float fBeginU, float fEndU)
 		{
 			GLInternalVector vector;
 			float fV = segment->AngleStartV;
@@ -32,12 +32,12 @@ namespace Xceed.Chart.GraphicsGL
 				if (fV > segment->AngleEndV)
 					fV = segment->AngleEndV;
 
-				Module1.cy(&vector, (float)(Math.Cos(fV) * Math.Cos(fBeginU)), (float)Math.Sin(fV), (float)(-Math.Cos(fV) * Math.Sin(fBeginU)));
-				Module1.dl(&vector);
-				Module1.dk(&vector);
-				Module1.cy(&vector, (float)(Math.Cos(fV) * Math.Cos(fEndU)), (float)Math.Sin(fV), (float)(-Math.Cos(fV) * Math.Sin(fEndU)));
-				Module1.dl(&vector);
-				Module1.dk(&vector);
+				Module1.SetVector(&vector, (float)(Math.Cos(fV) * Math.Cos(fBeginU)), (float)Math.Sin(fV), (float)(-Math.Cos(fV) * Math.Sin(fBeginU)));
+				Module1.EmitNormal(&vector);
+				Module1.EmitVertex(&vector);
+				Module1.SetVector(&vector, (float)(Math.Cos(fV) * Math.Cos(fEndU)), (float)Math.Sin(fV), (float)(-Math.Cos(fV) * Math.Sin(fEndU)));
+				Module1.EmitNormal(&vector);
+				Module1.EmitVertex(&vector);
 
 				if (fV >= segment->AngleEndV)
 					break;

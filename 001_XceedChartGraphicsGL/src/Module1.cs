@@ -382,12 +382,12 @@ namespace Xceed.Chart.GraphicsGL
 		/// Returns the pointer unchanged, so a call can sit inside an expression without the
 		/// structure being touched.
 		/// </summary>
-		unsafe public static GLColorConverter* cm(GLColorConverter* converter)
+		unsafe public static GLColorConverter* InitColorConverter(GLColorConverter* converter)
 		{
 			return converter;
 		}
 
-		public static unsafe void cn(GLInternalColor* color)
+		public static unsafe void ZeroColor(GLInternalColor* color)
 		{
 			color->Red = 0f;
 			color->Green = 0f;
@@ -399,7 +399,7 @@ namespace Xceed.Chart.GraphicsGL
 		/// Clamps a channel value to the byte range 0–255. NaN fails both comparisons, so it is
 		/// returned unchanged.
 		/// </summary>
-		public static float co(float fValue)
+		public static float ClampColorChannel(float fValue)
 		{
 			float result;
 			if (fValue < 0f)
@@ -417,7 +417,7 @@ namespace Xceed.Chart.GraphicsGL
 		/// <summary>
 		/// Zeroes all four channels and returns the same pointer, so the call can be chained.
 		/// </summary>
-		unsafe public static GLInternalColor* cp(GLInternalColor* color)
+		unsafe public static GLInternalColor* InitColor(GLInternalColor* color)
 		{
 			color->Red = 0f;
 			color->Green = 0f;
@@ -430,7 +430,7 @@ namespace Xceed.Chart.GraphicsGL
 		/// Stores the channels exactly as given, with no clamping. Callers choose whether the
 		/// values are on a 0–1 or a 0–255 scale.
 		/// </summary>
-		unsafe public static GLInternalColor* cp(GLInternalColor* color, float Red, float Green, float Blue, float Alpha)
+		unsafe public static GLInternalColor* InitColor(GLInternalColor* color, float Red, float Green, float Blue, float Alpha)
 		{
 			color->Red = Red;
 			color->Green = Green;
@@ -439,14 +439,14 @@ namespace Xceed.Chart.GraphicsGL
 			return color;
 		}
 
-		public static unsafe void cr(GLInternalVector* vector, ref Vector rFrom)
+		public static unsafe void SetVector(GLInternalVector* vector, ref Vector rFrom)
 		{
 			vector->x = rFrom.x;
 			vector->y = rFrom.y;
 			vector->z = rFrom.z;
 		}
 
-		unsafe public static GLJitterOffsetManager* cs(GLJitterOffsetManager* manager)
+		unsafe public static GLJitterOffsetManager* InitJitterOffsetManager(GLJitterOffsetManager* manager)
 		{
 			return manager;
 		}
@@ -457,7 +457,7 @@ namespace Xceed.Chart.GraphicsGL
 		/// gives length √(3·255²) ≈ 441.7, and after the two factors the result is about 255. Black
 		/// gives 0.
 		/// </summary>
-		public static unsafe void cu(byte nRed, byte nGreen, byte nBlue, byte* nGSRed, byte* nGSGreen, byte* nGSBlue)
+		public static unsafe void ToGrayScale(byte nRed, byte nGreen, byte nBlue, byte* nGSRed, byte* nGSGreen, byte* nGSBlue)
 		{
 			int num = (int)nRed;
 			int num2 = (int)nGreen;
@@ -478,7 +478,7 @@ namespace Xceed.Chart.GraphicsGL
 			return Module1.GetObjectA(h, c, pv);
 		}
 
-		unsafe public static GLPlane* cv(GLPlane* plane)
+		unsafe public static GLPlane* InitPlane(GLPlane* plane)
 		{
 			return plane;
 		}
@@ -489,7 +489,7 @@ namespace Xceed.Chart.GraphicsGL
 		/// (0,0,5) gives D = -5, which is the plane z = 5. The normal is not normalised here, so A,
 		/// B and C keep whatever length it has.
 		/// </summary>
-		unsafe public static void cw(GLPlane* plane, GLInternalVector* vecNormal, GLInternalVector* vecPoint)
+		unsafe public static void SetPlane(GLPlane* plane, GLInternalVector* vecNormal, GLInternalVector* vecPoint)
 		{
 			plane->A = vecNormal->x;
 			plane->B = vecNormal->y;
@@ -514,14 +514,14 @@ namespace Xceed.Chart.GraphicsGL
 			return Module1.GetTextMetricsA(hdc, lptm);
 		}
 
-		public static unsafe void cy(GLInternalVector* vector, float x, float y, float z)
+		public static unsafe void SetVector(GLInternalVector* vector, float x, float y, float z)
 		{
 			vector->x = x;
 			vector->y = y;
 			vector->z = z;
 		}
 
-		public static unsafe void cz(GLInternalVector* vector)
+		public static unsafe void ZeroVector(GLInternalVector* vector)
 		{
 			vector->x = 0f;
 			vector->y = 0f;
@@ -532,7 +532,7 @@ namespace Xceed.Chart.GraphicsGL
 		/// Copies component by component. Passing the same pointer for both arguments leaves the
 		/// vector unchanged.
 		/// </summary>
-		unsafe public static GLInternalVector* da(GLInternalVector* vector, GLInternalVector* rSource)
+		unsafe public static GLInternalVector* CopyVector(GLInternalVector* vector, GLInternalVector* rSource)
 		{
 			vector->x = rSource->x;
 			vector->y = rSource->y;
@@ -543,7 +543,7 @@ namespace Xceed.Chart.GraphicsGL
 		/// <summary>
 		/// Adds rWith into vector in place and returns vector, so calls can be chained.
 		/// </summary>
-		unsafe public static GLInternalVector* dd(GLInternalVector* vector, GLInternalVector* rWith)
+		unsafe public static GLInternalVector* AddVector(GLInternalVector* vector, GLInternalVector* rWith)
 		{
 			vector->x = rWith->x + vector->x;
 			vector->y = rWith->y + vector->y;
@@ -554,7 +554,7 @@ namespace Xceed.Chart.GraphicsGL
 		/// <summary>
 		/// Euclidean length, computed in float before widening to double for the square root.
 		/// </summary>
-		unsafe public static float dg(GLInternalVector* vector)
+		unsafe public static float VectorLength(GLInternalVector* vector)
 		{
 			return (float)Math.Sqrt((double)(vector->x * vector->x + vector->y * vector->y + vector->z * vector->z));
 		}
@@ -564,7 +564,7 @@ namespace Xceed.Chart.GraphicsGL
 		/// vector is left unchanged rather than divided by zero. Worked example: (3,4,0) with
 		/// length 2 becomes (1.2, 1.6, 0). A negative fUnitLength reverses the direction.
 		/// </summary>
-		public static unsafe void dh(GLInternalVector* vector, float fUnitLength)
+		public static unsafe void NormalizeVector(GLInternalVector* vector, float fUnitLength)
 		{
 			float num = vector->x * vector->x + vector->y * vector->y + vector->z * vector->z;
 			float num2 = (float)Math.Sqrt((double)num);
@@ -580,7 +580,7 @@ namespace Xceed.Chart.GraphicsGL
 		/// <summary>
 		/// Writes A, B, C, D in that order. arrValues must have room for four floats.
 		/// </summary>
-		public static unsafe void di(GLPlane* plane, float* arrValues)
+		public static unsafe void GetPlaneValues(GLPlane* plane, float* arrValues)
 		{
 			arrValues[0] = plane->A;
 			arrValues[1] = plane->B;
@@ -591,7 +591,7 @@ namespace Xceed.Chart.GraphicsGL
 		/// <summary>
 		/// Sets only x and y. z keeps its previous value.
 		/// </summary>
-		public static unsafe void dj(GLInternalVector* vector, float x, float y)
+		public static unsafe void SetVectorXY(GLInternalVector* vector, float x, float y)
 		{
 			vector->x = x;
 			vector->y = y;
@@ -600,7 +600,7 @@ namespace Xceed.Chart.GraphicsGL
 		/// <summary>
 		/// Emits a vertex through glVertex3f, so it is only meaningful between glBegin and glEnd.
 		/// </summary>
-		public static unsafe void dk(GLInternalVector* vector)
+		public static unsafe void EmitVertex(GLInternalVector* vector)
 		{
 			Module1.glVertex3f(vector->x, vector->y, vector->z);
 		}
@@ -609,7 +609,7 @@ namespace Xceed.Chart.GraphicsGL
 		/// Sets the current normal. It must be called before the vertex it should apply to, because
 		/// GL attaches the current normal at each glVertex call.
 		/// </summary>
-		public static unsafe void dl(GLInternalVector* vector)
+		public static unsafe void EmitNormal(GLInternalVector* vector)
 		{
 			Module1.glNormal3f(vector->x, vector->y, vector->z);
 		}
@@ -619,7 +619,7 @@ namespace Xceed.Chart.GraphicsGL
 		/// Worked example: A = (1,0,0), B = (0,1,0) gives (0,0,1). The destination must not alias
 		/// vA or vB, because x is overwritten before y and z read from the inputs.
 		/// </summary>
-		public static unsafe void dm(GLInternalVector* vector, GLInternalVector* vA, GLInternalVector* vB)
+		public static unsafe void CrossProduct(GLInternalVector* vector, GLInternalVector* vA, GLInternalVector* vB)
 		{
 			vector->x = vB->z * vA->y - vA->z * vB->y;
 			vector->y = vA->z * vB->x - vA->x * vB->z;
@@ -630,7 +630,7 @@ namespace Xceed.Chart.GraphicsGL
 		/// Scales the vector to unit length. A zero-length vector is left as it is, so callers may
 		/// still receive (0,0,0) back.
 		/// </summary>
-		public static unsafe void dh(GLInternalVector* vector)
+		public static unsafe void NormalizeVector(GLInternalVector* vector)
 		{
 			float num = vector->x * vector->x + vector->y * vector->y + vector->z * vector->z;
 			float num2 = (float)Math.Sqrt((double)num);
@@ -647,16 +647,16 @@ namespace Xceed.Chart.GraphicsGL
 		/// True only when both U and V are non-zero. A negative value counts as set.
 		/// </summary>
 		[return: MarshalAs(UnmanagedType.U1)]
-		unsafe public static bool dp(GLIntersectedPrimitiveInfo* info)
+		unsafe public static bool HasUV(GLIntersectedPrimitiveInfo* info)
 		{
 			return info->U != 0f && info->V != 0f;
 		}
 
 		/// <summary>
-		/// Same test as dp, applied to the Ut and Vt pair.
+		/// Same test as HasUV, applied to the Ut and Vt pair.
 		/// </summary>
 		[return: MarshalAs(UnmanagedType.U1)]
-		unsafe public static bool dq(GLIntersectedPrimitiveInfo* info)
+		unsafe public static bool HasUtVt(GLIntersectedPrimitiveInfo* info)
 		{
 			return info->Ut != 0f && info->Vt != 0f;
 		}
@@ -666,7 +666,7 @@ namespace Xceed.Chart.GraphicsGL
 		/// goes into a temporary because the new y still needs the old x. Worked example: (1,0)
 		/// rotated by π/2 becomes (0,1).
 		/// </summary>
-		public static unsafe void dr(GLInternalVector* vector, float fAngle)
+		public static unsafe void RotateVectorZ(GLInternalVector* vector, float fAngle)
 		{
 			float num = (float)Math.Cos((double)fAngle);
 			float num2 = (float)Math.Sin((double)fAngle);
@@ -683,7 +683,7 @@ namespace Xceed.Chart.GraphicsGL
 		/// the same pointer for both would corrupt y; use the one-argument overload for in-place
 		/// rotation.
 		/// </summary>
-		public static unsafe void dr(GLInternalVector* vector, GLInternalVector* v, float fAngle)
+		public static unsafe void RotateVectorZ(GLInternalVector* vector, GLInternalVector* v, float fAngle)
 		{
 			float num = (float)Math.Cos((double)fAngle);
 			float num2 = (float)Math.Sin((double)fAngle);
@@ -696,7 +696,7 @@ namespace Xceed.Chart.GraphicsGL
 		/// Scales all three components in place. A factor of 0 produces the zero vector, which the
 		/// normalising methods then leave untouched.
 		/// </summary>
-		unsafe public static GLInternalVector* ds(GLInternalVector* vector, float fMul)
+		unsafe public static GLInternalVector* ScaleVector(GLInternalVector* vector, float fMul)
 		{
 			vector->x *= fMul;
 			vector->y *= fMul;
@@ -704,26 +704,26 @@ namespace Xceed.Chart.GraphicsGL
 			return vector;
 		}
 
-		public static unsafe void dt(GLSphereSegment* segment, float fStart, float fEnd)
+		public static unsafe void SetSegmentAnglesU(GLSphereSegment* segment, float fStart, float fEnd)
 		{
 			segment->AngleStartU = fStart;
 			segment->AngleEndU = fEnd;
 		}
 
-		public static unsafe void du(GLSphereSegment* segment, float fStart, float fEnd)
+		public static unsafe void SetSegmentAnglesV(GLSphereSegment* segment, float fStart, float fEnd)
 		{
 			segment->AngleStartV = fStart;
 			segment->AngleEndV = fEnd;
 		}
 
 		/// <summary>
-		/// Walks the U range in steps of fIncrementAngle and hands each strip to dw. The final call
+		/// Walks the U range in steps of fIncrementAngle and hands each strip to DrawSphereStrip. The final call
 		/// always closes the range exactly at AngleEndU, so a last, shorter strip is still drawn.
 		/// Worked example: start 0, end 1, step 0.3 gives the strips (0, 0.3), (0.3, 0.6), (0.6,
 		/// 0.9) and (0.9, 1). If start + step is already at or past the end, only the single strip
 		/// from start to AngleEndU is drawn.
 		/// </summary>
-		public static unsafe void dv(GLSphereSegment* segment, float fIncrementAngle)
+		public static unsafe void DrawSphereSegment(GLSphereSegment* segment, float fIncrementAngle)
 		{
 			float num = segment->AngleStartU;
 			float num2 = num + fIncrementAngle;
@@ -731,7 +731,7 @@ namespace Xceed.Chart.GraphicsGL
 			{
 				do
 				{
-					Module1.dw(segment, fIncrementAngle, num, num2);
+					Module1.DrawSphereStrip(segment, fIncrementAngle, num, num2);
 					num = num2;
 					num2 = num2 + fIncrementAngle;
 				}
@@ -739,14 +739,14 @@ namespace Xceed.Chart.GraphicsGL
 			}
 			// Runs after the loop on every path, covering the remainder from the last full step up
 			// to the exact end angle.
-			Module1.dw(segment, fIncrementAngle, num, segment->AngleEndU);
+			Module1.DrawSphereStrip(segment, fIncrementAngle, num, segment->AngleEndU);
 		}
 
 		/// <summary>
 		/// Only red, green and blue are passed on. The alpha channel of color is ignored and GL's
 		/// current alpha is left as it was.
 		/// </summary>
-		public static unsafe void dx(GLInternalColor* color)
+		public static unsafe void EmitColor(GLInternalColor* color)
 		{
 			Module1.glColor3f(color->Red, color->Green, color->Blue);
 		}

@@ -89,9 +89,9 @@ public class GLBar : GLAxisParallelPrimitive
 				}
 
 				glBegin(7/*GL_QUADS*/);
-				dl(m_pBarNormalVectors + nFace);
+				EmitNormal(m_pBarNormalVectors + nFace);
 				for (int i = 0; i < 4; i++)
-					dk(v + m_pBarVertexIndices[nFace * 4 + i]);
+					EmitVertex(v + m_pBarVertexIndices[nFace * 4 + i]);
 				glEnd();
 			}
 		}
@@ -122,7 +122,7 @@ public class GLBar : GLAxisParallelPrimitive
 			{
 				glBegin((nFace % 2 == 0) ? GL_LINE_LOOP : GL_LINES);
 				for (int i = 0; i < 4; i++)
-					dk(v + m_pBarVertexIndices[nFace * 4 + i]);
+					EmitVertex(v + m_pBarVertexIndices[nFace * 4 + i]);
 				glEnd();
 			}
 		}
@@ -267,14 +267,14 @@ public class GLPyramid : GLAxisParallelPrimitive
     {
         glBegin(GL_LINE_LOOP);
         for (int i = 0; i < 4; i++)
-            dk(v + i);
+            EmitVertex(v + i);
         glEnd();
 
         glBegin(GL_LINES);
         for (int i = 0; i < 4; i++)
         {
-            dk(v + i);
-            dk(v + 4);
+            EmitVertex(v + i);
+            EmitVertex(v + 4);
         }
         glEnd();
     }
@@ -289,7 +289,7 @@ public class GLPyramid : GLAxisParallelPrimitive
     {
         GLInternalVector vNormal;
 
-        cz(&vNormal);
+        ZeroVector(&vNormal);
         for (int i = 0; i < arrCorners.Length; i++)
         {
             GLInternalVector* p = v + arrCorners[i];
@@ -299,7 +299,7 @@ public class GLPyramid : GLAxisParallelPrimitive
             vNormal.y += (p->z - q->z) * (p->x + q->x);
             vNormal.z += (p->x - q->x) * (p->y + q->y);
         }
-        dh(&vNormal);
+        NormalizeVector(&vNormal);
 
         if (pDevice.CurrentTexture != null)
         {
@@ -308,9 +308,9 @@ public class GLPyramid : GLAxisParallelPrimitive
         }
 
         glBegin(9/*GL_POLYGON*/);
-        dl(&vNormal);
+        EmitNormal(&vNormal);
         for (int i = 0; i < arrCorners.Length; i++)
-            dk(v + arrCorners[i]);
+            EmitVertex(v + arrCorners[i]);
         glEnd();
     }
     // ==========================================================================
@@ -466,8 +466,8 @@ public override unsafe void Render()
   {
     bool bRight = (i == 1 || i == 2);
 
-    cy(v + i, bRight ? ri.m_fXMax3 : ri.m_fXMin3, ri.m_fIntersect1, (i < 2) ? ri.m_fZMax3 : ri.m_fZMin3);
-    cy(v + i + 4, bRight ? ri.m_fXMax4 : ri.m_fXMin4, ri.m_fIntersect2, (i < 2) ? ri.m_fZMax4 : ri.m_fZMin4);
+    SetVector(v + i, bRight ? ri.m_fXMax3 : ri.m_fXMin3, ri.m_fIntersect1, (i < 2) ? ri.m_fZMax3 : ri.m_fZMin3);
+    SetVector(v + i + 4, bRight ? ri.m_fXMax4 : ri.m_fXMin4, ri.m_fIntersect2, (i < 2) ? ri.m_fZMax4 : ri.m_fZMin4);
   }
 
   for (int i = 0; i < 4; i++)

@@ -234,11 +234,11 @@ namespace Xceed.Chart.GraphicsGL
 				float fCos = (float)Math.Cos(i * fIncrementAngle);
 				float fSin = (float)Math.Sin(i * fIncrementAngle);
 
-				cy(&vRound, -(ri->m_fIntersectMulX1 + ri->m_fIntersectMulX2) * fSin, 0, -(ri->m_fIntersectMulZ1 + ri->m_fIntersectMulZ2) * fCos);
-				cy(&vSlope, (ri->m_fIntersectMulX1 - ri->m_fIntersectMulX2) * fCos, ri->m_fIntersect2 - ri->m_fIntersect1, (ri->m_fIntersectMulZ2 - ri->m_fIntersectMulZ1) * fSin);
-				dm(&vNormal, &vRound, &vSlope);
-				dh(&vNormal);
-				dl(&vNormal);
+				SetVector(&vRound, -(ri->m_fIntersectMulX1 + ri->m_fIntersectMulX2) * fSin, 0, -(ri->m_fIntersectMulZ1 + ri->m_fIntersectMulZ2) * fCos);
+				SetVector(&vSlope, (ri->m_fIntersectMulX1 - ri->m_fIntersectMulX2) * fCos, ri->m_fIntersect2 - ri->m_fIntersect1, (ri->m_fIntersectMulZ2 - ri->m_fIntersectMulZ1) * fSin);
+				CrossProduct(&vNormal, &vRound, &vSlope);
+				NormalizeVector(&vNormal);
+				EmitNormal(&vNormal);
 
 				glVertex3f(ri->m_fIntersectMulX1 * fCos + Center.x, ri->m_fIntersect2, Center.z - ri->m_fIntersectMulZ1 * fSin);
 				glVertex3f(ri->m_fIntersectMulX2 * fCos + Center.x, ri->m_fIntersect1, Center.z - ri->m_fIntersectMulZ2 * fSin);

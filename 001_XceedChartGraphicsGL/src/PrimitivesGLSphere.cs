@@ -199,9 +199,9 @@ public class GLSphere : GLAxisParallelPrimitive , IDisposable
 			glBegin(4/*GL_TRIANGLES*/);
 			for (int i = 0; i < m_nVertexCount; i++, p++)
 			{
-				cy(&v, Dimensions.x * 0.5f * p->x + Center.x, Dimensions.y * 0.5f * p->y + Center.y, Dimensions.z * 0.5f * p->z + Center.z);
-				dl(p);
-				dk(&v);
+				SetVector(&v, Dimensions.x * 0.5f * p->x + Center.x, Dimensions.y * 0.5f * p->y + Center.y, Dimensions.z * 0.5f * p->z + Center.z);
+				EmitNormal(p);
+				EmitVertex(&v);
 			}
 			glEnd();
 		}
