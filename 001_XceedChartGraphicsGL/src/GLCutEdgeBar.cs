@@ -49,7 +49,7 @@ namespace Xceed.Chart.GraphicsGL
         m_pArray.FlushArrays();
         GLCylinder.SetBoxTextureFace ( m_pDevice, Center, Dimensions, 0 );
       }
-      GL.glBegin ( OpenGL.GL_QUADS );
+      GL.glBegin ( GL_QUADS );
         FrontFace ( &r );
         BackFace ( &r );
         FrontMiddleEdges ( &r );
@@ -58,14 +58,14 @@ namespace Xceed.Chart.GraphicsGL
 
       if ( bTexture )
         GLCylinder.SetBoxTextureFace ( m_pDevice, Center, Dimensions, 2 );
-      GL.glBegin ( OpenGL.GL_QUADS );
+      GL.glBegin ( GL_QUADS );
         LeftFace ( &r );
         RightFace ( &r );
       GL.glEnd();
 
       if ( bTexture )
         GLCylinder.SetBoxTextureFace ( m_pDevice, Center, Dimensions, 1 );
-      GL.glBegin ( OpenGL.GL_QUADS );
+      GL.glBegin ( GL_QUADS );
         TopFace ( &r );
         BottomFace ( &r );
       GL.glEnd();

@@ -26,7 +26,7 @@ namespace Xceed.Chart.GraphicsGL
         EnableColorAndDepth();
       }  
   
-      GL.glBegin ( OpenGL.GL_POINTS );
+      GL.glBegin ( Module1.GL_POINTS );
         GL.glVertex3f (v.x, v.y, v.z );
       GL.glEnd();
     }
@@ -55,7 +55,7 @@ namespace Xceed.Chart.GraphicsGL
         EnableColorAndDepth();
       }  
   
-      GL.glBegin ( OpenGL.GL_POINTS );
+      GL.glBegin ( Module1.GL_POINTS );
     }
 
     public void EndPoints ()

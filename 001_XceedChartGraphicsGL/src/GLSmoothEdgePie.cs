@@ -153,7 +153,7 @@ namespace Xceed.Chart.GraphicsGL
         float fZ = Center.z + m_fDepth * 0.5f * nFace;
 
         GL.glNormal3f ( 0, 0, nFace );
-        GL.glBegin ( OpenGL.GL_TRIANGLE_FAN );
+        GL.glBegin ( Module1.GL_TRIANGLE_FAN );
           GL.glVertex3f ( Center.x, Center.y, fZ );
           for ( int i = 0; i < arrAngles.Count; i++ )
           {
@@ -299,7 +299,7 @@ namespace Xceed.Chart.GraphicsGL
       fHalfCurrentAngle = m_fBeginAngle - (float)0.5 * (float)Math.PI;
 
       GL.glNormal3f ( (float)Math.Cos ( fHalfCurrentAngle ), (float)Math.Sin ( fHalfCurrentAngle ), 0f );
-      GL.glBegin ( OpenGL.GL_QUADS );
+      GL.glBegin ( Module1.GL_QUADS );
         GL.glVertex3f ( Center.x, Center.y, fRadiusInnerEdgeZMax );
         GL.glVertex3f ( vRadius1.x, vRadius1.y, fRadiusInnerEdgeZMax );
         GL.glVertex3f ( vRadius1.x, vRadius1.y, fRadius1ZMax );
@@ -351,7 +351,7 @@ namespace Xceed.Chart.GraphicsGL
       
       fHalfCurrentAngle = m_fEndAngle + (float)0.5 * (float)Math.PI;
       GL.glNormal3f ( (float)Math.Cos ( fHalfCurrentAngle ), (float)Math.Sin ( fHalfCurrentAngle ), 0f );
-      GL.glBegin ( OpenGL.GL_QUADS );
+      GL.glBegin ( Module1.GL_QUADS );
         GL.glVertex3f ( Center.x, Center.y, fRadius1ZMax );
         GL.glVertex3f ( vRadius1.x, vRadius1.y, fRadius1ZMax );
         GL.glVertex3f ( vRadius1.x, vRadius1.y, fRadiusInnerEdgeZMax );

@@ -21,17 +21,17 @@ namespace Xceed.Chart.GraphicsGL
         EnableColorAndDepth();
       }
 
-      GL.glBegin ( OpenGL.GL_LINES );
+      GL.glBegin ( Module1.GL_LINES );
     }  
 
     public static void BeginTriangles ()
     {
-      GL.glBegin ( OpenGL.GL_TRIANGLES );
+      GL.glBegin ( Module1.GL_TRIANGLES );
     }
 
     public static void BeginFan ()
     {
-      GL.glBegin ( OpenGL.GL_TRIANGLE_FAN );
+      GL.glBegin ( Module1.GL_TRIANGLE_FAN );
     }
 
     public static void End ()

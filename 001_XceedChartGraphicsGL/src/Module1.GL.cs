@@ -6,8 +6,12 @@ namespace Xceed.Chart.GraphicsGL
 {
 	internal partial class Module1
 	{
+		public const uint GL_POINTS = 0;
 		public const uint GL_LINES = 1;
 		public const uint GL_LINE_LOOP = 2;
+		public const uint GL_TRIANGLES = 4;
+		public const uint GL_TRIANGLE_FAN = 6;
+		public const uint GL_QUADS = 7;
 
 		/// <summary>
 		/// Default handling of the messages that the GL child window does not handle itself.

@@ -92,7 +92,7 @@ namespace Xceed.Chart.GraphicsGL
 	}
 
 	/// <summary>
-	/// Immediate-mode calls used by some primitives; the primitive types come from OpenGL.
+	/// Immediate-mode calls used by some primitives; the primitive types come from Module1.
 	/// </summary>
 	internal sealed class GL
 	{
@@ -102,15 +102,6 @@ namespace Xceed.Chart.GraphicsGL
 		public static void glNormal3f(float x, float y, float z) { Module1.glNormal3f(x, y, z); }
 		public static void glColor4f(float red, float green, float blue, float alpha) { Module1.glColor4f(red, green, blue, alpha); }
 		public static void glPointSize(float size) { Module1.glPointSize(size); }
-	}
-
-	internal sealed class OpenGL
-	{
-		public const uint GL_POINTS = 0;
-		public const uint GL_LINES = 1;
-		public const uint GL_TRIANGLES = 4;
-		public const uint GL_TRIANGLE_FAN = 6;
-		public const uint GL_QUADS = 7;
 	}
 
 	/// <summary>
