@@ -244,7 +244,7 @@ namespace Xceed.Chart.GraphicsGL
           SelectContext(true);
           m_pTextureCollection.ClearDeviceSpecificResources();
           m_pCachedTextureCollection.ClearDeviceSpecificResources();
-          ((SharedObjectCollection)m_pFontCollection).ClearDeviceSpecificResources();
+          m_pFontCollection.ClearDeviceSpecificResources();
           GraphicsDeviceGDIToTexture.ClearDeviceSpecificResources();
         }
         finally
@@ -1351,7 +1351,7 @@ namespace Xceed.Chart.GraphicsGL
 
       //
       // Dispose the font collection
-      ((SharedObjectCollection)m_pFontCollection).DisposeUnusedObjects();
+      m_pFontCollection.DisposeUnusedObjects();
 
       // Dispose the cached 2d text texture
       if( m_pCachedGraphicsDeviceGDI != null )
@@ -1373,7 +1373,7 @@ namespace Xceed.Chart.GraphicsGL
 
         m_pTextureCollection.Clear();
         m_pCachedTextureCollection.Clear();
-        ((SharedObjectCollection)m_pFontCollection).Clear();
+        m_pFontCollection.Clear();
       }
       finally
       {
@@ -1885,7 +1885,7 @@ namespace Xceed.Chart.GraphicsGL
     //Internal: This function is called when the OpenGL context is re-created with a new format
     internal void ClearIncompatibleResources()
     {
-      ((SharedObjectCollection)m_pFontCollection).ClearIncompatibleResources();
+      m_pFontCollection.ClearIncompatibleResources();
       m_pTextureCollection.ClearIncompatibleResources();
       m_pCachedTextureCollection.ClearIncompatibleResources();
     }
@@ -1899,7 +1899,7 @@ namespace Xceed.Chart.GraphicsGL
     {
       m_pTextureCollection.CreateDeviceSpecificResources();
       m_pCachedTextureCollection.CreateDeviceSpecificResources();
-      ((SharedObjectCollection)m_pFontCollection).CreateDeviceSpecificResources();
+      m_pFontCollection.CreateDeviceSpecificResources();
       GraphicsDeviceGDIToTexture.CreateDeviceSpecificResources();
     }
 
@@ -2019,7 +2019,7 @@ namespace Xceed.Chart.GraphicsGL
       GraphicsDeviceGDIToTexture.Dispose();
       m_pTextureCollection.Dispose();
       m_pCachedTextureCollection.Dispose();
-      ((SharedObjectCollection)m_pFontCollection).Dispose();
+      m_pFontCollection.Dispose();
 
       //
       // Free cached brushes
