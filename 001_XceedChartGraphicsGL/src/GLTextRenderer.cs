@@ -53,10 +53,9 @@ namespace Xceed.Chart.GraphicsGL
                           ref vecProjectedOrigin
           );
 
-        SizeF TextDimensions = MeasureString( pTextProps,
+        textDimensions = MeasureString( pTextProps,
                                               psToDraw
           );
-        textDimensions = TextDimensions;
 
         SizeF offset = pTextProps.GetBackplaneOffset( ref textDimensions
           );
@@ -106,8 +105,7 @@ namespace Xceed.Chart.GraphicsGL
         {
           GL2DFont drawingFont = m_pDevice.m_pFontCollection.GetSharedFont(pTextProps);
 
-          SizeF textSize = drawingFont.MeasureString(psToDraw);
-          textDimensions = textSize;
+          textDimensions = drawingFont.MeasureString(psToDraw);
 
           // The backplane rectangle is the text size grown by the backplane inflate, and it is
           // centred on the origin plus the offset computed for that grown size.
@@ -121,23 +119,17 @@ namespace Xceed.Chart.GraphicsGL
           SizeF FinalOffset = pTextProps.GetBackplaneOffset(ref offsetInflate);
 
 
-          // Any non-zero orientation, including a multiple of 360, is reported to the backplane
-          // renderer as rotated.
-          byte cBackplaneBool;
-          if (pTextProps.m_fOrientation != 0.0f)
-            cBackplaneBool = 1;
-          else
-            cBackplaneBool = 0;
-
           RectangleF backplaneInflateRect = new RectangleF(
             FinalOffset.Width + vecProjectedOrigin.x - offsetInflate.Width * 0.5f,
             FinalOffset.Height + vecProjectedOrigin.y - offsetInflate.Height * 0.5f,
             offsetInflate.Width,
             offsetInflate.Height);
 
+          // Any non-zero orientation, including a multiple of 360, is reported to the backplane
+          // renderer as rotated.
           m_pDevice.BackplaneRenderer.RenderNoInflate(pTextProps.m_Backplane,
             backplaneInflateRect, vecProjectedOrigin.z,
-            cBackplaneBool != 0);
+            pTextProps.m_fOrientation != 0.0f);
 
           m_pDevice.Activate2DTexts();
 
@@ -157,8 +149,7 @@ namespace Xceed.Chart.GraphicsGL
         }
         else
         {
-          SizeF TextDimensions = MeasureString(pTextProps, psToDraw);
-          textDimensions = TextDimensions;
+          textDimensions = MeasureString(pTextProps, psToDraw);
 
           SizeF backplaneInflate =
             pTextProps.m_Backplane.GetBackplaneInflate(m_pDevice);
@@ -173,12 +164,6 @@ namespace Xceed.Chart.GraphicsGL
             pTextProps.GetBackplaneOffset(ref offsetInflate);
 
 
-          byte cBackplaneBool;
-          if (pTextProps.m_fOrientation != 0.0f)
-            cBackplaneBool = 1;
-          else
-            cBackplaneBool = 0;
-
           RectangleF backplaneInflateRect = new RectangleF(
             FinalOffset.Width + vecProjectedOrigin.x - offsetInflate.Width * 0.5f,
             FinalOffset.Height + vecProjectedOrigin.y - offsetInflate.Height * 0.5f,
@@ -187,7 +172,7 @@ namespace Xceed.Chart.GraphicsGL
         
           m_pDevice.BackplaneRenderer.RenderNoInflate(pTextProps.m_Backplane,
             backplaneInflateRect, vecProjectedOrigin.z,
-            cBackplaneBool != 0);
+            pTextProps.m_fOrientation != 0.0f);
 
           // Text drawn from a texture is offset by the inflate-based offset here, and
           // RenderFromTexture adds the text-size offset on top.
@@ -349,9 +334,8 @@ namespace Xceed.Chart.GraphicsGL
 
       PointF ptTextToTextureOffset;
 
-      GLDevice  pGLDevice = m_pDevice;
       GLGraphicsDeviceGDIToTexture pConverter =
-                    pGLDevice.GraphicsDeviceGDIToTexture;
+                    m_pDevice.GraphicsDeviceGDIToTexture;
 
       // The texture is sized for the text plus its shadow buffer, and rounded to the nearest whole
       // pixel.
@@ -371,7 +355,7 @@ namespace Xceed.Chart.GraphicsGL
 
       String cachedKey = keyCreator.GetKeyString();
 
-      pTexture = pGLDevice.m_pCachedTextureCollection.GetObjectFromSlowKey(cachedKey);
+      pTexture = m_pDevice.m_pCachedTextureCollection.GetObjectFromSlowKey(cachedKey);
 
       if (pTexture == null)
       {
@@ -391,7 +375,7 @@ namespace Xceed.Chart.GraphicsGL
         pTexture = pConverter.ExportToTexture();
 
         // Cached textures are never removed here.
-        pGLDevice.m_pCachedTextureCollection.AddObject(cachedKey, pTexture);
+        m_pDevice.m_pCachedTextureCollection.AddObject(cachedKey, pTexture);
       }
 
       SizeF offset = pTextProps.GetBackplaneOffset(ref textDimensions);
@@ -399,13 +383,7 @@ namespace Xceed.Chart.GraphicsGL
       vecProjectedOrigin.x += offset.Width;
       vecProjectedOrigin.y += offset.Height;
 
-      byte cBackplaneBool;
-      if (pTextProps.m_fOrientation != 0.0f)
-        cBackplaneBool = 1;
-      else
-        cBackplaneBool = 0;
-
-      pConverter.Render(ref vecProjectedOrigin, pTexture, cBackplaneBool != 0);
+      pConverter.Render(ref vecProjectedOrigin, pTexture, pTextProps.m_fOrientation != 0.0f);
     }
 
     /// <summary>
