@@ -28,8 +28,7 @@ namespace Xceed.Chart.GraphicsGL
                     // with a stale texture.
                     DeleteContents();
 
-                    Color BorderColor2 = BorderColor;
-                    base.CreateFromBitmap( pBitmap, ref pszSource, bHasBorder, BorderColor2 );
+                    base.CreateFromBitmap( pBitmap, ref pszSource, bHasBorder, BorderColor );
                 }
                 finally
                 {

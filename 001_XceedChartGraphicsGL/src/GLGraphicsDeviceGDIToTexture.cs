@@ -31,11 +31,9 @@ public GLGraphicsDeviceGDIToTexture(GLDevice pDevice)
 	m_pGraphicsDeviceGDI = new GraphicsDeviceGDI();
 	m_pGraphicsDeviceGDI.InitPrimitives();
 	m_pTextureMapper = new FillEffectMapping();
-	System.Drawing.Size szBitmapSize;
-        szBitmapSize = new System.Drawing.Size(1, 1);
 	// A 1x1 bitmap makes sure a Graphics object and GDI device exist before the first real
 	// PrepareToRender call.
-	PrepareToRender(szBitmapSize);
+	PrepareToRender(new System.Drawing.Size(1, 1));
 }
 
 static GLGraphicsDeviceGDIToTexture()
@@ -87,10 +85,9 @@ public void PrepareToRender(System.Drawing.Size szBitmapSize)
 
 	m_Dimensions = szBitmapSize;
 
-	Color cCC1 = System.Drawing.Color.Transparent;
 	// Clearing to transparent lets the untouched pixels stay see-through once the bitmap becomes a
 	// texture.
-	m_pGraphics.Clear(cCC1);
+	m_pGraphics.Clear(System.Drawing.Color.Transparent);
 }
 
 public void Render(
@@ -105,11 +102,9 @@ public void Render(
 	m_pDevice.Activate2DPolygons(true);
 
 	GLRectangle2D pRectangle = m_pDevice.Rectangle2D;
-	Vector vecDimensions;
         // The quad is sized from the texture's original pixel size, so the bitmap shows one texel
         // per pixel.
-        vecDimensions = new Vector((float)pTexture.OriginalWidth, (float)pTexture.OriginalHeight, 0);
-	pRectangle.Dimensions = vecDimensions;
+	pRectangle.Dimensions = new Vector(pTexture.OriginalWidth, pTexture.OriginalHeight, 0);
 
 	pRectangle.Center = vecCenter;
 	pRectangle.Render();
@@ -121,13 +116,11 @@ public GLTexture ExportToTexture()
 {
 	GLTexture pTexture;
 	System.Drawing.Rectangle rBitmapPart;
-	Color cTransparent;
         // Only the area set by the last PrepareToRender is exported, starting at the top-left
         // corner.
         rBitmapPart = new System.Drawing.Rectangle(0, 0, m_Dimensions.Width, m_Dimensions.Height);
         pTexture = new GLTexture(m_pDevice);
-        cTransparent = System.Drawing.Color.Transparent; 
-        pTexture.CreateFromBitmap(m_pBitmap.Bitmap, ref rBitmapPart, true, cTransparent);
+        pTexture.CreateFromBitmap(m_pBitmap.Bitmap, ref rBitmapPart, true, System.Drawing.Color.Transparent);
 
 	return pTexture;
 }

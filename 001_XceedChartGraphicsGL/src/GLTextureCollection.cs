@@ -26,8 +26,7 @@ namespace Xceed.Chart.GraphicsGL
 
       if ( pFillEffect.NeedsBorderColor () )
       {
-        Color tColor = pFillEffect.GetColor();
-        clrBorderColor = tColor;
+        clrBorderColor = pFillEffect.GetColor();
         // When the fill requires a border color, the texture would actually be a realy
         // small bitmap instead of having a black border around with a surface at the center
         bHasBorder = true;
@@ -35,23 +34,19 @@ namespace Xceed.Chart.GraphicsGL
       else
       {
         // Black is passed only as a placeholder colour, and bHasBorder is false in this case.
-        Color tColor1 = Color.Black;
-        clrBorderColor = tColor1;
+        clrBorderColor = Color.Black;
         bHasBorder = false;
       }
 
 
       pFillEnhancement = pFillEffect.GetFillType ();
-      Size szBestTexture = pFillEnhancement.GetBestSize ();
-      Size szBestSize = szBestTexture;
+      Size szBestSize = pFillEnhancement.GetBestSize ();
 
       bitmap = pFillEnhancement.GetBitmap ( szBestSize, System.Drawing.Imaging.PixelFormat.Format32bppArgb );
 
       result = new GLTexture ( this.m_GraphicsDevice );
-      Color tBorderColor = clrBorderColor;
-      Rectangle tRectangle = new Rectangle ();
-      tRectangle = new Rectangle ( 0,0,bitmap.Width, bitmap.Height );
-      result.CreateFromBitmap ( bitmap, ref tRectangle, bHasBorder,  tBorderColor );
+      Rectangle tRectangle = new Rectangle ( 0,0,bitmap.Width, bitmap.Height );
+      result.CreateFromBitmap ( bitmap, ref tRectangle, bHasBorder,  clrBorderColor );
       pFillEnhancement.Dispose();
 
       return result;
