@@ -1398,8 +1398,7 @@ namespace Xceed.Chart.GraphicsGL
       GLTexture texture = GetTextureFromFillEffect(pFillEffect);
       if (texture == null)
         return base.GetImageBestSize(pFillEffect);
-      Size szReturn = new Size(texture.OriginalWidth, texture.OriginalHeight);
-      return szReturn;
+      return new Size(texture.OriginalWidth, texture.OriginalHeight);
     }
 
     // Events

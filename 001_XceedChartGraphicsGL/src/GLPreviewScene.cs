@@ -38,11 +38,9 @@ namespace Xceed.Chart.GraphicsGL
 
       m_Preview.m_Background.Render(this);
 
-      Vector sceneOffset = m_Preview.GetSceneOffset();
-      Camera.m_vecSceneOffset = sceneOffset;
+      Camera.m_vecSceneOffset = m_Preview.GetSceneOffset();
 
-      Vector vecSceneDim = m_Preview.GetSceneDimensions();
-      Camera.m_vecSceneDimensions = vecSceneDim;
+      Camera.m_vecSceneDimensions = m_Preview.GetSceneDimensions();
 
       Camera.Activate         (m_Preview.m_View,
                                true, true

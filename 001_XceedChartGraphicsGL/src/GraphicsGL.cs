@@ -696,10 +696,8 @@ namespace Xceed.Chart.GraphicsGL
 
 				m_pCachedGraphics = g;
 
-				Color oColor = Color.Transparent;
-
 				// Every new bitmap starts cleared to transparent.
-				m_pCachedGraphics.Clear(oColor);
+				m_pCachedGraphics.Clear(Color.Transparent);
 
 				m_pCachedGraphics.SmoothingMode = m_pDevice.EnableAntialiasing ? System.Drawing.Drawing2D.SmoothingMode.AntiAlias : System.Drawing.Drawing2D.SmoothingMode.None;
 
@@ -853,8 +851,7 @@ namespace Xceed.Chart.GraphicsGL
 			nIndex = 0;
 			do 
 			{
-				Vector TempPoint = new Vector(m_arrSceneCube[nIndex].x - vecSceneOffset.x, m_arrSceneCube[nIndex].y - vecSceneOffset.y, m_arrSceneCube[nIndex].z - vecSceneOffset.z);
-				m_arrSceneCube[nIndex] = TempPoint;
+				m_arrSceneCube[nIndex] = new Vector(m_arrSceneCube[nIndex].x - vecSceneOffset.x, m_arrSceneCube[nIndex].y - vecSceneOffset.y, m_arrSceneCube[nIndex].z - vecSceneOffset.z);
 			} 
 			while (++nIndex < 8);
 		}
@@ -893,9 +890,7 @@ namespace Xceed.Chart.GraphicsGL
 			while (++nIndex < 8);
 
 			// Width and height come from the max minus the min, so they are never negative.
-			RectangleF BoundRect = new RectangleF(left, top, Math.Abs(right - left), Math.Abs(bottom - top));
-			
-			return BoundRect;
+			return new RectangleF(left, top, Math.Abs(right - left), Math.Abs(bottom - top));
 		}
 
 		public void StretchBoundCubeHeight(ViewBase pView, float fRatio)

@@ -227,8 +227,7 @@ namespace Xceed.Chart.GraphicsGL
 		protected void CreateTextureFromBitmap( Bitmap pBitmap )
 		{
 			m_pTexture = new GLTexture( m_pFont.Device );
-			Color BorderColor = Color.White;
-			m_pTexture.CreateFromAlphaBitmap( pBitmap, BorderColor );
+			m_pTexture.CreateFromAlphaBitmap( pBitmap, Color.White );
 		}
 
 		protected void ScaleFontParameters()
