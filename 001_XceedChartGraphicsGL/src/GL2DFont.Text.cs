@@ -51,8 +51,8 @@ namespace Xceed.Chart.GraphicsGL
 			if( bScaleFromDevice )
 				m_fScale = m_pDevice.m_fScale2DObjects;
 
-			m_nTextureWidht = m_pDevice.GetMaxTextureSize();
-			m_nTextureHeight = m_nTextureWidht;
+			m_nTextureWidth = m_pDevice.GetMaxTextureSize();
+			m_nTextureHeight = m_nTextureWidth;
 		}
 
 		/// <summary>

@@ -118,8 +118,8 @@ namespace Xceed.Chart.GraphicsGL
 		public SizeF MeasureString( String pText )
 		{
 			int nCharacterBlockKey;
-			int nPreviousChar = -1;
-			int nChars;
+			int nPreviousBlockKey = -1;
+			int nChar;
 			float fTextWidth = 0;
 			float fLineKernOffsetX = 0;
 
@@ -141,9 +141,9 @@ namespace Xceed.Chart.GraphicsGL
 
 			for( int i = 0; i < pText.Length; i++ )
 			{
-				nChars = pText[i];
+				nChar = pText[i];
 
-				if( nChars == '\n' )
+				if( nChar == '\n' )
 				{
 					if( fLineKernOffsetX > fTextWidth )
 						fTextWidth = fLineKernOffsetX;
@@ -153,22 +153,21 @@ namespace Xceed.Chart.GraphicsGL
 				else
 				{
 
-					// The block is looked up only when the character leaves the previous block;
-					// nPreviousChar holds a block key, not a character.
-					nCharacterBlockKey = nChars / m_nCharacterBlockSize;
-					if( nCharacterBlockKey != nPreviousChar )
+					// The block is looked up only when the character leaves the previous block.
+					nCharacterBlockKey = nChar / m_nCharacterBlockSize;
+					if( nCharacterBlockKey != nPreviousBlockKey )
 					{
 						// Blocks are created lazily on first use, so measuring can allocate
 						// textures. A null m_arrCharacterBlocks, as after Clear, throws here.
 						if( m_arrCharacterBlocks[nCharacterBlockKey] == null )
 							PrepareCharacterBlock( nCharacterBlockKey );
 						pcb = m_arrCharacterBlocks[nCharacterBlockKey];
-						nPreviousChar = nCharacterBlockKey;
+						nPreviousBlockKey = nCharacterBlockKey;
 					}
 
 					// Each width is rounded to whole pixels before summing, for example 6.4 + 6.6
 					// sums as 6 + 7 = 13. Kerning is not applied here, unlike GetLineOrigin.
-					fLineKernOffsetX += (int)( pcb.GetCharacterInfo( nChars ).m_fWidth + 0.5f );
+					fLineKernOffsetX += (int)( pcb.GetCharacterInfo( nChar ).m_fWidth + 0.5f );
 				}
 			}
 			if( fLineKernOffsetX > fTextWidth )
@@ -317,7 +316,7 @@ namespace Xceed.Chart.GraphicsGL
 		protected GLVertexArray m_pArray;
 		protected float m_fScale;
 		protected int m_nOriginalHeight;
-		protected int m_nTextureWidht;
+		protected int m_nTextureWidth;
 		protected int m_nTextureHeight;
 
 		public GL2DFont( GLDevice pDevice, String familyName, float emSize, FontStyle style, GraphicsUnit unit, Byte gdiCharSet,
