@@ -401,7 +401,6 @@ namespace Xceed.Chart.GraphicsGL
 		/// </summary>
 		public static float ClampColorChannel(float fValue)
 		{
-			float result;
 			if (fValue < 0f)
 			{
 				fValue = 0f;
@@ -410,8 +409,7 @@ namespace Xceed.Chart.GraphicsGL
 			{
 				fValue = 255f;
 			}
-			result = fValue;
-			return result;
+			return fValue;
 		}
 
 		/// <summary>
@@ -459,11 +457,8 @@ namespace Xceed.Chart.GraphicsGL
 		/// </summary>
 		public static unsafe void ToGrayScale(byte nRed, byte nGreen, byte nBlue, byte* nGSRed, byte* nGSGreen, byte* nGSBlue)
 		{
-			int num = (int)nRed;
-			int num2 = (int)nGreen;
-			int num3 = (int)nBlue;
 			// The mask keeps only the low byte of the scaled result.
-			byte gray = (byte)((uint)((float)Math.Sqrt((double)(num3 * num3 + num2 * num2 + num * num)) * 0.0022641197f * 255f) & 255u);
+			byte gray = (byte)((uint)((float)Math.Sqrt(nBlue * nBlue + nGreen * nGreen + nRed * nRed) * 0.0022641197f * 255f) & 255u);
 			*nGSRed = gray;
 			*nGSGreen = gray;
 			*nGSBlue = *nGSRed;
@@ -566,14 +561,14 @@ namespace Xceed.Chart.GraphicsGL
 		/// </summary>
 		public static unsafe void NormalizeVector(GLInternalVector* vector, float fUnitLength)
 		{
-			float num = vector->x * vector->x + vector->y * vector->y + vector->z * vector->z;
-			float num2 = (float)Math.Sqrt((double)num);
-			if (num2 != 0f)
+			float fLengthSquared = vector->x * vector->x + vector->y * vector->y + vector->z * vector->z;
+			float fLength = (float)Math.Sqrt(fLengthSquared);
+			if (fLength != 0f)
 			{
-				float num3 = 1f / num2;
-				vector->x = vector->x * fUnitLength * num3;
-				vector->y = fUnitLength * vector->y * num3;
-				vector->z = fUnitLength * vector->z * num3;
+				float fInverseLength = 1f / fLength;
+				vector->x = vector->x * fUnitLength * fInverseLength;
+				vector->y = fUnitLength * vector->y * fInverseLength;
+				vector->z = fUnitLength * vector->z * fInverseLength;
 			}
 		}
 
@@ -632,14 +627,14 @@ namespace Xceed.Chart.GraphicsGL
 		/// </summary>
 		public static unsafe void NormalizeVector(GLInternalVector* vector)
 		{
-			float num = vector->x * vector->x + vector->y * vector->y + vector->z * vector->z;
-			float num2 = (float)Math.Sqrt((double)num);
-			if (num2 != 0f)
+			float fLengthSquared = vector->x * vector->x + vector->y * vector->y + vector->z * vector->z;
+			float fLength = (float)Math.Sqrt(fLengthSquared);
+			if (fLength != 0f)
 			{
-				float num3 = 1f / num2;
-				vector->x = num3 * vector->x;
-				vector->y = num3 * vector->y;
-				vector->z = num3 * vector->z;
+				float fInverseLength = 1f / fLength;
+				vector->x = fInverseLength * vector->x;
+				vector->y = fInverseLength * vector->y;
+				vector->z = fInverseLength * vector->z;
 			}
 		}
 
@@ -668,13 +663,13 @@ namespace Xceed.Chart.GraphicsGL
 		/// </summary>
 		public static unsafe void RotateVectorZ(GLInternalVector* vector, float fAngle)
 		{
-			float num = (float)Math.Cos((double)fAngle);
-			float num2 = (float)Math.Sin((double)fAngle);
+			float fCos = (float)Math.Cos(fAngle);
+			float fSin = (float)Math.Sin(fAngle);
 			// Held back until y is updated. Writing x straight away would feed the rotated x into
 			// the y formula.
-			float num3 = vector->x * num - vector->y * num2;
-			vector->y = vector->y * num + vector->x * num2;
-			vector->x = num3;
+			float fNewX = vector->x * fCos - vector->y * fSin;
+			vector->y = vector->y * fCos + vector->x * fSin;
+			vector->x = fNewX;
 		}
 
 		/// <summary>
@@ -685,10 +680,10 @@ namespace Xceed.Chart.GraphicsGL
 		/// </summary>
 		public static unsafe void RotateVectorZ(GLInternalVector* vector, GLInternalVector* v, float fAngle)
 		{
-			float num = (float)Math.Cos((double)fAngle);
-			float num2 = (float)Math.Sin((double)fAngle);
-			vector->x = v->x * num - v->y * num2;
-			vector->y = v->y * num + v->x * num2;
+			float fCos = (float)Math.Cos(fAngle);
+			float fSin = (float)Math.Sin(fAngle);
+			vector->x = v->x * fCos - v->y * fSin;
+			vector->y = v->y * fCos + v->x * fSin;
 			vector->z = v->z;
 		}
 
@@ -725,21 +720,21 @@ namespace Xceed.Chart.GraphicsGL
 		/// </summary>
 		public static unsafe void DrawSphereSegment(GLSphereSegment* segment, float fIncrementAngle)
 		{
-			float num = segment->AngleStartU;
-			float num2 = num + fIncrementAngle;
-			if (num2 < segment->AngleEndU)
+			float fBeginU = segment->AngleStartU;
+			float fEndU = fBeginU + fIncrementAngle;
+			if (fEndU < segment->AngleEndU)
 			{
 				do
 				{
-					Module1.DrawSphereStrip(segment, fIncrementAngle, num, num2);
-					num = num2;
-					num2 = num2 + fIncrementAngle;
+					Module1.DrawSphereStrip(segment, fIncrementAngle, fBeginU, fEndU);
+					fBeginU = fEndU;
+					fEndU = fEndU + fIncrementAngle;
 				}
-				while (num2 < segment->AngleEndU);
+				while (fEndU < segment->AngleEndU);
 			}
 			// Runs after the loop on every path, covering the remainder from the last full step up
 			// to the exact end angle.
-			Module1.DrawSphereStrip(segment, fIncrementAngle, num, segment->AngleEndU);
+			Module1.DrawSphereStrip(segment, fIncrementAngle, fBeginU, segment->AngleEndU);
 		}
 
 		/// <summary>
