@@ -20,7 +20,7 @@ namespace Xceed.Chart.GraphicsGL
     public float z1,z2,z4,z5;
 
     public float fEdge;
-    public float fRightEdge;
+    public float fTopEdge;
     public float fBottomEdge;
   }
 
@@ -129,7 +129,7 @@ namespace Xceed.Chart.GraphicsGL
     {
       for ( int nLoop = 0; nLoop < 32; nLoop += 8 )
       {
-        if ( ( nLoop == 8 && r->fRightEdge == 0 ) || ( nLoop == 24 && r->fBottomEdge == 0 ) )
+        if ( ( nLoop == 8 && r->fTopEdge == 0 ) || ( nLoop == 24 && r->fBottomEdge == 0 ) )
           continue;
 
         GL.glBegin ( GL_LINE_LOOP );
@@ -143,7 +143,7 @@ namespace Xceed.Chart.GraphicsGL
       {
         EmitVertex ( v + k );
         EmitVertex ( v + k + 16 );
-        if ( r->fRightEdge > 0 )
+        if ( r->fTopEdge > 0 )
         {
           EmitVertex ( v + k );
           EmitVertex ( v + k + 8 );
@@ -159,32 +159,32 @@ namespace Xceed.Chart.GraphicsGL
 
     protected unsafe void InitRenderInfo ( GLEdgeBarRenderInfo* r )
     {
-      float fBottomEdge, fRightEdge, fEdge;
-      float fDepth;
+      float fBottomEdge, fTopEdge, fEdge;
+      float fShorterSide;
 
       // The edge size is based on the smaller of width and depth, so the insets on both axes fit.
       if ( Dimensions.x < Dimensions.z )
       {
-        fDepth = Dimensions.x;
+        fShorterSide = Dimensions.x;
       }
       else
       {
-        fDepth = Dimensions.z;
+        fShorterSide = Dimensions.z;
       }
 
       // Example: edge 25%, width 4 and depth 2 give fEdge = 25 × 2 × 0.01 = 0.5.
-      fEdge = m_nEdgePercent * fDepth * 0.01f;
+      fEdge = m_nEdgePercent * fShorterSide * 0.01f;
       r->fEdge = fEdge;
 
       if ( m_bHasTopEdge )
       {
-        fRightEdge = fEdge;
+        fTopEdge = fEdge;
       }
       else
       {
-        fRightEdge = 0;
+        fTopEdge = 0;
       }
-      r->fRightEdge = fRightEdge;
+      r->fTopEdge = fTopEdge;
 
       if ( m_bHasBottomEdge )
       {
@@ -197,20 +197,20 @@ namespace Xceed.Chart.GraphicsGL
       r->fBottomEdge= fBottomEdge;
       // When both edges are taller than the bar, a single edge takes the whole height; if both are
       // present, each takes half, so y2 never goes above y5.
-      if ( fBottomEdge + fRightEdge > Dimensions.y )
+      if ( fBottomEdge + fTopEdge > Dimensions.y )
       {
-        if ( fRightEdge == 0 )
+        if ( fTopEdge == 0 )
         {
           r->fBottomEdge = Dimensions.y;
         }
         else if ( fBottomEdge == 0 )
         {
-          r->fRightEdge = Dimensions.y;
+          r->fTopEdge = Dimensions.y;
         }else
         {
           fEdge = Dimensions.y * 0.5f;
           r->fBottomEdge = fEdge;
-          r->fRightEdge = fEdge;
+          r->fTopEdge = fEdge;
         }
       }
 
@@ -222,7 +222,7 @@ namespace Xceed.Chart.GraphicsGL
       r->y1 = Center.y - Dimensions.y * 0.5f;
       r->y6 = Dimensions.y * 0.5f + Center.y;
       r->y2 = r->fBottomEdge + r->y1;
-      r->y5 = r->y6 - r->fRightEdge;
+      r->y5 = r->y6 - r->fTopEdge;
 
       r->z1 = Dimensions.z * 0.5f + Center.z;
       r->z5 = Center.z - Dimensions.z * 0.5f;
