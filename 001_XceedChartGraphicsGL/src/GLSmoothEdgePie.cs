@@ -251,22 +251,22 @@ namespace Xceed.Chart.GraphicsGL
     /// </summary>
     protected unsafe void DrawSmoothEdge ( float fIncrementAngle )
     {
-      float fEndContourAngle = m_fBeginAngle;
-      float fBeginContourAngle = fEndContourAngle + fIncrementAngle;
+      float fBeginContourAngle = m_fBeginAngle;
+      float fEndContourAngle = fBeginContourAngle + fIncrementAngle;
 
-      if ( fBeginContourAngle < m_fEndAngle )
+      if ( fEndContourAngle < m_fEndAngle )
       {
-        while ( fBeginContourAngle < m_fEndAngle )
+        while ( fEndContourAngle < m_fEndAngle )
         {
-          DrawSegmentQuads ( fEndContourAngle, fBeginContourAngle );
-          fEndContourAngle = fBeginContourAngle;
-          fBeginContourAngle += fIncrementAngle;
+          DrawSegmentQuads ( fBeginContourAngle, fEndContourAngle );
+          fBeginContourAngle = fEndContourAngle;
+          fEndContourAngle += fIncrementAngle;
         }
       }
 
       // Covers the final partial step, for example begin 0, end 1.0 and increment 0.3 gives strips
       // ending at 0.3, 0.6, 0.9 and then 1.0.
-      DrawSegmentQuads ( fEndContourAngle, m_fEndAngle );
+      DrawSegmentQuads ( fBeginContourAngle, m_fEndAngle );
     }
 
     /// <summary>
