@@ -31,8 +31,8 @@ namespace Xceed.Chart.GraphicsGL
                                             (float)(int)( Center.y - ( Dimensions.y * 0.5f ) + 0.5f ),
                                             Dimensions.x, Dimensions.y );
 
-      Color pColorLight = new Color();
       Color pColorDark = new Color();
+      Color pColorLight = new Color();
 
       // Every stage below draws lines, so 2D line mode is enabled once for the whole border and
       // turned off at the end.
@@ -42,8 +42,8 @@ namespace Xceed.Chart.GraphicsGL
       if( m_pFrameProperties.m_nOuterStyle != FrameBevelStyle.FRAME_BEVEL_STYLE_NONE )
       {
         nBevelWidth = CommonFunctions.ClampSizeToRect( m_pFrameProperties.m_nBevelWidth, ref rcFrame );
-        m_pFrameProperties.GetColorsFromOuterStyle( ref pColorLight, ref pColorDark );
-        RenderBevel( ref rcFrame, nBevelWidth, ref pColorDark, ref pColorLight );
+        m_pFrameProperties.GetColorsFromOuterStyle( ref pColorDark, ref pColorLight );
+        RenderBevel( ref rcFrame, nBevelWidth, ref pColorLight, ref pColorDark );
         rcFrame.Inflate( -nBevelWidth, -nBevelWidth );
       }
 
@@ -60,8 +60,8 @@ namespace Xceed.Chart.GraphicsGL
       if( m_pFrameProperties.m_nInnerStyle != FrameBevelStyle.FRAME_BEVEL_STYLE_NONE )
       {
         nBevelWidth = CommonFunctions.ClampSizeToRect( m_pFrameProperties.m_nBevelWidth, ref rcFrame );
-        m_pFrameProperties.GetColorsFromInnerStyle( ref pColorLight, ref pColorDark );
-        RenderBevel( ref rcFrame, nBevelWidth, ref pColorDark, ref pColorLight );
+        m_pFrameProperties.GetColorsFromInnerStyle( ref pColorDark, ref pColorLight );
+        RenderBevel( ref rcFrame, nBevelWidth, ref pColorLight, ref pColorDark );
         rcFrame.Inflate( -nBevelWidth, -nBevelWidth );
       }
 
@@ -86,7 +86,7 @@ namespace Xceed.Chart.GraphicsGL
       float z = Center.z;
       GLLineArray pLines = m_pDevice.LineArray;
 
-      uint rule;
+      uint nStepsLeft;
       Vector vBegin = new Vector();
       Vector vCenter = new Vector();
       Vector vEnd = new Vector();
@@ -112,7 +112,7 @@ namespace Xceed.Chart.GraphicsGL
       }
       else
       {
-        rule = (uint)( nSize );
+        nStepsLeft = (uint)( nSize );
         do
         {
           pLines.AddLine( ref vBegin, ref vCenter );
@@ -126,9 +126,9 @@ namespace Xceed.Chart.GraphicsGL
           vCenter.y = vCenter.y + 1f;
           vEnd.x = vEnd.x - 1f;
           vEnd.y = vEnd.y + 1f;
-          rule = rule - 1u;
+          nStepsLeft = nStepsLeft - 1u;
         }
-        while( rule > 0u );
+        while( nStepsLeft > 0u );
       }
 
       // The light lines are flushed before the colour changes, because queued lines take whichever
@@ -153,7 +153,7 @@ namespace Xceed.Chart.GraphicsGL
       }
       else
       {
-        rule = (uint)( nSize );
+        nStepsLeft = (uint)( nSize );
         do
         {
           pLines.AddLine( ref vBegin, ref vCenter );
@@ -164,9 +164,9 @@ namespace Xceed.Chart.GraphicsGL
           vCenter.y = vCenter.y - 1f;
           vEnd.x = vEnd.x - 1f;
           vEnd.y = vEnd.y + 1f;
-          rule = rule - 1u;
+          nStepsLeft = nStepsLeft - 1u;
         }
-        while( rule > 0u );
+        while( nStepsLeft > 0u );
       }
 
       pLines.RenderBorder();
@@ -193,7 +193,7 @@ namespace Xceed.Chart.GraphicsGL
       else
       {
         // Same guard as in RenderBevel: the unsigned counter needs a positive start value.
-        uint rule = (uint)( nSize );
+        uint nStepsLeft = (uint)( nSize );
         do
         {
           //Left Side
@@ -208,9 +208,9 @@ namespace Xceed.Chart.GraphicsGL
           fTop = fTop + 1f;
           fRight = fRight - 1f;
           fBottom = fBottom - 1f;
-          rule = rule - 1u;
+          nStepsLeft = nStepsLeft - 1u;
         }
-        while( rule > 0u );
+        while( nStepsLeft > 0u );
       }
 
       pLines.RenderBorder();
