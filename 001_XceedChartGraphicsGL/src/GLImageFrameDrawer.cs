@@ -173,7 +173,7 @@ namespace Xceed.Chart.GraphicsGL
 		/// </summary>
 		protected void DrawLinesGL ()
 		{
-			GraphicsPath IFArray, pPath;
+			GraphicsPath pFramePath, pPath;
 			PathArray frameBorderPath = null, extremityBorderPath = null;
 
 			// Border paths are built only when the border can render, so nothing is allocated
@@ -191,17 +191,17 @@ namespace Xceed.Chart.GraphicsGL
 
 				for (int nPath = 0; nPath < frameBorderPath.Count; nPath ++)
 				{
-					IFArray = frameBorderPath[nPath];
+					pFramePath = frameBorderPath[nPath];
 
-					for (int nPoint = 0; nPoint < IFArray.PathPoints.Length; ++ nPoint)
+					for (int nPoint = 0; nPoint < pFramePath.PathPoints.Length; ++ nPoint)
 					{
-						pLine.AddPoint (IFArray.PathPoints[nPoint].X, IFArray.PathPoints[nPoint].Y, m_fZ);
+						pLine.AddPoint (pFramePath.PathPoints[nPoint].X, pFramePath.PathPoints[nPoint].Y, m_fZ);
 					}
 
 					// Add the first point at the last position
-					if (IFArray.PathPoints.Length > 0)
+					if (pFramePath.PathPoints.Length > 0)
 					{
-						pLine.AddPoint (IFArray.PathPoints[0].X, IFArray.PathPoints[0].Y, m_fZ);
+						pLine.AddPoint (pFramePath.PathPoints[0].X, pFramePath.PathPoints[0].Y, m_fZ);
 					}
 
 					// Each path is rendered separately so its points do not join the next path's
