@@ -46,20 +46,20 @@ namespace Xceed.Chart.GraphicsGL
 			
 			// Render the corner rectangle with manual texture coordinates starting at 0, 0
 
-			RectangleF rcDest = new RectangleF();
+			RectangleF rcTexture = new RectangleF();
 			// Texture coordinates start at 0,0 and span the corner size in pixels, so the whole
 			// corner bitmap maps one to one onto the quad.
-			rcDest.X = 0.0f;
-			rcDest.Y = 0.0f;
-			rcDest.Width = m_Rect.Width;
-			rcDest.Height = m_Rect.Height;
+			rcTexture.X = 0.0f;
+			rcTexture.Y = 0.0f;
+			rcTexture.Width = m_Rect.Width;
+			rcTexture.Height = m_Rect.Height;
 			RectangleF rcVertex = new RectangleF();
 			rcVertex.X = m_Rect.Left;
 			rcVertex.Y = m_Rect.Top;
 			rcVertex.Width = m_Rect.Width;
 			rcVertex.Height = m_Rect.Height;
 			
-			pRect2D.RenderManualTextureCoords(rcVertex, rcDest, fZ);
+			pRect2D.RenderManualTextureCoords(rcVertex, rcTexture, fZ);
 		}
 
 		public override void DrawShadowGL(GraphicsDeviceBase pDevice, ref ShadingDrawContext pShadowContext, float fZ)
