@@ -18,24 +18,24 @@ namespace Xceed.Chart.GraphicsGL
 			if(m_pDevice.m_bRenderNormals)
 			{
 				Vector vCross = new Vector();
-				Vector v21 = new Vector();
-				Vector v32 = new Vector();
-				Vector v41 = new Vector();
+				Vector v2ToV1 = new Vector();
+				Vector v2ToV3 = new Vector();
+				Vector v2ToV4 = new Vector();
 
 				// The edge vectors all start at v2, the vertex shared by both triangles.
-				v41.Subtract(ref v4, ref v2);
-				v21.Subtract(ref v1, ref v2);
-				v32.Subtract(ref v3, ref v2);
+				v2ToV4.Subtract(ref v4, ref v2);
+				v2ToV1.Subtract(ref v1, ref v2);
+				v2ToV3.Subtract(ref v3, ref v2);
 				Module1.glBegin(4/*GL_TRIANGLES*/);
 
-				vCross = v41.CrossProduct(ref v21);
+				vCross = v2ToV4.CrossProduct(ref v2ToV1);
 				vCross.Normalize();
 				Module1.glNormal3f(vCross.x, vCross.y, vCross.z);
 				Module1.glVertex3f(v1.x, v1.y, v1.z);
 				Module1.glVertex3f(v2.x, v2.y, v2.z);
 				Module1.glVertex3f(v4.x, v4.y, v4.z);
 
-				vCross = v32.CrossProduct(ref v41);
+				vCross = v2ToV3.CrossProduct(ref v2ToV4);
 				vCross.Normalize();
 				Module1.glNormal3f(vCross.x, vCross.y, vCross.z);
 				Module1.glVertex3f(v4.x, v4.y, v4.z);
