@@ -185,7 +185,7 @@ namespace Xceed.Chart.GraphicsGL
     {
       GLQuad  pQuad = m_pDevice.Quad;
 
-      Size textureRect = m_pDevice.m_RenderSurface.SurfaceDimensions;
+      Size surfaceDimensions = m_pDevice.m_RenderSurface.SurfaceDimensions;
 
       GLTexture pTexture;
 
@@ -203,14 +203,14 @@ namespace Xceed.Chart.GraphicsGL
       pQuad.v1.z = 0.5f;
 
       pQuad.v2.x = -1;
-      pQuad.v2.y = textureRect.Height + 1;      
+      pQuad.v2.y = surfaceDimensions.Height + 1;      
       pQuad.v2.z = 0.5f;
       
-      pQuad.v3.x = textureRect.Width + 1;
-      pQuad.v3.y = textureRect.Height + 1;      
+      pQuad.v3.x = surfaceDimensions.Width + 1;
+      pQuad.v3.y = surfaceDimensions.Height + 1;      
       pQuad.v3.z = 0.5f;
 
-      pQuad.v4.x = textureRect.Width + 1;
+      pQuad.v4.x = surfaceDimensions.Width + 1;
       pQuad.v4.y = -1;      
       pQuad.v4.z = 0.5f;
 
