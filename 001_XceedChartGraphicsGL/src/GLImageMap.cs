@@ -251,36 +251,36 @@ namespace Xceed.Chart.GraphicsGL
           nStride = pBitmapData.Stride;
           for ( nOuterLoopIndex = 0; nOuterLoopIndex < nHeight; nOuterLoopIndex += nGridCellSize )
           {
-            int		nCurrentY = 0;
+            int		nCellHeight = 0;
 
             nStartX = 0;
             nEndX = 0;
             for ( nInnerLoopIndex = 0; nInnerLoopIndex < nWidth; nInnerLoopIndex += nGridCellSize )
             {
               byte*	lpColor;
-              int		nCurrentX;
+              int		nCellWidth;
               // The last column and row of cells are clipped to the bitmap. Example: width 10 and
               // cell size 4 give cells of 4, 4 and 2.
               if ( nInnerLoopIndex + nGridCellSize >= nWidth )
               {
-                nCurrentX = nWidth - nInnerLoopIndex;
+                nCellWidth = nWidth - nInnerLoopIndex;
               }
               else
               {
-                nCurrentX = nGridCellSize;
+                nCellWidth = nGridCellSize;
               }
 
               if ( nOuterLoopIndex + nGridCellSize >= nHeight )
               {
-                nCurrentY = nHeight - nOuterLoopIndex;
+                nCellHeight = nHeight - nOuterLoopIndex;
               }
               else
               {
-                nCurrentY = nGridCellSize;
+                nCellHeight = nGridCellSize;
               }
               // Each pixel is 3 bytes and rows are nStride bytes apart; the half-cell offsets pick
               // the cell's centre pixel.
-              lpColor = lpBits + (nCurrentX / 2 + nInnerLoopIndex) * 3 + ( nCurrentY / 2  + nOuterLoopIndex) * nStride;
+              lpColor = lpBits + (nCellWidth / 2 + nInnerLoopIndex) * 3 + ( nCellHeight / 2  + nOuterLoopIndex) * nStride;
 
               // The pixel's bytes (blue, green, red) combine into the colour index.
               nColor =	lpColor[0] << 16 |
@@ -289,23 +289,23 @@ namespace Xceed.Chart.GraphicsGL
 
               if ( nColor == nColorIndex )
               {
-                nEndX = nCurrentX + nInnerLoopIndex;
+                nEndX = nCellWidth + nInnerLoopIndex;
               }
               else
               {
                 if ( nColorIndex != 0 )
                 {
-                  WriteRect ( parrColorToShape, nColorIndex, new System.Drawing.Rectangle ( nStartX, nOuterLoopIndex, nEndX - nStartX, nCurrentY ) );
+                  WriteRect ( parrColorToShape, nColorIndex, new System.Drawing.Rectangle ( nStartX, nOuterLoopIndex, nEndX - nStartX, nCellHeight ) );
                 }
                 nStartX = nInnerLoopIndex;
-                nEndX = nCurrentX + nInnerLoopIndex;
+                nEndX = nCellWidth + nInnerLoopIndex;
                 nColorIndex = nColor;
               }
             }
             // Flushes the run still open at the end of the row.
             if ( nColorIndex != 0 )
             {
-              WriteRect ( parrColorToShape, nColorIndex, new System.Drawing.Rectangle ( nStartX, nOuterLoopIndex, nEndX - nStartX, nCurrentY ) );
+              WriteRect ( parrColorToShape, nColorIndex, new System.Drawing.Rectangle ( nStartX, nOuterLoopIndex, nEndX - nStartX, nCellHeight ) );
             }
           }
         }
