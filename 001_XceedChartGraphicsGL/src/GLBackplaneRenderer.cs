@@ -90,11 +90,11 @@ namespace Xceed.Chart.GraphicsGL
       GLDevice		    pDevice;
       GLAxisParallelPrimitive	pFace;
       GLFrameRectangle		pFrameRectangle;
-      Vector			        fromPoint; //Center Point
+      Vector			        centerPoint;
       StandardFrameBase		pBorder;
       Vector			        dim; //Dimensions
 
-      fromPoint = new Vector ( (float) (prcBounds.Width * 0.5f + prcBounds.Left ), (float) ( prcBounds.Height * 0.5f + prcBounds.Top ), fZ ); 
+      centerPoint = new Vector ( (float) (prcBounds.Width * 0.5f + prcBounds.Left ), (float) ( prcBounds.Height * 0.5f + prcBounds.Top ), fZ ); 
       dim = new Vector ( (float) prcBounds.Width, (float) prcBounds.Height, 0f );
 
       pDevice = m_Device;
@@ -144,7 +144,7 @@ namespace Xceed.Chart.GraphicsGL
       };
 
       pFace.Dimensions = dim;
-      pFace.Center = fromPoint;
+      pFace.Center = centerPoint;
 
       //drawing the appropriate shading
       pDevice.Activate2DPolygons ( pBackplane.m_FillEffect.IsTransparent () );
@@ -162,7 +162,7 @@ namespace Xceed.Chart.GraphicsGL
         if ( pBackplane.m_nStyle == BackplaneStyle.Rectangle && !bRotated )
         {
           pFrameRectangle = pDevice.FrameRectangle;
-          pFrameRectangle.Center = fromPoint;
+          pFrameRectangle.Center = centerPoint;
           pFrameRectangle.Dimensions = dim;
           pFrameRectangle.m_pFrameProperties = pBorder;
           pDevice.FrameRectangle.RenderBorder ();
