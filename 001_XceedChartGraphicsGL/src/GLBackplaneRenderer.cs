@@ -18,8 +18,6 @@ namespace Xceed.Chart.GraphicsGL
     /// </summary>
     public override void Render ( BackplaneBase pBackplane, RectangleF rcBounds, float fZ, [MarshalAs(UnmanagedType.U1)] bool bRotated )
     {
-      bool   bTransparentBackground = true;
-
       if ( !pBackplane.m_bVisible )
       {
         return;   
@@ -30,18 +28,16 @@ namespace Xceed.Chart.GraphicsGL
       pDevice = m_Device;
       if ( pDevice.RenderMode == DeviceRenderMode.Picking )
       {
-        RectangleF tBounds = GetInflatedBounds ( pBackplane, ref rcBounds );
-        rcBounds = tBounds;
+        rcBounds = GetInflatedBounds ( pBackplane, ref rcBounds );
         RenderGL ( pBackplane, ref rcBounds, fZ, bRotated );
       }
-      else if ( pDevice.IsBitmapRenderSurface () == bTransparentBackground && pDevice.m_bTransparentBackground == false && fZ == 0f )
+      else if ( pDevice.IsBitmapRenderSurface () && pDevice.m_bTransparentBackground == false && fZ == 0f )
       {
         ((GraphicsDeviceBase) pDevice.CachedGraphicsDeviceGDI).BackplaneRenderer.Render ( pBackplane, rcBounds, 0f, bRotated );
       }
       else
       {
-        RectangleF tBounds = GetInflatedBounds ( pBackplane, ref rcBounds );
-        rcBounds = tBounds;
+        rcBounds = GetInflatedBounds ( pBackplane, ref rcBounds );
 
         if ( pBackplane.RequiresTextureRendering () )
         {
@@ -59,7 +55,6 @@ namespace Xceed.Chart.GraphicsGL
     /// </summary>
     public override void	RenderNoInflate ( BackplaneBase	pBackplane, RectangleF rcBounds, float fZ,[MarshalAs(UnmanagedType.U1)] bool bRotated )
     {
-      bool   bTransparentBackground = true;
       GLDevice  pDevice;
 
       if ( !pBackplane.m_bVisible )
@@ -68,7 +63,7 @@ namespace Xceed.Chart.GraphicsGL
       }
 
       pDevice = m_Device;
-      if ( pDevice.IsBitmapRenderSurface () == bTransparentBackground && pDevice.m_bTransparentBackground == false && fZ == 0f )
+      if ( pDevice.IsBitmapRenderSurface () && pDevice.m_bTransparentBackground == false && fZ == 0f )
       {
         ((GraphicsDeviceBase) pDevice.CachedGraphicsDeviceGDI).BackplaneRenderer.RenderNoInflate ( pBackplane, rcBounds, 0, bRotated );
       }
