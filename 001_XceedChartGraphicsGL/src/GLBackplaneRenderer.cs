@@ -33,7 +33,7 @@ namespace Xceed.Chart.GraphicsGL
       }
       else if ( pDevice.IsBitmapRenderSurface () && pDevice.m_bTransparentBackground == false && fZ == 0f )
       {
-        ((GraphicsDeviceBase) pDevice.CachedGraphicsDeviceGDI).BackplaneRenderer.Render ( pBackplane, rcBounds, 0f, bRotated );
+        pDevice.CachedGraphicsDeviceGDI.BackplaneRenderer.Render ( pBackplane, rcBounds, 0f, bRotated );
       }
       else
       {
@@ -65,7 +65,7 @@ namespace Xceed.Chart.GraphicsGL
       pDevice = m_Device;
       if ( pDevice.IsBitmapRenderSurface () && pDevice.m_bTransparentBackground == false && fZ == 0f )
       {
-        ((GraphicsDeviceBase) pDevice.CachedGraphicsDeviceGDI).BackplaneRenderer.RenderNoInflate ( pBackplane, rcBounds, 0, bRotated );
+        pDevice.CachedGraphicsDeviceGDI.BackplaneRenderer.RenderNoInflate ( pBackplane, rcBounds, 0, bRotated );
       }
       else
       {
@@ -89,22 +89,22 @@ namespace Xceed.Chart.GraphicsGL
       StandardFrameBase		pBorder;
       Vector			        dim; //Dimensions
 
-      centerPoint = new Vector ( (float) (prcBounds.Width * 0.5f + prcBounds.Left ), (float) ( prcBounds.Height * 0.5f + prcBounds.Top ), fZ ); 
-      dim = new Vector ( (float) prcBounds.Width, (float) prcBounds.Height, 0f );
+      centerPoint = new Vector ( prcBounds.Width * 0.5f + prcBounds.Left, prcBounds.Height * 0.5f + prcBounds.Top, fZ ); 
+      dim = new Vector ( prcBounds.Width, prcBounds.Height, 0f );
 
       pDevice = m_Device;
       pFace = pDevice.Rectangle2D;
       // The face defaults to a rectangle; the other styles swap in a different primitive.
-      switch ( (int) pBackplane.m_nStyle )
+      switch ( pBackplane.m_nStyle )
       {
-        case (int)BackplaneStyle.Ellipse:
+        case BackplaneStyle.Ellipse:
         {
           pFace = pDevice.Ellipse2D;
 
           break;
         }
 
-        case (int)BackplaneStyle.Circle:
+        case BackplaneStyle.Circle:
         {
           pFace = pDevice.Ellipse2D;
 
@@ -121,7 +121,7 @@ namespace Xceed.Chart.GraphicsGL
           break;
         }
 
-        case (int)BackplaneStyle.CutEdgeRect:
+        case BackplaneStyle.CutEdgeRect:
         {
           pFace = pDevice.CutEdgeRect2D;
           // These 2D primitives are shared by the device, so the edge percent must be set every
@@ -130,7 +130,7 @@ namespace Xceed.Chart.GraphicsGL
           break;
         }
 
-        case (int)BackplaneStyle.SmoothEdgeRect:
+        case BackplaneStyle.SmoothEdgeRect:
         {
           pFace = pDevice.SmoothEdgeRect2D;
           pDevice.SmoothEdgeRect2D.EdgePercent = pBackplane.m_nEdgePercent;

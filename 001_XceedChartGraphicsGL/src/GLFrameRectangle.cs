@@ -27,8 +27,8 @@ namespace Xceed.Chart.GraphicsGL
       int nBevelWidth, nBevelDistance, nBorder;
       // X and Y are truncated to whole units, and Y is rounded by adding 0.5, so the one-unit line
       // steps used below fall on whole coordinates.
-      RectangleF rcFrame = new RectangleF( (float)(int)( Center.x - ( Dimensions.x * 0.5f ) ),
-                                            (float)(int)( Center.y - ( Dimensions.y * 0.5f ) + 0.5f ),
+      RectangleF rcFrame = new RectangleF( (int)( Center.x - ( Dimensions.x * 0.5f ) ),
+                                            (int)( Center.y - ( Dimensions.y * 0.5f ) + 0.5f ),
                                             Dimensions.x, Dimensions.y );
 
       Color pColorDark = new Color();

@@ -81,7 +81,7 @@ namespace Xceed.Chart.GraphicsGL
         nKey = Convert.ToInt64 ( m_pmapUNAndID2Color.GetKey ( nFor ) );
         nUniqueNumber = (int)(nKey >> 32);
         nIndex = m_pmapUN2Object.IndexOfKey ( nUniqueNumber );
-        ((SortedList) pUNIDToObjectMap).Add ( nKey, m_pmapUN2Object.GetByIndex ( nIndex ) );
+        pUNIDToObjectMap.Add ( nKey, m_pmapUN2Object.GetByIndex ( nIndex ) );
 
       }
       return pUNIDToObjectMap;
@@ -169,7 +169,7 @@ namespace Xceed.Chart.GraphicsGL
           return;
         }
       }
-      m_pBitmap = new Bitmap ( (int)szDimensions.Width, (int)szDimensions.Height, System.Drawing.Imaging.PixelFormat.Format24bppRgb );
+      m_pBitmap = new Bitmap ( szDimensions.Width, szDimensions.Height, System.Drawing.Imaging.PixelFormat.Format24bppRgb );
     }
 
 

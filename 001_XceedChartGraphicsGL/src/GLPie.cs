@@ -50,8 +50,8 @@ namespace Xceed.Chart.GraphicsGL
 		{
 			// A point on the rim in the x/y plane at the pie's centre depth; angles are in
 			// radians.
-			v->x = Center.x + (float)(Math.Cos((double)fAngle)) * m_fRadius;
-			v->y = Center.y + (float)(Math.Sin((double)fAngle)) * m_fRadius;
+			v->x = Center.x + (float)Math.Cos(fAngle) * m_fRadius;
+			v->y = Center.y + (float)Math.Sin(fAngle) * m_fRadius;
 			v->z = Center.z;
 		}
 
@@ -64,7 +64,7 @@ namespace Xceed.Chart.GraphicsGL
 		{
 			// v1 and v3 are moved to the back face and v2 to the front face, half the depth each
 			// way. The inputs are changed in place before the texture planes are built.
-			float fAbsDepth = m_fDepth * (float)0.5;
+			float fAbsDepth = m_fDepth * 0.5f;
 			v2->x = v1->x;
 			v2->y = v1->y;
 			v2->z = v1->z + fAbsDepth;

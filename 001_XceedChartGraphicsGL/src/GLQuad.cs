@@ -88,11 +88,11 @@ namespace Xceed.Chart.GraphicsGL
 		{
 			// The inner rectangle is inset 0.1 on x and z and sunk 0.18 below y2, but never below
 			// y1, forming a bevelled recess: four sloped sides plus a central floor.
-			float x1 = x2 + (float)0.1;
-			float x4 = x3 - (float)0.1; 
-			float z1 = z2 + (float)0.1;
-			float z4 = z3 - (float)0.1;
-			float y3 = y2 - (float)0.18;
+			float x1 = x2 + 0.1f;
+			float x4 = x3 - 0.1f; 
+			float z1 = z2 + 0.1f;
+			float z4 = z3 - 0.1f;
+			float y3 = y2 - 0.18f;
 			if(y3 < y1)
 				y3 = y1;
 			// The polygon offset pushes the recess in depth so that coplanar lines drawn later

@@ -48,7 +48,7 @@ namespace Xceed.Chart.GraphicsGL
 
       m_pDevice.Activate2DLines(true);
       m_pDevice.ActivateLineProperties(plineProperties);
-      ((GLQuad)pQuad).RenderBorder();
+      pQuad.RenderBorder();
       m_pDevice.Deactivate2DLines();
 
       m_pDevice.FlushArrays();

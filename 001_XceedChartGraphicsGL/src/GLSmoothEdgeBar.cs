@@ -52,8 +52,8 @@ namespace Xceed.Chart.GraphicsGL
 			r->fRadius = (Dimensions.x < Dimensions.z) ? Dimensions.x : Dimensions.z;
 			// Edge percent applied to that side; for example width 2, depth 4 and 25% give a
 			// radius of 0.5.
-			r->fRadius = (float)m_nEdgePercent * r->fRadius * (float)0.01;
-			r->fTopHeight = (m_bHasTopEdge) ? r->fRadius : (float)0.0;
+			r->fRadius = m_nEdgePercent * r->fRadius * 0.01f;
+			r->fTopHeight = (m_bHasTopEdge) ? r->fRadius : 0.0f;
 			r->fBottomHeight = (m_bHasBottomEdge) ? r->fRadius : 0.0f;
 			// If both rounded edges together are taller than the bar, they are shrunk to fit: a
 			// single edge takes the full height, and two edges split it equally.
@@ -65,25 +65,25 @@ namespace Xceed.Chart.GraphicsGL
 					r->fTopHeight = Dimensions.y;
 				else
 				{
-					float fAvg = Dimensions.y * (float)0.5;
+					float fAvg = Dimensions.y * 0.5f;
 					r->fTopHeight = r->fBottomHeight = fAvg;
 				}
 			}
 			// The x1..x4, y1..y4 and z1..z4 values are the outer and inset planes. Inner planes
 			// sit one radius in from the outer ones, except y, which uses the clamped top and
 			// bottom heights. z1 is the front (+z) and z4 the back.
-			r->x1 = Center.x - Dimensions.x * (float)0.5;
-			r->x4 = Dimensions.x * (float)0.5 + Center.x;
+			r->x1 = Center.x - Dimensions.x * 0.5f;
+			r->x4 = Dimensions.x * 0.5f + Center.x;
 			r->x2 = r->fRadius + r->x1;
 			r->x3 = r->x4 - r->fRadius;
 
-			r->y1 = Center.y - Dimensions.y * (float)0.5;
-			r->y4 = Dimensions.y * (float)0.5 + Center.y;
+			r->y1 = Center.y - Dimensions.y * 0.5f;
+			r->y4 = Dimensions.y * 0.5f + Center.y;
 			r->y2 = r->y1 + r->fBottomHeight;
 			r->y3 = r->y4 - r->fTopHeight;
 
-			r->z1 = Dimensions.z * (float)0.5 + Center.z;
-			r->z4 = Center.z - Dimensions.z * (float)0.5;
+			r->z1 = Dimensions.z * 0.5f + Center.z;
+			r->z4 = Center.z - Dimensions.z * 0.5f;
 			r->z2 = r->z1 - r->fRadius;
 			r->z3 = r->fRadius + r->z4;
 		}
@@ -270,8 +270,8 @@ namespace Xceed.Chart.GraphicsGL
 				float fSinVal;
 				do
 				{
-					fCosVal = (float)System.Math.Cos((double)fBeginAngle);
-					fSinVal = (float)System.Math.Sin((double)fBeginAngle);
+					fCosVal = (float)System.Math.Cos(fBeginAngle);
+					fSinVal = (float)System.Math.Sin(fBeginAngle);
 					Module1.glNormal3f((float)0.0, fSinVal, -fCosVal);
 					fYPoint = vd->y * fSinVal + vc->y;
 					// fSinVal is reused here to hold the z coordinate after the normal has been
@@ -285,8 +285,8 @@ namespace Xceed.Chart.GraphicsGL
 			//last angle
 			float fCosVal1;
 			float fSinVal1;
-			fCosVal1 = (float)System.Math.Cos((double)fEndAngle);
-			fSinVal1 = (float)System.Math.Sin((double)fEndAngle);
+			fCosVal1 = (float)System.Math.Cos(fEndAngle);
+			fSinVal1 = (float)System.Math.Sin(fEndAngle);
 			Module1.glNormal3f((float)0.0, fSinVal1, -fCosVal1);
 			fYPoint = vd->y * fSinVal1 + vc->y;
 			fSinVal1 = vd->z * -fCosVal1 + vc->z;
@@ -306,8 +306,8 @@ namespace Xceed.Chart.GraphicsGL
 				float fSinVal;
 				do
 				{
-					fCosVal = (float)System.Math.Cos((double)fBeginAngle);
-					fSinVal = (float)System.Math.Sin((double)fBeginAngle);
+					fCosVal = (float)System.Math.Cos(fBeginAngle);
+					fSinVal = (float)System.Math.Sin(fBeginAngle);
 					Module1.glNormal3f(fCosVal, (float)0.0, -fSinVal);
 					fCosVal = vd->x * fCosVal + vc->x;
 					fSinVal = -fSinVal * vd->z + vc->z;
@@ -319,8 +319,8 @@ namespace Xceed.Chart.GraphicsGL
 			//last angle
 			float fCosVal1;
 			float fSinVal1;
-			fCosVal1 = (float)System.Math.Cos((double)fEndAngle);
-			fSinVal1 = -(float)System.Math.Sin((double)fEndAngle);
+			fCosVal1 = (float)System.Math.Cos(fEndAngle);
+			fSinVal1 = -(float)System.Math.Sin(fEndAngle);
 			Module1.glNormal3f(fCosVal1, (float)0.0, fSinVal1);
 			fCosVal1 = vd->x * fCosVal1 + vc->x;
 			fZPoint  = vd->z * fSinVal1 + vc->z;
@@ -340,8 +340,8 @@ namespace Xceed.Chart.GraphicsGL
 				float fSinVal;
 				do
 				{
-					fCosVal = (float)System.Math.Cos((double)fBeginAngle);
-					fSinVal = (float)System.Math.Sin((double)fBeginAngle);
+					fCosVal = (float)System.Math.Cos(fBeginAngle);
+					fSinVal = (float)System.Math.Sin(fBeginAngle);
 					Module1.glNormal3f(fCosVal, fSinVal, (float)0.0);
 					fCosVal = vd->x * fCosVal + vc->x;
 					fSinVal = vd->y * fSinVal + vc->y;
@@ -353,8 +353,8 @@ namespace Xceed.Chart.GraphicsGL
 			//last angle
 			float fCosVal1;
 			float fSinVal1;
-			fCosVal1 = (float)System.Math.Cos((double)fEndAngle);
-			fSinVal1 = (float)System.Math.Sin((double)fEndAngle);
+			fCosVal1 = (float)System.Math.Cos(fEndAngle);
+			fSinVal1 = (float)System.Math.Sin(fEndAngle);
 			Module1.glNormal3f(fCosVal1, fSinVal1, (float)0.0);
 			fCosVal1 = vd->x * fCosVal1 + vc->x;
 			fYPoint = vd->y * fSinVal1 + vc->y;

@@ -296,7 +296,7 @@ namespace Xceed.Chart.GraphicsGL
       vRadius2.y = Center.y + this.m_fRadius * fSin;
       // The normal is the begin direction turned back by a quarter turn, so the wall faces away
       // from the slice's interior.
-      fHalfCurrentAngle = m_fBeginAngle - (float)0.5 * (float)Math.PI;
+      fHalfCurrentAngle = m_fBeginAngle - 0.5f * (float)Math.PI;
 
       GL.glNormal3f ( (float)Math.Cos ( fHalfCurrentAngle ), (float)Math.Sin ( fHalfCurrentAngle ), 0f );
       GL.glBegin ( Module1.GL_QUADS );
@@ -349,7 +349,7 @@ namespace Xceed.Chart.GraphicsGL
       vRadius2.y = Center.y + this.m_fRadius * fSin;
 
       
-      fHalfCurrentAngle = m_fEndAngle + (float)0.5 * (float)Math.PI;
+      fHalfCurrentAngle = m_fEndAngle + 0.5f * (float)Math.PI;
       GL.glNormal3f ( (float)Math.Cos ( fHalfCurrentAngle ), (float)Math.Sin ( fHalfCurrentAngle ), 0f );
       GL.glBegin ( Module1.GL_QUADS );
         GL.glVertex3f ( Center.x, Center.y, fRadius1ZMax );
@@ -425,7 +425,7 @@ namespace Xceed.Chart.GraphicsGL
     /// </summary>
     protected void SetBottomEdgeElevations()
     {
-      this.m_fElevationAngleBegin = (float)0.0;
+      this.m_fElevationAngleBegin = 0.0f;
       this.m_fElevationAngleEnd = (float) ( Math.PI * 0.5 );
     }
   }
