@@ -98,16 +98,11 @@ namespace Xceed.Chart.GraphicsGL
 
       if( fBeginAngle < fEndAngle )
       {
-        // Reads x, y and z as consecutive floats starting at vc, which relies on that field layout
-        // of GLInternalVector.
-        float* vcc = (float*)vc;
-        float* vcy = vcc + 1;
-        float* vcz = vcc + 2;
         do
         {
-          x = (float)Math.Cos( fBeginAngle ) * fRad + *vcc;
-          y = *vcy - (float)Math.Sin( fBeginAngle ) * fRad;
-          C_OpenGl.glVertex3f( x, y, *vcz );
+          x = (float)Math.Cos( fBeginAngle ) * fRad + vc->x;
+          y = vc->y - (float)Math.Sin( fBeginAngle ) * fRad;
+          C_OpenGl.glVertex3f( x, y, vc->z );
           fBeginAngle = fBeginAngle + fIncrement;
         }
         while( fBeginAngle < fEndAngle );

@@ -22,9 +22,7 @@ public class GLBar : GLAxisParallelPrimitive
 			m_BarNormalVectors[4].SetXYZ( 0, +1, 0 );
 			m_BarNormalVectors[5].SetXYZ( 0, -1, 0 );
 
-			byte [] bBytes = new byte[24];
-			bBytes.Initialize();
-		    m_BarVertexIndices = bBytes;
+		    m_BarVertexIndices = new byte[24];
 
 			// Six quads of four indices each into the eight corners that InitVertices makes; the
 			// first four are the side faces, then top and bottom.

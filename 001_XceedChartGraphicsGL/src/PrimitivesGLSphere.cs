@@ -74,9 +74,7 @@ public class GLSphere : GLAxisParallelPrimitive , IDisposable
 
 			// Twenty triangles over the twelve vertices make the icosahedron that Subdivide
 			// refines.
-			GLSphereIndirections [] indir = new GLSphereIndirections[20];
-			indir.Initialize();
-			c_arrtindirecs = indir;
+			c_arrtindirecs = new GLSphereIndirections[20];
 
 			c_arrtindirecs[0].SetABC(0, 4, 1);
 			c_arrtindirecs[1].SetABC(0, 9, 4);
