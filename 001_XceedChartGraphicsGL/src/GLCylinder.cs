@@ -85,7 +85,7 @@ namespace Xceed.Chart.GraphicsGL
 
 		protected float	GetIncrementAngleFromLOD()
 		{
-			return 3.14159265f / m_nLevelOfDetail;
+			return (float)System.Math.PI / m_nLevelOfDetail;
 		}
 
 		// ==========================================================================

@@ -70,7 +70,7 @@ namespace Xceed.Chart.GraphicsGL
 		protected float	GetIncrementAngleFromLOD()
 		{
 			// Step angle is pi/LOD. Example: LOD 17 gives about 0.185 rad.
-			return 3.14159265f / m_nLevelOfDetail;
+			return (float)Math.PI / m_nLevelOfDetail;
 		}
 		// ==========================================================================
 		// members
@@ -133,7 +133,7 @@ namespace Xceed.Chart.GraphicsGL
 
 		protected float GetIncrementAngleFromLOD()
 		{
-			return 3.14159265f / m_nLevelOfDetail;
+			return (float)Math.PI / m_nLevelOfDetail;
 		}
 		// ==========================================================================
 		// members
@@ -216,7 +216,7 @@ namespace Xceed.Chart.GraphicsGL
 		// ==========================================================================
 			protected float GetIncrementAngleFromLOD()
 			{
-				return 3.14159265f / m_nLevelOfDetail;
+				return (float)Math.PI / m_nLevelOfDetail;
 			}
 
 		/// <summary>
