@@ -83,7 +83,7 @@ namespace Xceed.Chart.GraphicsGL
 		{
 			int nSteps = (int)Math.Round(Math.PI * 2 / fIncrementAngle);
 
-			glBegin(2/*GL_LINE_LOOP*/);
+			glBegin(GL_LINE_LOOP);
 			for (int i = 0; i < nSteps; i++)
 			{
 				glVertex3f(vDimensions.x * 0.5f * (float)Math.Cos(i * fIncrementAngle) + vCenter.x, fY,

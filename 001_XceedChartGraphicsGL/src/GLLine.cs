@@ -15,7 +15,7 @@ namespace Xceed.Chart.GraphicsGL
 			// once.
 			if(m_pDevice.m_bRenderLinesOnTwoStages)
 				GLLine.EnableColorAndDepth();
-			Module1.glBegin(1/*GL_LINES*/);
+			Module1.glBegin(Module1.GL_LINES);
 			Module1.glVertex3f(v1.x,v1.y,v1.z);
 			Module1.glVertex3f(v2.x,v2.y,v2.z);
 			Module1.glEnd();
@@ -24,7 +24,7 @@ namespace Xceed.Chart.GraphicsGL
 		[EditorBrowsableAttribute(EditorBrowsableState.Never)]
 		public void RenderBorderSinglePass()
 		{
-			Module1.glBegin(1/*GL_LINES*/);
+			Module1.glBegin(Module1.GL_LINES);
 			Module1.glVertex3f(v1.x,v1.y,v1.z);
 			Module1.glVertex3f(v2.x,v2.y,v2.z);
 			Module1.glEnd();
@@ -40,13 +40,13 @@ namespace Xceed.Chart.GraphicsGL
             if(m_pDevice.m_bRenderLinesOnTwoStages)
 			{
 				GLLine.EnableLineColorPass();
-				Module1.glBegin(1/*GL_LINES*/);
+				Module1.glBegin(Module1.GL_LINES);
 				Module1.glVertex3f(v1.x,v1.y,v1.z);
 				Module1.glVertex3f(v2.x,v2.y,v2.z);
 				Module1.glEnd();
 				GLLine.EnableLineDepthPass();
 			}
-			Module1.glBegin(1/*GL_LINES*/);
+			Module1.glBegin(Module1.GL_LINES);
 			Module1.glVertex3f(v1.x,v1.y,v1.z);
 			Module1.glVertex3f(v2.x,v2.y,v2.z);
 			Module1.glEnd();

@@ -130,7 +130,7 @@ namespace Xceed.Chart.GraphicsGL
 
 			for (int nFace = 1; nFace >= -1; nFace -= 2)
 			{
-				glBegin(2/*GL_LINE_LOOP*/);
+				glBegin(GL_LINE_LOOP);
 				glVertex3f(Center.x, Center.y, Center.z + fDepth * nFace);
 				for (int i = 0; i <= nSteps; i++)
 				{
@@ -140,7 +140,7 @@ namespace Xceed.Chart.GraphicsGL
 				glEnd();
 			}
 
-			glBegin(1/*GL_LINES*/);
+			glBegin(GL_LINES);
 			glVertex3f(Center.x, Center.y, Center.z + fDepth);
 			glVertex3f(Center.x, Center.y, Center.z - fDepth);
 			for (int nSide = 0; nSide < 2; nSide++)

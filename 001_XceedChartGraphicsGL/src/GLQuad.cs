@@ -65,7 +65,7 @@ namespace Xceed.Chart.GraphicsGL
 			if(m_pDevice.m_bRenderLinesOnTwoStages)
 			{
 				GLQuad.EnableLineColorPass();
-				Module1.glBegin(2/*GL_LINE_LOOP*/);
+				Module1.glBegin(Module1.GL_LINE_LOOP);
 				Module1.glVertex3f(v1.x, v1.y, v1.z);
 				Module1.glVertex3f(v2.x, v2.y, v2.z);
 				Module1.glVertex3f(v3.x, v3.y, v3.z);
@@ -74,7 +74,7 @@ namespace Xceed.Chart.GraphicsGL
 				GLQuad.EnableLineDepthPass();
 			}
 				
-			Module1.glBegin(2/*GL_LINE_LOOP*/);
+			Module1.glBegin(Module1.GL_LINE_LOOP);
 			Module1.glVertex3f(v1.x, v1.y, v1.z);
 			Module1.glVertex3f(v2.x, v2.y, v2.z);
 			Module1.glVertex3f(v3.x, v3.y, v3.z);

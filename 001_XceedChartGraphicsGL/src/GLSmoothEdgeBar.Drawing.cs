@@ -209,7 +209,7 @@ namespace Xceed.Chart.GraphicsGL
 
 			for(int nLoop = 0; nLoop < 2; nLoop++)
 			{
-				Module1.glBegin(2/*GL_LINE_LOOP*/);
+				Module1.glBegin(GL_LINE_LOOP);
 				for(int k = 0; k < 4; k++)
 				{
 					float fAngle = GetCorner(k, &vc, (nLoop == 0) ? r.y3 : r.y2, &r);

@@ -35,14 +35,14 @@ namespace Xceed.Chart.GraphicsGL
 			if(m_pDevice.m_bRenderLinesOnTwoStages)
 			{
 				GLTriangle.EnableLineColorPass();
-				Module1.glBegin(2/*GL_LINE_LOOP*/);
+				Module1.glBegin(Module1.GL_LINE_LOOP);
 				Module1.glVertex3f(v1.x,v1.y,v1.z);
 				Module1.glVertex3f(v2.x,v2.y,v2.z);
 				Module1.glVertex3f(v3.x,v3.y,v3.z);
 				Module1.glEnd();
 				GLTriangle.EnableLineDepthPass();
 			}
-			Module1.glBegin(2/*GL_LINE_LOOP*/);
+			Module1.glBegin(Module1.GL_LINE_LOOP);
 			Module1.glVertex3f(v1.x,v1.y,v1.z);
 			Module1.glVertex3f(v2.x,v2.y,v2.z);
 			Module1.glVertex3f(v3.x,v3.y,v3.z);
