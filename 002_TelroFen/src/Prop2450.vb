@@ -12,29 +12,29 @@ Public Class Prop2450
         ' The selected tree node's Tag must hold a TMDevice whose DevPropertyes is a Dev2450;
         ' otherwise the assignment fails.
         Dim AsP As MinMode.TMDevice = My.Forms.frmTopTree.trvTop.SelectedNode.Tag
-        Dim strTmp As MinMode.Dev2450 = AsP.DevPropertyes
+        Dim mDev As MinMode.Dev2450 = AsP.DevPropertyes
         Text = "АСП " & AsP.strROM
-        txtChAConst.Text = strTmp.constanta(0).ToString
-        txtChBConst.Text = strTmp.constanta(1).ToString
-        txtChCConst.Text = strTmp.constanta(2).ToString
-        txtChDConst.Text = strTmp.constanta(3).ToString
+        txtChAConst.Text = mDev.constanta(0).ToString
+        txtChBConst.Text = mDev.constanta(1).ToString
+        txtChCConst.Text = mDev.constanta(2).ToString
+        txtChDConst.Text = mDev.constanta(3).ToString
 
-        txtChAKoeff.Text = strTmp.koeficient(0).ToString
-        txtChBKoeff.Text = strTmp.koeficient(1).ToString
-        txtChCKoeff.Text = strTmp.koeficient(2).ToString
-        txtChDKoeff.Text = strTmp.koeficient(3).ToString
+        txtChAKoeff.Text = mDev.koeficient(0).ToString
+        txtChBKoeff.Text = mDev.koeficient(1).ToString
+        txtChCKoeff.Text = mDev.koeficient(2).ToString
+        txtChDKoeff.Text = mDev.koeficient(3).ToString
 
-        lblChAValue.Text = strTmp.result(0).ToString
-        lblChBValue.Text = strTmp.result(1).ToString
-        lblChCValue.Text = strTmp.result(2).ToString
-        lblChDValue.Text = strTmp.result(3).ToString
+        lblChAValue.Text = mDev.result(0).ToString
+        lblChBValue.Text = mDev.result(1).ToString
+        lblChCValue.Text = mDev.result(2).ToString
+        lblChDValue.Text = mDev.result(3).ToString
 
         ' Assigning a scale outside the Minimum..Maximum set in the designer makes NumericUpDown
         ' throw.
-        nudScaleA.Value = strTmp.scale(0)
-        nudScaleB.Value = strTmp.scale(1)
-        nudScaleC.Value = strTmp.scale(2)
-        nudScaleD.Value = strTmp.scale(3)
+        nudScaleA.Value = mDev.scale(0)
+        nudScaleB.Value = mDev.scale(1)
+        nudScaleC.Value = mDev.scale(2)
+        nudScaleD.Value = mDev.scale(3)
 
         chkEnabled.Checked = AsP.enabled
         If AsP.online Then

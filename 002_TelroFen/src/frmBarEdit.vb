@@ -184,9 +184,9 @@ Public Class frmBarEdit
         End If
         Dim tVal As Double = CDbl(txt.Text)
         Dim chart As Chart = lstBar.SelectedItems(0).Tag
-        Dim tMino As Double = DirectCast(chart.Axis(StandardAxis.PrimaryY).NumericScale, AxisScaleValue).Min
+        Dim axisMin As Double = DirectCast(chart.Axis(StandardAxis.PrimaryY).NumericScale, AxisScaleValue).Min
         ' Max equal to Min is accepted; only a Max below the current Min is rejected.
-        If tVal < tMino Then
+        If tVal < axisMin Then
             MessageBox.Show("Минимум не должен быть больше максимума")
             e.Cancel = True
             txt.Focus()
@@ -207,9 +207,9 @@ Public Class frmBarEdit
         End If
         Dim tVal As Double = CDbl(txt.Text)
         Dim chart As Chart = lstBar.SelectedItems(0).Tag
-        Dim tMaxo As Double = DirectCast(chart.Axis(StandardAxis.PrimaryY).NumericScale, AxisScaleValue).Max
+        Dim axisMax As Double = DirectCast(chart.Axis(StandardAxis.PrimaryY).NumericScale, AxisScaleValue).Max
         ' Min equal to Max is accepted; only a Min above the current Max is rejected.
-        If tVal > tMaxo Then
+        If tVal > axisMax Then
             MessageBox.Show("Минимум не должен быть больше максимума")
             e.Cancel = True
             txt.Focus()

@@ -75,13 +75,13 @@ Public Class frmLabelEdit
         tmpTopTree.trvTop.Nodes.Add(CType(frmTopTree.trvTop.Nodes(0).Clone(), TreeNode))
         tmpTopTree.trvTop.ExpandAll()
         If tmpTopTree.ShowDialog = DialogResult.OK Then
-            Dim dNnd As TreeNode = tmpTopTree.selectedNode
+            Dim pickedNode As TreeNode = tmpTopTree.selectedNode
             With CType(lstLabels.SelectedItems(0).Tag, ChartLabel)
                 Dim arrToolTip() As String = Split(.Interactivity.Tooltip, ",")
                 ' Only the default name is replaced by the node text, so a name the user typed is
                 ' kept.
-                If arrToolTip(0) = "newLab" Then arrToolTip(0) = Replace(dNnd.Text, ",", ChrW(&H201A))
-                arrToolTip(1) = dNnd.Name
+                If arrToolTip(0) = "newLab" Then arrToolTip(0) = Replace(pickedNode.Text, ",", ChrW(&H201A))
+                arrToolTip(1) = pickedNode.Name
                 ' The type index goes back to 0 because the old index belonged to the previous
                 ' data item's list.
                 arrToolTip(2) = "0"
@@ -89,8 +89,8 @@ Public Class frmLabelEdit
                                    arrToolTip(4) & "," & arrToolTip(5)
                 CType(lstLabels.SelectedItems(0).Tag, ChartLabel).Interactivity.Tooltip = toolTip
                 lstLabels.SelectedItems(0).Text = arrToolTip(0)
-                lstLabels.SelectedItems(0).ToolTipText = dNnd.FullPath
-                lstLabels.SelectedItems(0).SubItems(2).Text = dNnd.Name
+                lstLabels.SelectedItems(0).ToolTipText = pickedNode.FullPath
+                lstLabels.SelectedItems(0).SubItems(2).Text = pickedNode.Name
             End With
             tmpTopTree.Dispose()
         End If
@@ -110,8 +110,8 @@ Public Class frmLabelEdit
             tbarHorisont.Value = CInt(.HorizontalMargin * 10)
             ' The vertical bar is inverted: bar 1000 gives margin 0, and bar 750 gives margin 25.
             tbarVertical.Value = CInt(1000 - .VerticalMargin * 10)
-            Dim nnd As TreeNode = nodeSearch(frmTopTree.trvTop.Nodes(0), Split(.Interactivity.Tooltip, ",")(1))
-            If Not nnd Is Nothing Then
+            Dim dataNode As TreeNode = nodeSearch(frmTopTree.trvTop.Nodes(0), Split(.Interactivity.Tooltip, ",")(1))
+            If Not dataNode Is Nothing Then
                 cBoxInit(Split(.Interactivity.Tooltip, ",")(1), cboxValType, "")
                 ' Field 2 must be a valid index into the list cBoxInit fills.
                 cboxValType.SelectedIndex = CInt(Split(.Interactivity.Tooltip, ",")(2))

@@ -161,7 +161,7 @@ Public Class frmResult
             Dim TMPDevProper As DevTMP
             Dim MTV2438Propert As Dev2438
             Dim Devpsy As DevPsiho
-            Dim DevKeith As Dev2450
+            Dim DevADC As Dev2450
             Dim DevIntegral As DevIntegral
             Dim DevFunction As DevFunction
 
@@ -199,8 +199,8 @@ Public Class frmResult
 
                 Case 8
                     Dim i As Integer, n As Integer
-                    DevKeith = nodeParent.DevPropertyes
-                    n = DevKeith.descript.GetUpperBound(0)
+                    DevADC = nodeParent.DevPropertyes
+                    n = DevADC.descript.GetUpperBound(0)
                     For i = 0 To n
                         lstResultItemAdd(i, .Name)
                     Next i

@@ -308,7 +308,7 @@ Public Class frmTopTree
     Private Sub PsihSelect(ByVal selNodeType As MinMode.TMDevice)
         Dim tempPsiho As MinMode.DevPsiho = selNodeType.DevPropertyes
         Dim tempNode As TreeNode
-        Dim TempDevType As MinMode.TMDevice
+        Dim tempDev As MinMode.TMDevice
         PropPsih.Text = "Психрометр " & trvTop.SelectedNode.Name
         Select Case tempPsiho.TempHIH
             Case 0
@@ -333,10 +333,10 @@ Public Class frmTopTree
         tempNode = MinMode.nodeSearch(trvTop.Nodes(0), tempPsiho.TSName)
         If (Not (tempNode Is Nothing)) Then
             PropPsih.txtTsPath.Text = tempNode.FullPath
-            TempDevType = tempNode.Tag
+            tempDev = tempNode.Tag
             ' Only thermometer types 4 and 5 get a description. Any other type leaves the previous
             ' label text.
-            Select Case TempDevType.devType
+            Select Case tempDev.devType
                 Case 4
                     PropPsih.lblTsDescript.Text = "Термометр DS18B20"
                 Case 5
@@ -349,8 +349,8 @@ Public Class frmTopTree
         tempNode = MinMode.nodeSearch(trvTop.Nodes(0), tempPsiho.TMName)
         If (Not (tempNode Is Nothing)) Then
             PropPsih.txtTmPath.Text = tempNode.FullPath
-            TempDevType = tempNode.Tag
-            Select Case TempDevType.devType
+            tempDev = tempNode.Tag
+            Select Case tempDev.devType
                 Case 4
                     PropPsih.lblTmDescript.Text = "Термометр DS18B20"
                 Case 5
