@@ -349,7 +349,7 @@ nxti:
             SecMessage.Update()
             ChanLoc = CType(Item.Tag, channInfo)
             Name = ChanLoc.FullName
-            col = (CType(Item.Tag, channInfo)).LineColor
+            col = ChanLoc.LineColor
             For Each Itm As ListViewItem In lsvFiles.Items
                 FData = CType(Itm.Tag, FileData)
                 ' NameFnd gives 0 when this file lacks the device, and such a file adds no line.

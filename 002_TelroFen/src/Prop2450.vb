@@ -62,20 +62,20 @@ Public Class Prop2450
         Dim AsP As MinMode.TMDevice = My.Forms.frmTopTree.trvTop.SelectedNode.Tag
         Dim mDev As MinMode.Dev2450 = AsP.DevPropertyes
 
-        mDev.constanta(0) = Convert.ToDouble(CStr(txtChAConst.Text))
-        mDev.constanta(1) = Convert.ToDouble(CStr(txtChBConst.Text))
-        mDev.constanta(2) = Convert.ToDouble(CStr(txtChCConst.Text))
-        mDev.constanta(3) = Convert.ToDouble(CStr(txtChDConst.Text))
+        mDev.constanta(0) = Convert.ToDouble(txtChAConst.Text)
+        mDev.constanta(1) = Convert.ToDouble(txtChBConst.Text)
+        mDev.constanta(2) = Convert.ToDouble(txtChCConst.Text)
+        mDev.constanta(3) = Convert.ToDouble(txtChDConst.Text)
 
-        mDev.koeficient(0) = Convert.ToDouble(CStr(txtChAKoeff.Text))
-        mDev.koeficient(1) = Convert.ToDouble(CStr(txtChBKoeff.Text))
-        mDev.koeficient(2) = Convert.ToDouble(CStr(txtChCKoeff.Text))
-        mDev.koeficient(3) = Convert.ToDouble(CStr(txtChDKoeff.Text))
+        mDev.koeficient(0) = Convert.ToDouble(txtChAKoeff.Text)
+        mDev.koeficient(1) = Convert.ToDouble(txtChBKoeff.Text)
+        mDev.koeficient(2) = Convert.ToDouble(txtChCKoeff.Text)
+        mDev.koeficient(3) = Convert.ToDouble(txtChDKoeff.Text)
 
-        mDev.scale(0) = Convert.ToDecimal(nudScaleA.Value)
-        mDev.scale(1) = Convert.ToDecimal(nudScaleB.Value)
-        mDev.scale(2) = Convert.ToDecimal(nudScaleC.Value)
-        mDev.scale(3) = Convert.ToDecimal(nudScaleD.Value)
+        mDev.scale(0) = nudScaleA.Value
+        mDev.scale(1) = nudScaleB.Value
+        mDev.scale(2) = nudScaleC.Value
+        mDev.scale(3) = nudScaleD.Value
         AsP.enabled = chkEnabled.Checked
 
         ' The edited properties go back on the device, and the device goes back on the node's Tag.

@@ -69,8 +69,8 @@ Public Class frmBarEdit
         If e.Label Is Nothing Then Exit Sub
         Dim bar As BarSeries = CType(lstBar.SelectedItems(0).Tag, Chart).Series(0)
         Dim Name As String = Replace(e.Label, ",", ChrW(&H201A))
-        Dim tag As String = Split(CType(lstBar.SelectedItems(0).Tag, Chart).Series(0).Name, ",")(1)
-        Dim valType As String = Split(CType(lstBar.SelectedItems(0).Tag, Chart).Series(0).Name, ",")(2)
+        Dim tag As String = Split(bar.Name, ",")(1)
+        Dim valType As String = Split(bar.Name, ",")(2)
         ' Only the first field is replaced. A comma in the typed name would shift the tag and
         ' value type fields, so it is stored as ChrW(&H201A), which looks the same.
         bar.Name = Name + "," + tag + "," + valType
@@ -86,7 +86,7 @@ Public Class frmBarEdit
             Dim Node As TreeNode = tmpTopTree.selectedNode
             Dim bar As BarSeries = CType(lstBar.SelectedItems(0).Tag, Chart).Series(0)
             Dim tag As String = Node.Name
-            Dim Name As String = Split(CType(lstBar.SelectedItems(0).Tag, Chart).Series(0).Name, ",")(0)
+            Dim Name As String = Split(bar.Name, ",")(0)
             ' The "newBar" placeholder is replaced by the node text. A name the user typed is
             ' kept.
             If Name = "newBar" Then

@@ -64,7 +64,7 @@ Public Class frmLabelEdit
             arrToolTip(0) = Replace(e.Label, ",", ChrW(&H201A))
             Dim toolTip As String = arrToolTip(0) & "," & arrToolTip(1) & "," & arrToolTip(2) & "," & arrToolTip(3) & "," & _
             arrToolTip(4) & "," & arrToolTip(5)
-            CType(lstLabels.SelectedItems(0).Tag, ChartLabel).Interactivity.Tooltip = toolTip
+            .Interactivity.Tooltip = toolTip
         End With
     End Sub
 
@@ -87,7 +87,7 @@ Public Class frmLabelEdit
                 arrToolTip(2) = "0"
                 Dim toolTip As String = arrToolTip(0) & "," & arrToolTip(1) & "," & arrToolTip(2) & "," & arrToolTip(3) & "," & _
                                    arrToolTip(4) & "," & arrToolTip(5)
-                CType(lstLabels.SelectedItems(0).Tag, ChartLabel).Interactivity.Tooltip = toolTip
+                .Interactivity.Tooltip = toolTip
                 lstLabels.SelectedItems(0).Text = arrToolTip(0)
                 lstLabels.SelectedItems(0).ToolTipText = pickedNode.FullPath
                 lstLabels.SelectedItems(0).SubItems(2).Text = pickedNode.Name
