@@ -251,9 +251,7 @@ nxti:
     End Sub
 
     Private Sub lsv_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles lsvSelectedDev.DragDrop, lsvAllDev.DragDrop
-        Dim t As Object
         Dim Itms As ListView.SelectedListViewItemCollection
-        t = e.Data.GetData(frm)
         Itms = CType(e.Data.GetData(frm), ListView.SelectedListViewItemCollection)
         If e.Data.GetDataPresent(frm) Then
             Dim lsv As ListView = CType(sender, ListView)

@@ -104,8 +104,7 @@ Public Class PropIntegral
     Private Sub txtValid(ByVal txtSample As TextBox)
         ' Провекрка ввода чисел, в котором разрешено вводить только числа
         If Not IsNumeric(txtSample.Text) OrElse Math.Abs(CDbl(txtSample.Text)) > Integer.MaxValue Then
-            Dim strMsg As String = "Введите целое число"
-            MessageBox.Show(strMsg)
+            MessageBox.Show("Введите целое число")
             txtSample.Focus()
             If Not invalidBoxes.Contains(txtSample) Then invalidBoxes.Add(txtSample)
         Else
