@@ -13,7 +13,6 @@ Module LogWorks
         Static last As Date
         Dim lastLogFile As String
         Dim dcInFile As System.IO.DirectoryInfo
-        Dim sFolder As String
         Dim fileList(0) As String
         Dim findLogFile As String
         Dim fileCDate As Date
@@ -38,7 +37,6 @@ Module LogWorks
             End If
 
             dcInFile = New System.IO.DirectoryInfo(Left(ProjSett11.LogFolder, 3))
-            sFolder = Right(ProjSett11.LogFolder, ProjSett11.LogFolder.Length - 3)
             dcInFile.CreateSubdirectory(Right(ProjSett11.LogFolder, ProjSett11.LogFolder.Length - 3))
             lastLogFile = FileCreate()
 

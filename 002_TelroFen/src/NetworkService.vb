@@ -8,7 +8,7 @@ Module NetworkService
     ''' </summary>
     ''' <remarks></remarks>
     Public Function NetScan() As Integer
-        Dim funcAnsver, intErr As Integer
+        Dim intErr As Integer
         Dim tempErr As Short
         ' The tree is rebuilt from a single root on every scan, so every device is rediscovered
         ' and gets only default settings.
@@ -307,7 +307,6 @@ Module NetworkService
             .descript(3) = "Ch D"
             .config = False
         End With
-        Dim treeNew As TreeNode
         With other
             .Zaglushka = 0
         End With
@@ -609,7 +608,7 @@ Module NetworkService
     ''' </returns>
     ''' <remarks></remarks>
     Public Function NetListing(ByVal xNode As TreeNode) As Integer
-        Dim funcResult, tempInt As Integer
+        Dim tempInt As Integer
         Dim dev As TMDevice
         ' Green marks the node being visited. Update repaints at once, so the highlight shows
         ' while the traversal runs.

@@ -35,7 +35,7 @@ Module ds2450mod
         '=== переинициализация и выбор устройства
         lRet = TMRom(Shan, SBuf(0), CurrDev.arrROM(0))
         'показания
-        Dim r0, r1, r2, r3, k As Double
+        Dim r0, r1, r2, r3 As Double
         Dim mV As Double = 0.07812347412109374#
         ' Setup runs only while config is set. It is cleared after all four channels are written,
         ' and the register check after the read sets it again, so a device that lost its settings
@@ -274,7 +274,7 @@ Fault:
         '=== переинициализация и выбор устройства
         lRet = TMRom(Shan, SBuf(0), CurrDev.arrROM(0))
         'показания
-        Dim r0, r1, r2, r3, k As Double
+        Dim r0, r1, r2, r3 As Double
         Dim mV As Double = 0.07812347412109374
         If p1.config = True Then
             '=== команда настройки АЦП

@@ -283,10 +283,6 @@ Module ChartWorks
         Dim len As Double                       'длина Оси Х
         len = CType(Chart.Axis(StandardAxis.PrimaryX).DateTimeScale, AxisScaleValue).Max - _
         CType(Chart.Axis(StandardAxis.PrimaryX).DateTimeScale, AxisScaleValue).Min
-        Dim PerPixel As Double                  'значение из расчета на пиксель
-        PerPixel = len / SHIRINA
-        Dim ansInSec As Double      'ответ в секундах на точку
-        ansInSec = PerPixel * 24 * 60 * 60
 
         ' One of SHIRINA slots across the X axis, in days. Example: a one-day axis gives 1/1200
         ' day, which is 72 s.
