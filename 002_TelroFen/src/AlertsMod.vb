@@ -92,13 +92,12 @@ Module AlertsMod
         ' Codes 1, 2 and 4 count as success, and 2 and 4 are logged without the crash sounds.
         ' Codes 0, 3 and negative values fail. Any other positive code returns -1 without an
         ' alert.
-        Dim klmn As Short = f
-        If klmn = 0 Then AlertAdd("TMSetup=0 Программа не смогла настроить сеть.", True, True) : Return -1
-        If klmn = 1 Then Return 1
-        If klmn = 2 Then AlertAdd("TMSetup=2", False, False) : Return 1
-        If klmn = 3 Then AlertAdd("TMSetup=3 Программа не смогла найти сеть.", True, True) : Return -1
-        If klmn = 4 Then AlertAdd("TMSetup=4 =Setup= not supported.", False, False) : Return 1
-        If klmn < 0 Then AlertAdd("TMSetup=" & f.ToString & ". TMEX Hardware Specific Error", True, True) : Return -1
+        If f = 0 Then AlertAdd("TMSetup=0 Программа не смогла настроить сеть.", True, True) : Return -1
+        If f = 1 Then Return 1
+        If f = 2 Then AlertAdd("TMSetup=2", False, False) : Return 1
+        If f = 3 Then AlertAdd("TMSetup=3 Программа не смогла найти сеть.", True, True) : Return -1
+        If f = 4 Then AlertAdd("TMSetup=4 =Setup= not supported.", False, False) : Return 1
+        If f < 0 Then AlertAdd("TMSetup=" & f.ToString & ". TMEX Hardware Specific Error", True, True) : Return -1
         Return -1
     End Function
     ''' <summary>

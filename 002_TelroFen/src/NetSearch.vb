@@ -139,18 +139,15 @@ Module NetSearch
     ''' CheckExist runs inside a TMEX session opened on PN/PT, and the session is closed afterwards.
     ''' </summary>
     Public Sub CheckAllExist()
-        Dim Vil, Vik As Short
-        Vil = PN
-        Vik = PT
-        Dim strVid As String = Nothing
-        Shan = TMEXLIB.TMExtendedStartSession(Vil, Vik, strVid)
-        Vik = TMEXLIB.TMSetup(Shan)
+        Dim res As Short
+        Shan = TMEXLIB.TMExtendedStartSession(PN, PT, Nothing)
+        res = TMEXLIB.TMSetup(Shan)
 
         NetworkService.CheckExist(frmTopTree.trvTop.Nodes(0))
 
 
-        Vik = TMEXLIB.TMClose(Shan)
-        Vik = TMEXLIB.TMEndSession(Shan)
+        res = TMEXLIB.TMClose(Shan)
+        res = TMEXLIB.TMEndSession(Shan)
     End Sub
 
     ''' <summary>

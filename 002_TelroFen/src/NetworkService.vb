@@ -13,11 +13,9 @@ Module NetworkService
         ' The tree is rebuilt from a single root on every scan, so every device is rediscovered
         ' and gets only default settings.
         TopTreeReset()
-        Dim TStart As Short = PN
-        Dim TProt As Short = PT
         ' Shan is the module-wide session handle that every later TMEXLIB call uses, up to
         ' TMEndSession below.
-        Shan = TMEXLIB.TMExtendedStartSession(TStart, TProt, Nothing)
+        Shan = TMEXLIB.TMExtendedStartSession(PN, PT, Nothing)
         If ErrChShan() = -1 Then Exit Function
         tempErr = TMEXLIB.TMSetup(Shan)
         If ErrChSetup(tempErr) = -1 Then tempErr = TMEXLIB.TMEndSession(Shan) : Exit Function
