@@ -164,16 +164,16 @@ Module ResultWorks
         Dim Dev As TMDevice = CType(nTree.Tag, TMDevice)
         Dim strvalType As String
         Dim value As Double
-        If Not CType(nTree.Tag, TMDevice).online Then info = "Устройство OffLine"
+        If Not Dev.online Then info = "Устройство OffLine"
         ' This runs after the online check, so for a disabled device the disabled message replaces
         ' the offline one.
-        If Not CType(nTree.Tag, TMDevice).enabled Then info = "Устройство Выключенно"
+        If Not Dev.enabled Then info = "Устройство Выключенно"
 
         lstItem.Text = nTree.Text
         lstItem.SubItems("Path").Text = nTree.FullPath
         lstItem.SubItems("ROM").Text = nTree.Name
 
-        Select Case CType(nTree.Tag, TMDevice).devType
+        Select Case Dev.devType
             Case 4
                 Dim dev4 As DevTMP = CType(Dev.DevPropertyes, DevTMP)
                 value = dev4.result(valType)
