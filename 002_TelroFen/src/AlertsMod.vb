@@ -72,12 +72,12 @@ Module AlertsMod
     Public Function ErrChShan() As Integer
         ' A positive handle counts as success. Zero and negative handles are logged as crashes and
         ' return -1.
-        Dim klmn As Integer = Shan
-        If klmn > 0 Then Return 1
-        If klmn = 0 Then
+        Dim handle As Integer = Shan
+        If handle > 0 Then Return 1
+        If handle = 0 Then
             AlertAdd("Session_Handle=0. Порт недоступен", True, True)
             Return -1
-        ElseIf klmn < 0 Then
+        ElseIf handle < 0 Then
             AlertAdd("Session_Handle=" & Shan.ToString & ". TMEX Hardware Specific Error", True, True)
             Return -1
         End If

@@ -102,7 +102,7 @@ Module DeviceController
 
     Private Sub RunTheSequence()  ' собственно подпрограмма отработки счета
         While Swich                  ' пока ключ запуска включен
-            Dim nowSpy As Date = Now
+            Dim cycleStart As Date = Now
             ImpulsKeysOff()
             ChangeKeyState()
             Shan = TMExtendedStartSession(PN, PT, vbNullString) ' запуск сессии на порту
@@ -130,7 +130,7 @@ Module DeviceController
             Do
                 ChangeKeyState()
                 If Not Swich Then Exit Do
-                If nowSpy.AddSeconds(ProjSett.ReadInterval) < Now Then Exit Do
+                If cycleStart.AddSeconds(ProjSett.ReadInterval) < Now Then Exit Do
                 Thread.Sleep(10)
             Loop
         End While

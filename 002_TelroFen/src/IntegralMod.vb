@@ -67,16 +67,16 @@ Module IntegralMod
 
         ' Each pair extrapolates from its older value. For example, 20.0 then 21.0 taken 60 s
         ' apart with countTime 300 gives speed 1/60 per second and a forecast of 20 + 300/60 = 25.
-        For grob As Integer = iDev.history.GetUpperBound(0) To 1 Step -1
-            Dim interval As Double = (iDev.times(grob - 1) - iDev.times(grob)).TotalSeconds
-            Dim ObjectChange As Double = iDev.history(grob - 1) - iDev.history(grob)
+        For i As Integer = iDev.history.GetUpperBound(0) To 1 Step -1
+            Dim interval As Double = (iDev.times(i - 1) - iDev.times(i)).TotalSeconds
+            Dim ObjectChange As Double = iDev.history(i - 1) - iDev.history(i)
             Dim speed As Double = ObjectChange / interval
-            ArrSumm(grob - 1) = iDev.history(grob) + speed * iDev.countTime
+            ArrSumm(i - 1) = iDev.history(i) + speed * iDev.countTime
         Next
 
         Dim DSumm As Double = 0
-        For grob2 As Integer = 0 To ArrSumm.GetUpperBound(0)
-            DSumm += ArrSumm(grob2)
+        For i As Integer = 0 To ArrSumm.GetUpperBound(0)
+            DSumm += ArrSumm(i)
         Next
         ' The result is the mean of the pair forecasts.
         iDev.result(0) = (DSumm / (ArrSumm.GetUpperBound(0) + 1))
@@ -96,9 +96,9 @@ PassiveIntegral:
     Private Function HistoryWorks(ByRef history() As Double, ByRef times() As Date, ByVal lastvalue As Double, ByVal histLen As Integer) As Integer
         ReDim Preserve history(history.GetUpperBound(0) + 1)
         ReDim Preserve times(times.GetUpperBound(0) + 1)
-        For grob As Integer = history.GetUpperBound(0) To 1 Step -1
-            history(grob) = history(grob - 1)
-            times(grob) = times(grob - 1)
+        For i As Integer = history.GetUpperBound(0) To 1 Step -1
+            history(i) = history(i - 1)
+            times(i) = times(i - 1)
         Next
         history(0) = lastvalue
         times(0) = Now

@@ -82,8 +82,8 @@ Module PsihMod
         Exit Function
 psihHIHexit:
         ' Any failure marks every result slot as -99.
-        For grob As Integer = 0 To subDev.result.GetUpperBound(0)
-            subDev.result(grob) = -99
+        For i As Integer = 0 To subDev.result.GetUpperBound(0)
+            subDev.result(i) = -99
         Next
         xDev.DevPropertyes = subDev
         xNode.Tag = xDev
@@ -130,8 +130,8 @@ psihHIHexit:
         xNode.Tag = xDev
         Exit Function
 psihexit:
-        For grob As Integer = 0 To psih.result.GetUpperBound(0)
-            psih.result(grob) = -99
+        For i As Integer = 0 To psih.result.GetUpperBound(0)
+            psih.result(i) = -99
         Next
 
 

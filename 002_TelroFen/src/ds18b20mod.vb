@@ -381,11 +381,11 @@ ConvertFailed:
         ' This inverts the config byte formula: res = (config+257)/32. So 127 gives 384/32 = 12,
         ' and 31 gives 288/32 = 9. If the result differs from the branch setting, the next
         ' ConvertSend rewrites the config.
-        Dim xx As Integer = Convert.ToInt32((td(4) + 257) / 32)
+        Dim resolution As Integer = Convert.ToInt32((td(4) + 257) / 32)
 
         Dim xTMDevRoot As TMDevice = xNode.Parent.Tag
         Dim xDevBranch As DevBranch = xTMDevRoot.DevPropertyes
-        If xx <> xDevBranch.tmpResolution Then
+        If resolution <> xDevBranch.tmpResolution Then
             xTMP.setResolution = True
         End If
 
