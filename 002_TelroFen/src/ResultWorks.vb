@@ -224,8 +224,8 @@ Module ResultWorks
         ' order they are added sets the column order.
         Dim imSpath As New ListViewItem.ListViewSubItem
         imSpath.Name = "Path"
-        Dim imSxml As New ListViewItem.ListViewSubItem
-        imSxml.Name = "ROM"
+        Dim imSrom As New ListViewItem.ListViewSubItem
+        imSrom.Name = "ROM"
         Dim imSvalue As New ListViewItem.ListViewSubItem
         imSvalue.Name = "Value"
         Dim imSvalType As New ListViewItem.ListViewSubItem
@@ -234,7 +234,7 @@ Module ResultWorks
         imSInfo.Name = "Info"
 
         lstItm.SubItems.Add(imSpath)
-        lstItm.SubItems.Add(imSxml)
+        lstItm.SubItems.Add(imSrom)
         lstItm.SubItems.Add(imSvalue)
         lstItm.SubItems.Add(imSvalType)
         lstItm.SubItems.Add(imSInfo)

@@ -13,8 +13,8 @@ Module ds2438mod
     ''' total budget for the whole read, not a per-step limit.
     ''' </summary>
     Friend Function ReadDS2438(ByVal xNode As TreeNode) As Integer
-        Dim ROM As TMDevice = CType(xNode.Tag, TMDevice)
-        Dim tmpDev As Dev2438 = ROM.DevPropertyes
+        Dim xDev As TMDevice = CType(xNode.Tag, TMDevice)
+        Dim tmpDev As Dev2438 = xDev.DevPropertyes
         Dim i As Integer
         ' Cycles is never changed, so each For over it runs its body exactly once.
         Dim Cycles As Integer = 0
@@ -23,11 +23,11 @@ Module ds2438mod
         Dim Val As Double = -99, VAD As Double = -99, Vsens As Double = -99, tmpVal As Double = -99, HIHres As Double = -99, User As Double = -99
         Dim cnt As Integer = 0
         Dim rcode As Short
-        Dim Crc8 As Short, Crc16 As Short
+        Dim Crc8 As Short, crcByte As Short
         Dim Buf(7) As Short
         ' Loads this device's ROM number into SBuf so the tmAccess calls below address this
         ' device.
-        rcode = tmRom(Shan, SBuf(0), ROM.arrROM(0))
+        rcode = tmRom(Shan, SBuf(0), xDev.arrROM(0))
         ' VDD is measured first and taken from its own scratchpad read, because Buf is overwritten
         ' by the later shared read.
         If tmpDev.mVDD Then
@@ -156,7 +156,7 @@ ReadVDD1:
                                                             Else
                                                                 ReDim Buf(7)
                                                                 Crc8 = 0
-                                                                Crc16 = 0
+                                                                crcByte = 0
                                                                 For i = 0 To 7
                                                                     Buf(i) = tmTouchByte(Shan, &HFF)
                                                                     ' A value outside 0..255 is not a data byte;
@@ -165,15 +165,15 @@ ReadVDD1:
                                                                     If Buf(i) > 255 Or Buf(i) < 0 Then Exit For
                                                                     Crc8 = tmCRC(1, CByte(Buf(i)), Crc8, 0)
                                                                 Next i
-                                                                Crc16 = tmTouchByte(Shan, &HFF)
-                                                                If Crc16 > 255 Or Crc16 < 0 Then
+                                                                crcByte = tmTouchByte(Shan, &HFF)
+                                                                If crcByte > 255 Or crcByte < 0 Then
                                                                     cnt += 1
                                                                     ReadAllAdd(xNode.Name, ErrorTypes.VDD_CRC, cnt)
                                                                 Else
                                                                     ' Passing the received CRC byte through the same
                                                                     ' running CRC gives 0 only when the eight data bytes
                                                                     ' and the CRC agree.
-                                                                    If tmCRC(1, CByte(Crc16), Crc8, 0) <> 0 Then
+                                                                    If tmCRC(1, CByte(crcByte), Crc8, 0) <> 0 Then
                                                                         cnt += 1
                                                                         ReadAllAdd(xNode.Name, ErrorTypes.VDD_CRC, cnt)
                                                                     Else
@@ -354,7 +354,7 @@ cReCall:
                 Else
                     ReDim Buf(7)
                     Crc8 = 0
-                    Crc16 = 0
+                    crcByte = 0
                     For i = 0 To 7
                         Buf(i) = tmTouchByte(Shan, &HFF)
                         If Buf(i) > 255 Or Buf(i) < 0 Then
@@ -362,12 +362,12 @@ cReCall:
                         End If
                         Crc8 = tmCRC(1, CByte(Buf(i)), Crc8, 0)
                     Next i
-                    Crc16 = tmTouchByte(Shan, &HFF)
-                    If Crc16 > 255 Or Crc16 < 0 Then
+                    crcByte = tmTouchByte(Shan, &HFF)
+                    If crcByte > 255 Or crcByte < 0 Then
                         cnt += 1
                         ReadAllAdd(xNode.Name, ErrorTypes.CRC, cnt)
                     Else
-                        If tmCRC(1, CByte(Crc16), Crc8, 0) <> 0 Then
+                        If tmCRC(1, CByte(crcByte), Crc8, 0) <> 0 Then
                             cnt += 1
                             ReadAllAdd(xNode.Name, ErrorTypes.CRC, cnt)
                         Else
@@ -445,8 +445,8 @@ cReCall:
             End If
             ' The structure is written back to the node tag explicitly, so the new results are
             ' stored on the node.
-            ROM.DevPropertyes = tmpDev
-            xNode.Tag = ROM
+            xDev.DevPropertyes = tmpDev
+            xNode.Tag = xDev
             ' The bus is reset on both exit paths so the next device read starts from a clean
             ' state.
             rcode = tmTouchReset(Shan)
@@ -458,8 +458,8 @@ cFail:
         For i = 0 To tmpDev.result.GetUpperBound(0)
             tmpDev.result(i) = -99
         Next
-        ROM.DevPropertyes = tmpDev
-        xNode.Tag = ROM
+        xDev.DevPropertyes = tmpDev
+        xNode.Tag = xDev
         ' This is the only alert added with True as its second argument.
         ReadAllAdd(xNode.Name, ErrorTypes.FAIL, cnt)
         rcode = tmTouchReset(Shan)
