@@ -104,7 +104,7 @@ Module ChartWorks
         ' and the step after it gives the first tick at or after Now - Xlen. Example: Xlen 24 h,
         ' Major 3 h, now 10:30; the loop stops at 9:00, Min becomes 12:00 yesterday and Max 12:00
         ' today.
-        Dim curTime As DateTime = DateTime.FromOADate(Boddom((Now - Xlen).ToOADate))
+        Dim curTime As DateTime = DateTime.FromOADate(Floor((Now - Xlen).ToOADate))
 
         While curTime < Now - Xlen - Major
             curTime += Major
@@ -124,10 +124,10 @@ Module ChartWorks
     ''' Floor for a double. CType rounds to the nearest integer, so one is subtracted when that
     ''' rounding went up. Example: 2.6 becomes 3 and then 2. Values must fit in Int32.
     ''' </summary>
-    Private Function Boddom(ByVal value As Double) As Integer
-        Boddom = CType(value, Int32)
-        If Boddom > value Then
-            Boddom -= 1
+    Private Function Floor(ByVal value As Double) As Integer
+        Floor = CType(value, Int32)
+        If Floor > value Then
+            Floor -= 1
         End If
     End Function
 
