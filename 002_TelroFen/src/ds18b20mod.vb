@@ -274,7 +274,7 @@ Module ds18b20mod
                 ConvertAlertAdd(xDev.strROM, ConvertErrorCase.ACCESS, i)
                 Continue Do
             End If
-            If TMEXLIB.TMTouchByte(Shan, &H44) <> 68 Then
+            If TMEXLIB.TMTouchByte(Shan, &H44) <> &H44 Then
                 i = i + 1
                 ConvertAlertAdd(xDev.strROM, ConvertErrorCase.ErrConvertSend, i)
                 Continue Do
