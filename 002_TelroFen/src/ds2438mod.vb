@@ -431,7 +431,7 @@ cReCall:
                 ' The offset is added even to -99, so a skipped humidity value becomes -99 plus
                 ' convert(4).
                 HIHres = HIHres + tmpDev.convert(4)
-                If tmpDev.result(4) > 1 Then tmpDev.result(4) = HIHres Else tmpDev.result(4) = HIHres
+                tmpDev.result(4) = HIHres
             Else
                 tmpDev.result(4) = -99
             End If
