@@ -240,7 +240,7 @@ Module NetworkService
     ''' <remarks></remarks>
     Public Function DevAdd(ByVal filtResult As Hashtable, ByVal ParentObj As TreeNode) As Integer
         Dim newDev As New TMDevice
-        Dim MonDev As New Dev2405
+        Dim KeyDev As New Dev2405
         Dim MonitorDev As New Dev2438
         Dim ADCDev As New Dev2450
         'Параметры по умолчанию
@@ -283,7 +283,7 @@ Module NetworkService
         'Для этого ключа слава берет две временных точки 
         'время проверки на уменьшение сигнала на DeltaOnOff
         'время подачи отрицательного импульса
-        With MonDev
+        With KeyDev
             .controlDevice = Nothing
             .controlValue = 0
             .controlModeConst = 0
@@ -374,7 +374,7 @@ Module NetworkService
                     keyNode = New TreeNode
                     keyNode.Text = "Ключ " & ParentObj.Nodes.Count.ToString
                     keyNode.Name = ROMstr
-                    newDev.DevPropertyes = MonDev
+                    newDev.DevPropertyes = KeyDev
                     newDev.devType = 6
                     keyNode.Tag = newDev
                     ParentObj.Nodes.Add(keyNode)
